@@ -1,0 +1,8 @@
+Imports iTunesLib
+
+''' <summary>
+''' Declares no members and implements neither CopyTask nor FileCopierDelegate.
+''' </summary>
+Public Class PhotosCopyTask
+
+End Class

@@ -1,0 +1,3 @@
+Public Class iTunesOLETrack
+	
+End Class
