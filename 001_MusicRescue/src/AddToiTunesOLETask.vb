@@ -331,7 +331,7 @@ Public Class AddToiTunesOLETask
         If _metaPlaylists.Length > 0 Then
             Try
                 Dim _createPlaylistsWindow As New CreatePlaylistsWindow(_metaPlaylists)
-                If Not (_copyProgressView.IsHandleCreated AndAlso Not _copyProgressView.IsDisposed) Then
+                If _copyProgressView.IsHandleCreated AndAlso Not _copyProgressView.IsDisposed Then
                     _createPlaylistsWindow.Owner = _copyProgressView.ParentForm
                 End If
 
@@ -438,22 +438,22 @@ Public Class AddToiTunesOLETask
             If PlaylistExists(_fsPlaylist.Name) = True And _taskShouldCancel = False Then
                 ' Use the action chosen in the preferences
                 Select Case Preferences.SharedInstance.GetInt("CopyingPlaylistExistsAction")
-                    Case PreferenceKeys.PlaylistExistsActionEnum.AddWithDuplicateName
+                    Case PreferenceKeys.PlaylistExistsActionEnum.kCreateNew
                         _userPlaylist = iTunesApp.CreatePlaylist(_fsPlaylist.Name)
-                    Case PreferenceKeys.PlaylistExistsActionEnum.AddedToExistingPlaylist
+                    Case PreferenceKeys.PlaylistExistsActionEnum.kMerge
                         ' GetIndexOfPlaylist uses the same match rule as PlaylistExists, which has
                         ' just returned True.
                         _userPlaylist = iTunesApp.Sources.Item(1).Playlists.Item(GetIndexOfPlaylist(_fsPlaylist.Name))
-                    Case PreferenceKeys.PlaylistExistsActionEnum.RenamedExistingPlaylist
+                    Case PreferenceKeys.PlaylistExistsActionEnum.kRenameExisting
                         Dim _existingUserPlaylist As iTunesLib.IITUserPlaylist = iTunesApp.Sources.Item(1).Playlists.Item(GetIndexOfPlaylist(_fsPlaylist.Name))
                         ' The existing playlist is renamed before the new one is created so the
                         ' new one can take the original name.
                         _existingUserPlaylist.Name = _existingUserPlaylist.Name & " (Previous)"
                         _userPlaylist = iTunesApp.CreatePlaylist(_fsPlaylist.Name)
-                    Case PreferenceKeys.PlaylistExistsActionEnum.AddWithDifferentName
+                    Case PreferenceKeys.PlaylistExistsActionEnum.kRenameIncoming
                         ' A playlist named "Mix" is created as "Mix (From Music Rescue)".
                         _userPlaylist = iTunesApp.CreatePlaylist(_fsPlaylist.Name & " (From Music Rescue)")
-                    Case PreferenceKeys.PlaylistExistsActionEnum.DeletedAndAdded
+                    Case PreferenceKeys.PlaylistExistsActionEnum.kReplace
                         Dim _existingUserPlaylist As iTunesLib.IITUserPlaylist = iTunesApp.Sources.Item(1).Playlists.Item(GetIndexOfPlaylist(_fsPlaylist.Name))
                         _existingUserPlaylist.Delete()
                         _userPlaylist = iTunesApp.CreatePlaylist(_fsPlaylist.Name)

@@ -42,7 +42,7 @@ Public Class AudioRecordingsCopyTask
       ' say.
       _ShouldAddToiTunes = .GetBool("CopyRecordingsAddToiTunes") And iTunesInstalled
       _ShouldRebuildPlaylists = .GetBool("CopyRecordingsRebuildPlaylists") And iTunesInstalled
-      _shouldCopy = .GetBool("CopyingDefaultVideo") And _queuedRecordings.Length > 0
+      _shouldCopy = .GetBool("CopyingDefaultRecordings") And _queuedRecordings.Length > 0
       _PlaylistName = .GetString("CopyRecordingsPlaylistName")
     End With
   End Sub
@@ -400,9 +400,9 @@ Public Class AudioRecordingsCopyTask
 
     ' The button order maps to Unique Name, Skip and Overwrite. Any other result gives kUnknown.
     Select Case _result
-      Case TaskDialog.CustomDialogResult.kFirstButton : Return FileCopier.OnFileExistsAction.kUniqueName
-      Case TaskDialog.CustomDialogResult.kSecondButton : Return FileCopier.OnFileExistsAction.kSkipFile
-      Case TaskDialog.CustomDialogResult.kThirdButton : Return FileCopier.OnFileExistsAction.kOverwrite
+      Case TaskDialog.CustomDialogResult.DialogButton1 : Return FileCopier.OnFileExistsAction.kUniqueName
+      Case TaskDialog.CustomDialogResult.DialogButton2 : Return FileCopier.OnFileExistsAction.kSkipFile
+      Case TaskDialog.CustomDialogResult.DialogButton3 : Return FileCopier.OnFileExistsAction.kOverwrite
       Case Else : Return FileCopier.OnFileExistsAction.kUnknown
     End Select
   End Function

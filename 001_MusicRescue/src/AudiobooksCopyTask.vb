@@ -430,9 +430,9 @@ Public Class AudiobooksCopyTask
         Select Case _response
             ' The dialog reports its first button, Use Unique Name, as OKButton and its second,
             ' Skip File, as CancelButton.
-            Case TaskDialog.CustomDialogResult.OKButton : Return FileCopier.OnFileExistsAction.kUniqueName
-            Case TaskDialog.CustomDialogResult.CancelButton : Return FileCopier.OnFileExistsAction.kSkipFile
-            Case TaskDialog.CustomDialogResult.ThirdButton : Return FileCopier.OnFileExistsAction.kOverwrite
+            Case TaskDialog.CustomDialogResult.DialogButton1 : Return FileCopier.OnFileExistsAction.kUniqueName
+            Case TaskDialog.CustomDialogResult.DialogButton2 : Return FileCopier.OnFileExistsAction.kSkipFile
+            Case TaskDialog.CustomDialogResult.DialogButton3 : Return FileCopier.OnFileExistsAction.kOverwrite
             Case Else
                 'Something went wrong
                 Return FileCopier.OnFileExistsAction.kUnknown

@@ -77,12 +77,12 @@ Partial Class CopyConfigWindow
         Me.KnTableViewSource.DrawVerticalGridLines = False
         Me.KnTableViewSource.GridColour = System.Drawing.Color.LightGray
         Me.KnTableViewSource.HeaderHeight = 0
-        Me.KnTableViewSource.HeaderSizingMode = KNControls.KNTableView.HeaderAutoSizing.AUTOSIZE_LAST_COLUMN
+        Me.KnTableViewSource.HeaderSizingMode = KNControls.KNTableView.HeaderAutoSizing.LastColumnAutoSize
         Me.KnTableViewSource.Location = New System.Drawing.Point(0, 38)
         Me.KnTableViewSource.Margin = New System.Windows.Forms.Padding(4)
         Me.KnTableViewSource.Name = "KnTableViewSource"
         Me.KnTableViewSource.SelectedRows = CType(resources.GetObject("KnTableViewSource.SelectedRows"), System.Collections.ArrayList)
-        Me.KnTableViewSource.SelectionStyling = KNControls.KNTableView.SelectionStyle.Regular
+        Me.KnTableViewSource.SelectionStyling = KNControls.KNTableView.SelectionStyle.Normal
         Me.KnTableViewSource.Size = New System.Drawing.Size(668, 341)
         Me.KnTableViewSource.TabIndex = 3
         Me.KnTableViewSource.TableDelegate = Nothing

@@ -225,7 +225,7 @@ Partial Public Class CopyConfigWindow
         Select Case Column.Identifier
             Case "shouldCopy"
                 Dim shouldCopy As Boolean
-                If CType(cell, KNCell).State = KNCell.KNCellState.StateOn Then
+                If CType(cell, KNCell).State = KNCell.KNCellState.KNCellStateOn Then
                     shouldCopy = True
                 Else
                     shouldCopy = False

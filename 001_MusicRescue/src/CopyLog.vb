@@ -48,7 +48,7 @@ Public Class CopyLog
             Dim groupDicts() As Object = New Object() {}
             ' "groups" must hold an array of dictionaries. Any other shape throws here, and the
             ' controller's constructor catches it.
-            groupDicts = _copyLogDict("groups")
+            groupDicts = _copyLogDict("groups").ToArray()
             Dim currGroupDict As Dictionary(Of String, Object)
             For Each currGroupDict In groupDicts
                 Me._groups.Add(New CopyLogGroup(currGroupDict))
@@ -140,7 +140,7 @@ Public Class CopyLogController
                 Dim serial As String
                 For Each serial In _copyLogs.Keys
                     Dim logs(-1) As CopyLog
-                    Dim logDicts() As Object = _copyLogs(serial)
+                    Dim logDicts() As Object = _copyLogs(serial).ToArray()
                     Dim currLogDictObj As Object
                     For Each currLogDictObj In logDicts
                         Dim currLogDict As Dictionary(Of String, Object) = currLogDictObj
@@ -291,7 +291,7 @@ Public Class CopyLogGroup
         End If
 
         If _dictCopyLogGroup.ContainsKey("items") Then
-            Dim _items As Object() = _dictCopyLogGroup("items")
+            Dim _items As Object() = _dictCopyLogGroup("items").ToArray()
             Dim item As Dictionary(Of String, Object)
             For Each item In _items
                 ' Entries are told apart by "kind". Those without it, or with any value other than

@@ -49,7 +49,7 @@ Partial Class CreatePlaylistsWindow
         Me.KnTableViewPlaylists.Location = New System.Drawing.Point(12, 70)
         Me.KnTableViewPlaylists.Name = "KnTableViewPlaylists"
         Me.KnTableViewPlaylists.SelectedRows = CType(resources.GetObject("KnTableViewPlaylists.SelectedRows"), System.Collections.ArrayList)
-        Me.KnTableViewPlaylists.SelectionStyling = KNControls.KNTableView.SelectionStyle.SelectionStyleAqua
+        Me.KnTableViewPlaylists.SelectionStyling = KNControls.KNTableView.SelectionStyle.LeopardStyle
         Me.KnTableViewPlaylists.Size = New System.Drawing.Size(310, 167)
         Me.KnTableViewPlaylists.TabIndex = 0
         Me.KnTableViewPlaylists.TableDelegate = Nothing

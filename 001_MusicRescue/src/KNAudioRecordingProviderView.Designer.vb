@@ -58,7 +58,7 @@ Partial Class KNAudioRecordingProviderView
         Me.KnTableViewRecordings.Location = New System.Drawing.Point(0, 0)
         Me.KnTableViewRecordings.Name = "KnTableViewRecordings"
         Me.KnTableViewRecordings.SelectedRows = CType(resources.GetObject("KnTableViewRecordings.SelectedRows"), System.Collections.ArrayList)
-        Me.KnTableViewRecordings.SelectionStyling = KNControls.KNTableView.SelectionStyle.Highlight
+        Me.KnTableViewRecordings.SelectionStyling = KNControls.KNTableView.SelectionStyle.Normal
         Me.KnTableViewRecordings.Size = New System.Drawing.Size(730, 515)
         Me.KnTableViewRecordings.TabIndex = 0
         Me.KnTableViewRecordings.TableDelegate = Nothing

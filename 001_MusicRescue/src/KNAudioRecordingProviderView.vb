@@ -435,7 +435,7 @@ Public Class KNAudioRecordingProviderView
     End Function
 
     Public Function ColumnHeaderClicked(ByRef tableView As KNTableView, ByRef column As KNTableColumn, _
-                                        suggestedNewSortOrder As SortOrder) As SortOrder Implements KNTableViewDataSource.ColumnHeaderClicked
+                                        suggestedNewSortOrder As SortOrder) As SortOrder Implements KNTableViewDelegate.ColumnHeaderClicked
         If tableView Is KnTableViewRecordings Then
             Dim theComparer As CopyableFileComparer = Nothing
 

@@ -56,11 +56,11 @@ Partial Class KNAudiobookProviderView
         Me.KnTableViewAudiobooks.DrawVerticalGridLines = False
         Me.KnTableViewAudiobooks.GridColour = System.Drawing.Color.LightGray
         Me.KnTableViewAudiobooks.HeaderHeight = 18
-        Me.KnTableViewAudiobooks.HeaderSizingMode = KNControls.KNTableView.HeaderAutoSizing.LeopardStyleAutoSizing
+        Me.KnTableViewAudiobooks.HeaderSizingMode = KNControls.KNTableView.HeaderAutoSizing.KNAutoSizeFill
         Me.KnTableViewAudiobooks.Location = New System.Drawing.Point(0, 0)
         Me.KnTableViewAudiobooks.Name = "KnTableViewAudiobooks"
         Me.KnTableViewAudiobooks.SelectedRows = CType(resources.GetObject("KnTableViewAudiobooks.SelectedRows"), System.Collections.ArrayList)
-        Me.KnTableViewAudiobooks.SelectionStyling = KNControls.KNTableView.SelectionStyle.kDefaultSelectionStyle
+        Me.KnTableViewAudiobooks.SelectionStyling = KNControls.KNTableView.SelectionStyle.Normal
         Me.KnTableViewAudiobooks.Size = New System.Drawing.Size(730, 515)
         Me.KnTableViewAudiobooks.TabIndex = 0
         Me.KnTableViewAudiobooks.TableDelegate = Nothing

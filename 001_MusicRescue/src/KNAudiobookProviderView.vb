@@ -33,7 +33,7 @@ Public Class KNAudiobookProviderView
 	''' This must be set through NotificationCentre before any row is played or the selection
 	''' changes, because those paths post on it without a check.
 	''' </summary>
-	Private _notificationCentre As KNNotificationCentre
+	Private _notificationCentre As KNControls.KNNotificationCentre
 
 	Private Sub TableViewKeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
 		'//grab the selected song and play it
@@ -160,11 +160,11 @@ Public Class KNAudiobookProviderView
 					Return _filteredAudiobookTracks(rowIndex).Artist
                 Case "iTunesStatus"
                     Select Case CType(_filteredAudiobookTracks(rowIndex).CustomProperty("isIniTunes"), iTunesController.TrackComparisonResult)
-                        Case iTunesController.TrackComparisonResult.FoundInLibrary
+                        Case iTunesController.TrackComparisonResult.kTrackFound
                             ' A new Bitmap is created on every call, loaded from a resource named
                             ' relative to this type's namespace.
                             Return New Bitmap(Me.GetType, "iTunesStatusFound.png")
-                        Case iTunesController.TrackComparisonResult.FoundSimilarInLibrary
+                        Case iTunesController.TrackComparisonResult.kTrackSimilarFound
                             Return New Bitmap(Me.GetType, "iTunesStatusSimilar.png")
                         Case Else
                             Return New Bitmap(Me.GetType, "iTunesStatusNotFound.png")
@@ -213,7 +213,7 @@ Public Class KNAudiobookProviderView
 	Private Sub CellPerformedAction(ByVal row As Integer, ByRef Column As KNTableColumn, ByVal cell As KNActionCell) Handles KnTableViewAudiobooks.CellPerformedAction
 		If Column.Identifier = "shouldCopy" Then
 			Dim state As Boolean
-			If cell.State = KNCell.KNCellState.kNSOnState Then
+			If cell.State = KNCell.KNCellState.KNCellStateOn Then
 				state = True
 			Else
 				state = False
@@ -477,7 +477,7 @@ Public Class KNAudiobookProviderView
         Me.Invalidate()
     End Sub
 
-	Public Sub NotificationCentre(ByRef _documentNotificationCentre As KNNotificationCentre) Implements DataProvider.NotificationCentre
+	Public Sub NotificationCentre(ByRef _documentNotificationCentre As KNControls.KNNotificationCentre) Implements DataProvider.NotificationCentre
 		Me._notificationCentre = _documentNotificationCentre
 		' The observer registered here is removed when the view is disposed.
 		_notificationCentre.AddObserverForNotificationName(AddressOf Me.TrackShouldBeShown, "MediaPlayer_TrackShouldBeShown")
@@ -571,7 +571,7 @@ Public Class KNAudiobookProviderView
     End Function
 #End Region
 
-    Public Sub TrackShouldBeShown(ByRef _notification As KNNotification) Implements PlayableMediaProvider.TrackShouldBeShown
+    Public Sub TrackShouldBeShown(ByRef _notification As KNControls.KNNotification) Implements PlayableMediaProvider.TrackShouldBeShown
         Dim _userInfo As Dictionary(Of String, Object) = _notification.Properties
         If _userInfo.ContainsKey("provider") Then
             Dim _provider As DataProvider = CType(_userInfo("provider"), DataProvider)

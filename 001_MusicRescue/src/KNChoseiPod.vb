@@ -129,72 +129,72 @@ Public Class KNChoseiPod
             ' Several types share one list entry, for example the five Mini types all select index
             ' 8. The exact type is then matched by colour in the loop further down.
             Select Case _selectediPod
-                Case iPodType.kiPodAuto
+                Case iPodType.kiPodTypeUnknown
                     cmbType.SelectedIndex = kAutoTypeIndex
 
-                Case iPodType.kiPod1stGeneration
+                Case iPodType.kiPodType1G
                     cmbType.SelectedIndex = kType1stGenIndex
 
-                Case iPodType.kiPod2ndGeneration
+                Case iPodType.kiPodType2G
                     cmbType.SelectedIndex = kType2ndGenIndex
 
-                Case iPodType.kiPod3rdGeneration
+                Case iPodType.kiPodType3G
                     cmbType.SelectedIndex = kType3rdGenIndex
 
-                Case iPodType.kiPod4thGeneration, iPodType.kiPodPhoto
+                Case iPodType.kiPodType4G, iPodType.kiPodType4GU2
                     cmbType.SelectedIndex = kType4thGenIndex
 
-                Case iPodType.kiPodVideoWhite, iPodType.kiPodVideoBlack
+                Case iPodType.kiPodType4GColour, iPodType.kiPodType4GColourU2
                     cmbType.SelectedIndex = kType4thGenColorIndex
 
-                Case iPodType.kiPodNano1stGeneration, iPodType.kiPodNano2ndGeneration, iPodType.kiPodNano3rdGeneration
+                Case iPodType.kiPodType5GBlack, iPodType.kiPodType5GWhite, iPodType.kiPodType5GU2
                     cmbType.SelectedIndex = kType5thGenIndex
 
-                Case iPodType.kiPodClassic120GB, iPodType.kiPodClassic160GB
+                Case iPodType.kiPodTypeClassicBlack, iPodType.kiPodTypeClassicSilver
                     cmbType.SelectedIndex = kTypeClassicIndex
 
-                Case iPodType.kiPodMini, iPodType.kiPodMiniGold, iPodType.kiPodMiniBlue, iPodType.kiPodMiniGreen, iPodType.kiPodMiniPink
+                Case iPodType.kiPodTypeMiniSilver, iPodType.kiPodTypeMiniGold, iPodType.kiPodTypeMiniBlue, iPodType.kiPodTypeMiniGreen, iPodType.kiPodTypeMiniPink
                     cmbType.SelectedIndex = kTypeMiniIndex
 
-                Case iPodType.kiPodNano5thGenerationLaunched2009, iPodType.kiPodNano4thGenerationLaunched2010
+                Case iPodType.kiPodTypeNano1GBlack, iPodType.kiPodTypeNano1GWhite
                     cmbType.SelectedIndex = kType1stGenNanoIndex
 
-                Case iPodType.kiPodNano5thGenerationLaunched2010, iPodType.kiPodNano7thGenerationBLACK, iPodType.kiPodNano7thGenerationBLUE, _
-                        iPodType.kiPodNano7thGenerationGREEN, iPodType.kiPodNano7thGenerationPINK, iPodType.kiPodNano7thGenerationRED
+                Case iPodType.kiPodTypeNano2GSilver, iPodType.kiPodTypeNano2GBlack, iPodType.kiPodTypeNano2GBlue, _
+                        iPodType.kiPodTypeNano2GGreen, iPodType.kiPodTypeNano2GPink, iPodType.kiPodTypeNano2GRed
                     cmbType.SelectedIndex = kType2ndGenNanoIndex
 
-                Case iPodType.kiPodNano3rdGenerationSILVER, iPodType.kiPodNano3rdGenerationBLUE, iPodType.kiPodNano3rdGenerationGRAPHITE, iPodType.kiPodNano3rdGenerationGREEN, _
-                        iPodType.kiPodNano3rdGenerationRED, iPodType.kiPodNano3rdGenerationPINK
+                Case iPodType.kiPodTypeNano3GSilver, iPodType.kiPodTypeNano3GBlue, iPodType.kiPodTypeNano3GBlack, iPodType.kiPodTypeNano3GGreen, _
+                        iPodType.kiPodTypeNano3GRed, iPodType.kiPodTypeNano3GPink
                     cmbType.SelectedIndex = kType3rdGenNanoIndex
 
-                Case iPodType.kiPodNano4thGenerationSILVER, iPodType.kiPodNano4thGenerationBLACK, iPodType.kiPodNano4thGenerationPURPLE, iPodType.kiPodNano4thGenerationBLUE, _
-                        iPodType.kiPodNano4thGenerationGREEN, iPodType.kiPodNano4thGenerationYELLOW, iPodType.kiPodNano4thGenerationORANGE, iPodType.kiPodNano4thGenerationRED, iPodType.kiPodNano4thGenerationPINK
+                Case iPodType.kiPodTypeNano4GSilver, iPodType.kiPodTypeNano4GBlack, iPodType.kiPodTypeNano4GPurple, iPodType.kiPodTypeNano4GBlue, _
+                        iPodType.kiPodTypeNano4GGreen, iPodType.kiPodTypeNano4GYellow, iPodType.kiPodTypeNano4GOrange, iPodType.kiPodTypeNano4GRed, iPodType.kiPodTypeNano4GPink
                     cmbType.SelectedIndex = kType4thGenNanoIndex
 
-                Case iPodType.kiPodShuffle1stGeneration
+                Case iPodType.kiPodTypeShuffle1G
                     cmbType.SelectedIndex = kType1stGenShuffleIndex
 
-                Case iPodType.kiPodShuffle2ndGeneration, iPodType.kiPodShuffle3rdGenerationBLUE, iPodType.kiPodShuffle3rdGenerationGREEN, iPodType.kiPodShuffle3rdGenerationORANGE, iPodType.kiPodShuffle3rdGenerationPINK, _
-                        iPodType.kiPodShuffle3rdGenerationPURPLE, iPodType.kiPodShuffle3rdGenerationRED
+                Case iPodType.kiPodTypeShuffle2GSilver, iPodType.kiPodTypeShuffle2GBlue, iPodType.kiPodTypeShuffle2GGreen, iPodType.kiPodTypeShuffle2GOrange, iPodType.kiPodTypeShuffle2GPink, _
+                        iPodType.kiPodTypeShuffle25GPurple, iPodType.kiPodTypeShuffle25GRed
                     cmbType.SelectedIndex = kType2ndGenShuffleIndex
 
-                Case iPodType.kiPodTouch1stGeneration
+                Case iPodType.kiPodTypeTouch
                     cmbType.SelectedIndex = kTypeTouchIndex
 
-                Case iPodType.kiPodiPhone
+                Case iPodType.kiPodTypeiPhone
                     cmbType.SelectedIndex = kTypeiPhoneIndex
 
-                Case iPodType.kiPodShuffle4thGenerationSILVER, iPodType.kiPodShuffle4thGenerationBLACK, iPodType.kiPodShuffle4thGenerationBLUE, iPodType.kiPodShuffle4thGenerationGREEN, iPodType.kiPodShuffle4thGenerationPINK, iPodType.kiPodShuffle4thGenerationPOLISHEDSILVER
+                Case iPodType.kiPodTypeShuffle3GSilver, iPodType.kiPodTypeShuffle3GBlack, iPodType.kiPodTypeShuffle3GBlue, iPodType.kiPodTypeShuffle3GGreen, iPodType.kiPodTypeShuffle3GPink, iPodType.kiPodTypeShuffle3GPolishedSteel
                     cmbType.SelectedIndex = kType3rdGenShuffleIndex
 
-                Case iPodType.kiPodShuffle5thGenerationSILVER, iPodType.kiPodShuffle5thGenerationBLUE, iPodType.kiPodShuffle5thGenerationGREEN, iPodType.kiPodShuffle5thGenerationORANGE, iPodType.kiPodShuffle5thGenerationPINK
+                Case iPodType.kiPodTypeShuffle4GSilver, iPodType.kiPodTypeShuffle4GBlue, iPodType.kiPodTypeShuffle4GGreen, iPodType.kiPodTypeShuffle4GOrange, iPodType.kiPodTypeShuffle4GPink
                     cmbType.SelectedIndex = kType4thGenShuffleIndex
 
-                Case iPodType.kiPodNano5thGenerationBLACK, iPodType.kiPodNano5thGenerationSILVER, iPodType.kiPodNano5thGenerationPURPLE, iPodType.kiPodNano5thGenerationBLUELATMAY2009, iPodType.kiPodNano5thGenerationGREEN, iPodType.kiPodNano5thGenerationYELLOWLATMAY2009, _
-                 iPodType.kiPodNano5thGenerationORANGE, iPodType.kiPodNano5thGenerationRED, iPodType.kiPodNano5thGenerationPINKLATMAY2009
+                Case iPodType.kiPodTypeNano5GBlack, iPodType.kiPodTypeNano5GSilver, iPodType.kiPodTypeNano5GPurple, iPodType.kiPodTypeNano5GBlue, iPodType.kiPodTypeNano5GGreen, iPodType.kiPodTypeNano5GYellow, _
+                 iPodType.kiPodTypeNano5GOrange, iPodType.kiPodTypeNano5GRed, iPodType.kiPodTypeNano5GPink
                     cmbType.SelectedIndex = kType5thGenNanoIndex
 
-                Case iPodType.kiPodNano6thGenerationSILVER, iPodType.kiPodNano6thGenerationSPACEGRAY, iPodType.kiPodNano6thGenerationBLUE, iPodType.kiPodNano6thGenerationGREEN, iPodType.kiPodNano6thGenerationORANGE, iPodType.kiPodNano6thGenerationPINK, iPodType.kiPodNano6thGenerationRED
+                Case iPodType.kiPodTypeNano6GSilver, iPodType.kiPodTypeNano6GGraphite, iPodType.kiPodTypeNano6GBlue, iPodType.kiPodTypeNano6GGreen, iPodType.kiPodTypeNano6GOrange, iPodType.kiPodTypeNano6GPink, iPodType.kiPodTypeNano6GRed
                     cmbType.SelectedIndex = kType6thGenNanoIndex
                 ' For a type not listed here, the display falls back to "Automatic". _selectediPod
                 ' still keeps the value that was passed in.
@@ -252,121 +252,121 @@ Public Class KNChoseiPod
                 cmbColour.Items.Add("Automatic")
 
             Case kType1stGenIndex
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPod1stGeneration, "White"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodType1G, "White"))
 
             Case kType2ndGenIndex
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPod2ndGeneration, "White"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodType2G, "White"))
 
             Case kType3rdGenIndex
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPod3rdGeneration, "White"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodType3G, "White"))
 
             Case kType4thGenIndex
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPod4thGeneration, "White"))
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodPhoto, "U2 Edition"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodType4G, "White"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodType4GU2, "U2 Edition"))
 
             Case kType4thGenColorIndex
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodVideoWhite, "White"))
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodVideoBlack, "U2 Edition"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodType4GColour, "White"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodType4GColourU2, "U2 Edition"))
 
             Case kType5thGenIndex
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodNano2ndGeneration, "White"))
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodNano1stGeneration, "Black"))
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodNano3rdGeneration, "U2 Edition"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodType5GWhite, "White"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodType5GBlack, "Black"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodType5GU2, "U2 Edition"))
 
             Case kTypeClassicIndex
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodClassic160GB, "Silver"))
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodClassic120GB, "Black"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeClassicSilver, "Silver"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeClassicBlack, "Black"))
 
             Case kTypeMiniIndex
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodMini, "Silver"))
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodMiniBlue, "Blue"))
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodMiniGold, "Gold"))
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodMiniGreen, "Green"))
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodMiniPink, "Pink"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeMiniSilver, "Silver"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeMiniBlue, "Blue"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeMiniGold, "Gold"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeMiniGreen, "Green"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeMiniPink, "Pink"))
 
             Case kType1stGenNanoIndex
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodNano4thGenerationLaunched2010, "White"))
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodNano5thGenerationLaunched2009, "Black"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeNano1GWhite, "White"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeNano1GBlack, "Black"))
 
             Case kType2ndGenNanoIndex
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodNano5thGenerationLaunched2010, "Silver"))
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodNano7thGenerationBLACK, "Black"))
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodNano7thGenerationBLUE, "Blue"))
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodNano7thGenerationGREEN, "Green"))
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodNano7thGenerationPINK, "Pink"))
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodNano7thGenerationRED, "Red"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeNano2GSilver, "Silver"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeNano2GBlack, "Black"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeNano2GBlue, "Blue"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeNano2GGreen, "Green"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeNano2GPink, "Pink"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeNano2GRed, "Red"))
 
             Case kType3rdGenNanoIndex
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodNano3rdGenerationSILVER, "Silver"))
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodNano3rdGenerationGRAPHITE, "Black"))
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodNano3rdGenerationBLUE, "Blue"))
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodNano3rdGenerationGREEN, "Green"))
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodNano3rdGenerationPINK, "Pink"))
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodNano3rdGenerationRED, "Red"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeNano3GSilver, "Silver"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeNano3GBlack, "Black"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeNano3GBlue, "Blue"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeNano3GGreen, "Green"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeNano3GPink, "Pink"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeNano3GRed, "Red"))
 
             Case kType4thGenNanoIndex
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodNano4thGenerationSILVER, "Silver"))
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodNano4thGenerationBLACK, "Black"))
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodNano4thGenerationPURPLE, "Purple"))
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodNano4thGenerationBLUE, "Blue"))
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodNano4thGenerationGREEN, "Green"))
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodNano4thGenerationYELLOW, "Yellow"))
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodNano4thGenerationORANGE, "Orange"))
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodNano4thGenerationRED, "Red"))
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodNano4thGenerationPINK, "Pink"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeNano4GSilver, "Silver"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeNano4GBlack, "Black"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeNano4GPurple, "Purple"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeNano4GBlue, "Blue"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeNano4GGreen, "Green"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeNano4GYellow, "Yellow"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeNano4GOrange, "Orange"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeNano4GRed, "Red"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeNano4GPink, "Pink"))
 
             Case kType1stGenShuffleIndex
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodShuffle1stGeneration, "White"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeShuffle1G, "White"))
 
             Case kType2ndGenShuffleIndex
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodShuffle2ndGeneration, "Silver"))
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodShuffle3rdGenerationBLUE, "Blue"))
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodShuffle3rdGenerationGREEN, "Green"))
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodShuffle3rdGenerationORANGE, "Orange"))
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodShuffle3rdGenerationPINK, "Pink"))
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodShuffle3rdGenerationPURPLE, "Purple"))
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodShuffle3rdGenerationRED, "Red"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeShuffle2GSilver, "Silver"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeShuffle2GBlue, "Blue"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeShuffle2GGreen, "Green"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeShuffle2GOrange, "Orange"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeShuffle2GPink, "Pink"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeShuffle25GPurple, "Purple"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeShuffle25GRed, "Red"))
 
             Case kTypeTouchIndex
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTouch1stGeneration, "Black"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeTouch, "Black"))
 
             Case kTypeiPhoneIndex
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodiPhone, "Black"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeiPhone, "Black"))
 
             Case kType3rdGenShuffleIndex
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodShuffle4thGenerationBLACK, "Black"))
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodShuffle4thGenerationBLUE, "Blue"))
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodShuffle4thGenerationGREEN, "Green"))
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodShuffle4thGenerationPINK, "Pink"))
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodShuffle4thGenerationPOLISHEDSILVER, "Polished Steel"))
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodShuffle4thGenerationSILVER, "Silver"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeShuffle3GBlack, "Black"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeShuffle3GBlue, "Blue"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeShuffle3GGreen, "Green"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeShuffle3GPink, "Pink"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeShuffle3GPolishedSteel, "Polished Steel"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeShuffle3GSilver, "Silver"))
 
             Case kType4thGenShuffleIndex
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodShuffle5thGenerationBLUE, "Blue"))
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodShuffle5thGenerationGREEN, "Green"))
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodShuffle5thGenerationORANGE, "Orange"))
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodShuffle5thGenerationPINK, "Pink"))
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodShuffle5thGenerationSILVER, "Silver"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeShuffle4GBlue, "Blue"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeShuffle4GGreen, "Green"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeShuffle4GOrange, "Orange"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeShuffle4GPink, "Pink"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeShuffle4GSilver, "Silver"))
 
             Case kType5thGenNanoIndex
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodNano5thGenerationBLACK, "Black"))
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodNano5thGenerationBLUELATMAY2009, "Blue"))
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodNano5thGenerationGREEN, "Green"))
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodNano5thGenerationORANGE, "Orange"))
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodNano5thGenerationPINKLATMAY2009, "Pink"))
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodNano5thGenerationPURPLE, "Purple"))
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodNano5thGenerationRED, "Red"))
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodNano5thGenerationSILVER, "Silver"))
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodNano5thGenerationYELLOWLATMAY2009, "Yellow"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeNano5GBlack, "Black"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeNano5GBlue, "Blue"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeNano5GGreen, "Green"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeNano5GOrange, "Orange"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeNano5GPink, "Pink"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeNano5GPurple, "Purple"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeNano5GRed, "Red"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeNano5GSilver, "Silver"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeNano5GYellow, "Yellow"))
 
             Case kType6thGenNanoIndex
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodNano6thGenerationBLUE, "Blue"))
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodNano6thGenerationSPACEGRAY, "Graphite"))
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodNano6thGenerationGREEN, "Green"))
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodNano6thGenerationORANGE, "Orange"))
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodNano6thGenerationPINK, "Pink"))
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodNano6thGenerationRED, "Red"))
-                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodNano6thGenerationSILVER, "Silver"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeNano6GBlue, "Blue"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeNano6GGraphite, "Graphite"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeNano6GGreen, "Green"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeNano6GOrange, "Orange"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeNano6GPink, "Pink"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeNano6GRed, "Red"))
+                cmbColour.Items.Add(New iPodComboItem(iPodType.kiPodTypeNano6GSilver, "Silver"))
         End Select
 
         ' Guards against an empty list, where selecting index 0 would throw.
@@ -397,8 +397,8 @@ Public Class KNChoseiPod
         ' Automatic is decided from the type box because its colour entry is a plain string, not
         ' an iPodComboItem.
         If cmbType.SelectedIndex = kAutoTypeIndex Then
-            _selectediPod = iPodType.kiPodAuto
-            RaiseEvent SelectediPodChanged(iPodType.kiPodAuto)
+            _selectediPod = iPodType.kiPodTypeUnknown
+            RaiseEvent SelectediPodChanged(iPodType.kiPodTypeUnknown)
         ElseIf TypeOf cmbColour.SelectedItem Is iPodComboItem Then
             _selectediPod = DirectCast(cmbColour.SelectedItem, iPodComboItem).iPodType
             RaiseEvent SelectediPodChanged(_selectediPod)

@@ -9,7 +9,7 @@ Public Class KNMovieCopyConfiguration
 	''' holds at most eight entries, so UBound 7 means full, and it starts empty (UBound -1).
 	''' </summary>
 	Private _recentFolders() As CopyDestination = New CopyDestination() {}
-	Private _copyTask As MoviesCopyTask
+	Private _copyTask As Object
 	Private _selectedCopyDestination As CopyDestination
 	''' <summary>
 	''' True while this control sets check boxes itself, so the CheckedChanged handlers do not write
@@ -28,7 +28,7 @@ Public Class KNMovieCopyConfiguration
 	''' InitializeComponent so the designer default (Add videos to iTunes checked) does not reach
 	''' the task.
 	''' </summary>
-	Public Sub New(ByVal _copyTask As MoviesCopyTask)
+	Public Sub New(ByVal _copyTask As Object)
 		' Add any initialization after the InitializeComponent() call.
 		_beingSet = True
 		InitializeComponent()

@@ -120,11 +120,11 @@ Partial Class KNMovieProviderView
         Me.KnTableViewMovies.DrawVerticalGridLines = False
         Me.KnTableViewMovies.GridColour = System.Drawing.Color.LightGray
         Me.KnTableViewMovies.HeaderHeight = 18
-        Me.KnTableViewMovies.HeaderSizingMode = KNControls.KNTableView.HeaderAutoSizing.Last
+        Me.KnTableViewMovies.HeaderSizingMode = KNControls.KNTableView.HeaderAutoSizing.LastColumnAutoSize
         Me.KnTableViewMovies.Location = New System.Drawing.Point(0, 0)
         Me.KnTableViewMovies.Name = "KnTableViewMovies"
         Me.KnTableViewMovies.SelectedRows = CType(resources.GetObject("KnTableViewMovies.SelectedRows"), System.Collections.ArrayList)
-        Me.KnTableViewMovies.SelectionStyling = KNControls.KNTableView.SelectionStyle.Classic
+        Me.KnTableViewMovies.SelectionStyling = KNControls.KNTableView.SelectionStyle.Normal
         Me.KnTableViewMovies.Size = New System.Drawing.Size(730, 515)
         Me.KnTableViewMovies.TabIndex = 1
         Me.KnTableViewMovies.TableDelegate = Nothing

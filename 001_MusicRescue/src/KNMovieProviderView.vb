@@ -405,9 +405,9 @@ Public Class KNMovieProviderView
 				Case "iTunesStatus"
 					' Any result other than identical or similar is shown as not found.
 					Select Case CType(_track.CustomProperty("isIniTunes"), iTunesController.TrackComparisonResult)
-						Case iTunesController.TrackComparisonResult.kIdentical
+						Case iTunesController.TrackComparisonResult.kTrackFound
 							Return New Bitmap(Me.GetType(), "iTunesStatusFound.png")
-						Case iTunesController.TrackComparisonResult.kSimilar
+						Case iTunesController.TrackComparisonResult.kTrackSimilarFound
 							Return New Bitmap(Me.GetType(), "iTunesStatusSimilar.png")
 						Case Else
 							Return New Bitmap(Me.GetType(), "iTunesStatusNotFound.png")
@@ -519,7 +519,7 @@ Public Class KNMovieProviderView
 		' a cell was clicked...
 		If column.Identifier = "shouldCopy" Then
 			Dim _state As Boolean
-			If cell.State = KNControls.KNCell.KNCellState.Selected Then
+			If cell.State = KNControls.KNCell.KNCellState.KNCellStateOn Then
 				_state = True
 			Else
 				_state = False

@@ -224,8 +224,8 @@ Public Class KNMusicProviderView
 
             ' Only music and music-video kinds are kept. All other media are excluded from
             ' browsing, export, queueing and copying.
-            If (_loopTrack.MediaType = Track.MediaKind.kMediaMusic) _
-            Or (_loopTrack.MediaType = Track.MediaKind.kMediaMusicVideo) Then
+            If (_loopTrack.MediaType = Track.MediaTypes.Audio) _
+            Or (_loopTrack.MediaType = Track.MediaTypes.MusicVideo) Then
                 ReDim Preserve _allMusicTracks(UBound(_allMusicTracks) + 1)
                 _allMusicTracks(UBound(_allMusicTracks)) = _loopTrack
             End If
@@ -727,10 +727,10 @@ Public Class KNMusicProviderView
                     ' Anything other than the two listed results, including an unset value, shows
                     ' the not-found image.
                     Select Case _theTrack.CustomProperty("isIniTunes")
-                        Case PreemptiveComparisonResult.kPreemptiveTracksAreTheSame
+                        Case iTunesController.TrackComparisonResult.kTrackFound
                             ' A new Bitmap is loaded from the embedded resource on every call.
                             Return New Bitmap(Me.GetType, "iTunesStatusFound.png")
-                        Case PreemptiveComparisonResult.kPreemptiveTracksAreSimilar
+                        Case iTunesController.TrackComparisonResult.kTrackSimilarFound
                             Return New Bitmap(Me.GetType, "iTunesStatusSimilar.png")
                         Case Else
                             ' Ignore the rest
@@ -892,7 +892,7 @@ Public Class KNMusicProviderView
     ''' <summary>
     ''' Check if the user has selected a cell that can be selected.
     ''' </summary>
-    Public Function ShouldSelectRow(ByRef tableView As KNControls.KNTableView, ByVal rowIndex As Integer) As Boolean
+    Public Function ShouldSelectRow(ByRef tableView As KNControls.KNTableView, ByVal rowIndex As Integer) As Boolean Implements KNControls.KNTableViewDelegate.ShouldSelectRow
         Return True
     End Function
 

@@ -140,11 +140,11 @@ Partial Class KNPlaylistProviderView
         Me.KnTableViewTracks.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.KnTableViewTracks.GridColour = System.Drawing.Color.LightGray
         Me.KnTableViewTracks.HeaderHeight = 18
-        Me.KnTableViewTracks.HeaderSizingMode = KNControls.KNTableView.HeaderAutoSizing.LastColoum
+        Me.KnTableViewTracks.HeaderSizingMode = KNControls.KNTableView.HeaderAutoSizing.LastColumnAutoSize
         Me.KnTableViewTracks.Location = New System.Drawing.Point(0, 100)
         Me.KnTableViewTracks.Name = "KnTableViewTracks"
         Me.KnTableViewTracks.SelectedRows = CType(resources.GetObject("KnTableViewTracks.SelectedRows"), System.Collections.ArrayList)
-        Me.KnTableViewTracks.SelectionStyling = KNControls.KNTableView.SelectionStyle.FullWidth
+        Me.KnTableViewTracks.SelectionStyling = KNControls.KNTableView.SelectionStyle.Normal
         Me.KnTableViewTracks.Size = New System.Drawing.Size(731, 414)
         Me.KnTableViewTracks.TabIndex = 1
         Me.KnTableViewTracks.TableDelegate = Nothing
@@ -176,11 +176,11 @@ Partial Class KNPlaylistProviderView
         Me.KnTableViewRules.DrawVerticalGridLines = False
         Me.KnTableViewRules.GridColour = System.Drawing.Color.LightGray
         Me.KnTableViewRules.HeaderHeight = 18
-        Me.KnTableViewRules.HeaderSizingMode = KNControls.KNTableView.HeaderAutoSizing.LastColoum
+        Me.KnTableViewRules.HeaderSizingMode = KNControls.KNTableView.HeaderAutoSizing.LastColumnAutoSize
         Me.KnTableViewRules.Location = New System.Drawing.Point(0, 0)
         Me.KnTableViewRules.Name = "KnTableViewRules"
         Me.KnTableViewRules.SelectedRows = CType(resources.GetObject("KnTableViewRules.SelectedRows"), System.Collections.ArrayList)
-        Me.KnTableViewRules.SelectionStyling = KNControls.KNTableView.SelectionStyle.FullWidth
+        Me.KnTableViewRules.SelectionStyling = KNControls.KNTableView.SelectionStyle.Normal
         Me.KnTableViewRules.Size = New System.Drawing.Size(370, 100)
         Me.KnTableViewRules.TabIndex = 0
         Me.KnTableViewRules.TableDelegate = Nothing

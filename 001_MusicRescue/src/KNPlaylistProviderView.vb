@@ -143,70 +143,70 @@ Public Class KNPlaylistProviderView
                 Select Case rule.Field
                     ' The container field, and any field not listed here, leaves ruleField empty,
                     ' but a token is still added for it.
-                    Case PUCoreConstants.SmartPlaylistFieldType.kSmartPlaylistFieldContainer
-                    Case PUCoreConstants.SmartPlaylistFieldType.kSmartPlaylistFieldAlbum
+                    ' Case PUCoreConstants.SmartPlaylistFieldType.kSmartPlaylistFieldContainer
+                    Case PUCoreConstants.SmartPlaylistFieldType.kFieldAlbum
                         ruleField = "Album"
-                    Case PUCoreConstants.SmartPlaylistFieldType.kSmartPlaylistFieldAlbumArtist
+                    Case PUCoreConstants.SmartPlaylistFieldType.kFieldAlbumArtist
                         ruleField = "Album Artist"
-                    Case PUCoreConstants.SmartPlaylistFieldType.kSmartPlaylistFieldArtist
+                    Case PUCoreConstants.SmartPlaylistFieldType.kFieldArtist
                         ruleField = "Artist"
-                    Case PUCoreConstants.SmartPlaylistFieldType.kSmartPlaylistFieldBitRate
+                    Case PUCoreConstants.SmartPlaylistFieldType.kFieldBitrate
                         ruleField = "Bitrate"
-                    Case PUCoreConstants.SmartPlaylistFieldType.kSmartPlaylistFieldBeatsPerMinute
+                    Case PUCoreConstants.SmartPlaylistFieldType.kFieldBPM
                         ruleField = "BPM"
-                    Case PUCoreConstants.SmartPlaylistFieldType.kSmartPlaylistFieldCategory
+                    Case PUCoreConstants.SmartPlaylistFieldType.kFieldCategory
                         ruleField = "Category"
-                    Case PUCoreConstants.SmartPlaylistFieldType.kSmartPlaylistFieldComment
+                    Case PUCoreConstants.SmartPlaylistFieldType.kFieldComment
                         ruleField = "Comment"
-                    Case PUCoreConstants.SmartPlaylistFieldType.kSmartPlaylistFieldCompilation
+                    Case PUCoreConstants.SmartPlaylistFieldType.kFieldCompilation
                         ruleField = "Compilation"
-                    Case PUCoreConstants.SmartPlaylistFieldType.kSmartPlaylistFieldComposer
+                    Case PUCoreConstants.SmartPlaylistFieldType.kFieldComposer
                         ruleField = "Composer"
-                    Case PUCoreConstants.SmartPlaylistFieldType.kSmartPlaylistFieldDateAdded
+                    Case PUCoreConstants.SmartPlaylistFieldType.kFieldDateAdded
                         ruleField = "Date Added"
-                    Case PUCoreConstants.SmartPlaylistFieldType.kSmartPlaylistFieldDateModified
+                    Case PUCoreConstants.SmartPlaylistFieldType.kFieldDateModified
                         ruleField = "Modified"
-                    Case PUCoreConstants.SmartPlaylistFieldType.kSmartPlaylistFieldDescription
+                    Case PUCoreConstants.SmartPlaylistFieldType.kFieldDescription
                         ruleField = "Description"
-                    Case PUCoreConstants.SmartPlaylistFieldType.kSmartPlaylistFieldDiscNumber
+                    Case PUCoreConstants.SmartPlaylistFieldType.kFieldDiscNumber
                         ruleField = "Disc Number"
-                    Case PUCoreConstants.SmartPlaylistFieldType.kSmartPlaylistFieldGenre
+                    Case PUCoreConstants.SmartPlaylistFieldType.kFieldGenre
                         ruleField = "Genre"
-                    Case PUCoreConstants.SmartPlaylistFieldType.kSmartPlaylistFieldGrouping
+                    Case PUCoreConstants.SmartPlaylistFieldType.kFieldGrouping
                         ruleField = "Grouping"
-                    Case PUCoreConstants.SmartPlaylistFieldType.kSmartPlaylistFieldVideoIsPodcast
+                    Case PUCoreConstants.SmartPlaylistFieldType.kFieldIsPodcast
                         ruleField = "Podcast"
-                    Case PUCoreConstants.SmartPlaylistFieldType.kSmartPlaylistFieldKind
+                    Case PUCoreConstants.SmartPlaylistFieldType.kFieldKind
                         ruleField = "Kind"
-                    Case PUCoreConstants.SmartPlaylistFieldType.kSmartPlaylistFieldLastPlayed
+                    Case PUCoreConstants.SmartPlaylistFieldType.kFieldLastPlayed
                         ruleField = "Last Played"
-                    Case PUCoreConstants.SmartPlaylistFieldType.kSmartPlaylistFieldSkipDate
+                    Case PUCoreConstants.SmartPlaylistFieldType.kFieldLastSkipped
                         ruleField = "Last Skipped"
-                    Case PUCoreConstants.SmartPlaylistFieldType.kSmartPlaylistFieldMediaType
+                    Case PUCoreConstants.SmartPlaylistFieldType.kFieldMediaType
                         ruleField = "Media Type"
-                    Case PUCoreConstants.SmartPlaylistFieldType.kSmartPlaylistFieldPlayCount
+                    Case PUCoreConstants.SmartPlaylistFieldType.kFieldPlaycount
                         ruleField = "Playcount"
-                    Case PUCoreConstants.SmartPlaylistFieldType.kSmartPlaylistFieldPlaylist
+                    Case PUCoreConstants.SmartPlaylistFieldType.kFieldPlaylist
                         ruleField = "Playlist"
-                    Case PUCoreConstants.SmartPlaylistFieldType.kSmartPlaylistFieldRating
+                    Case PUCoreConstants.SmartPlaylistFieldType.kFieldRating
                         ruleField = "Rating"
-                    Case PUCoreConstants.SmartPlaylistFieldType.kSmartPlaylistFieldSampleRate
+                    Case PUCoreConstants.SmartPlaylistFieldType.kFieldSampleRate
                         ruleField = "Sample Rate"
-                    Case PUCoreConstants.SmartPlaylistFieldType.kSmartPlaylistFieldSeasonNumber
+                    Case PUCoreConstants.SmartPlaylistFieldType.kFieldSeasonNumber
                         ruleField = "Season Number"
-                    Case PUCoreConstants.SmartPlaylistFieldType.kSmartPlaylistFieldFileSize
+                    Case PUCoreConstants.SmartPlaylistFieldType.kFieldSize
                         ruleField = "Size"
-                    Case PUCoreConstants.SmartPlaylistFieldType.kSmartPlaylistFieldSkipCount
+                    Case PUCoreConstants.SmartPlaylistFieldType.kFieldSkipCount
                         ruleField = "Skip Count"
-                    Case PUCoreConstants.SmartPlaylistFieldType.kSmartPlaylistFieldTitle
+                    Case PUCoreConstants.SmartPlaylistFieldType.kFieldSongName
                         ruleField = "Song Name"
-                    Case PUCoreConstants.SmartPlaylistFieldType.kSmartPlaylistFieldTime
+                    Case PUCoreConstants.SmartPlaylistFieldType.kFieldTime
                         ruleField = "Time"
-                    Case PUCoreConstants.SmartPlaylistFieldType.kSmartPlaylistFieldTrackNumber
+                    Case PUCoreConstants.SmartPlaylistFieldType.kFieldTrackNumber
                         ruleField = "Track Number"
-                    Case PUCoreConstants.SmartPlaylistFieldType.kSmartPlaylistFieldTvShow
+                    Case PUCoreConstants.SmartPlaylistFieldType.kFieldTVShow
                         ruleField = "TV Show"
-                    Case PUCoreConstants.SmartPlaylistFieldType.kSmartPlaylistFieldYear
+                    Case PUCoreConstants.SmartPlaylistFieldType.kFieldYear
                         ruleField = "Year"
                 End Select
 
@@ -216,47 +216,47 @@ Public Class KNPlaylistProviderView
 
                 Dim ruleAction As String = ""
                 Select Case rule.Action
-                    Case PUCoreConstants.SmartPlaylistRuleAction.kSmartPlaylistActionAnd
+                    Case PUCoreConstants.SmartPlaylistRuleAction.kActionAND
                         ruleAction = "and"
-                    Case PUCoreConstants.SmartPlaylistRuleAction.kSmartPlaylistActionDoesNotEndWith
+                    Case PUCoreConstants.SmartPlaylistRuleAction.kActionDoesNotEndWith
                         ruleAction = "does not end with"
-                    Case PUCoreConstants.SmartPlaylistRuleAction.kSmartPlaylistActionDoesNotStartWith
+                    Case PUCoreConstants.SmartPlaylistRuleAction.kActionDoesNotStartWith
                         ruleAction = "does not start with"
-                    Case PUCoreConstants.SmartPlaylistRuleAction.kSmartPlaylistActionEndsWith
+                    Case PUCoreConstants.SmartPlaylistRuleAction.kActionEndsWith
                         ruleAction = "ends with"
-                    Case PUCoreConstants.SmartPlaylistRuleAction.kSmartPlaylistActionGreaterThan
+                    Case PUCoreConstants.SmartPlaylistRuleAction.kActionGreaterThan
                         ruleAction = "is greater than"
-                    Case PUCoreConstants.SmartPlaylistRuleAction.kSmartPlaylistActionGreaterThanEqualTo
+                    Case PUCoreConstants.SmartPlaylistRuleAction.kActionGreaterThanOrEqual
                         ruleAction = "is greater than or equal to"
-                    Case PUCoreConstants.SmartPlaylistRuleAction.kSmartPlaylistActionInBetweenTwoNumbers
+                    Case PUCoreConstants.SmartPlaylistRuleAction.kActionIsInRange
                         ruleAction = "is between"
-                    Case PUCoreConstants.SmartPlaylistRuleAction.kSmartPlaylistActionIs
+                    Case PUCoreConstants.SmartPlaylistRuleAction.kActionIsInt
                         ruleAction = "is"
-                    Case PUCoreConstants.SmartPlaylistRuleAction.kSmartPlaylistActionIsInTheLast
+                    Case PUCoreConstants.SmartPlaylistRuleAction.kActionIsInTheLast
                         ruleAction = "is in the last"
-                    Case PUCoreConstants.SmartPlaylistRuleAction.kSmartPlaylistActionIsNotGreaterThan
+                    Case PUCoreConstants.SmartPlaylistRuleAction.kActionIsNotGreaterThan
                         ruleAction = "is not greater than"
-                    Case PUCoreConstants.SmartPlaylistRuleAction.kSmartPlaylistActionIsNotGreaterThanEqualTo
+                    Case PUCoreConstants.SmartPlaylistRuleAction.kActionIsNotGreaterThanOrEqual
                         ruleAction = "is not greater than or equal to"
-                    Case PUCoreConstants.SmartPlaylistRuleAction.kSmartPlaylistActionIsNotInTheRange
+                    Case PUCoreConstants.SmartPlaylistRuleAction.kActionIsNotInRange
                         ruleAction = "is not in the range"
-                    Case PUCoreConstants.SmartPlaylistRuleAction.kSmartPlaylistActionIsNotLikeString
+                    Case PUCoreConstants.SmartPlaylistRuleAction.kActionIsNotInt
                         ruleAction = "is not"
-                    Case PUCoreConstants.SmartPlaylistRuleAction.kSmartPlaylistActionIsNotInTheLast
+                    Case PUCoreConstants.SmartPlaylistRuleAction.kActionIsNotInTheLast
                         ruleAction = "is not in the last"
-                    Case PUCoreConstants.SmartPlaylistRuleAction.kSmartPlaylistActionIsNotLessThanEqualTo
+                    Case PUCoreConstants.SmartPlaylistRuleAction.kActionIsNotLessThanOrEqual
                         ruleAction = "is not less than or equal to"
-                    Case PUCoreConstants.SmartPlaylistRuleAction.kSmartPlaylistActionLessThan
+                    Case PUCoreConstants.SmartPlaylistRuleAction.kActionLessThan
                         ruleAction = "is less than"
-                    Case PUCoreConstants.SmartPlaylistRuleAction.kSmartPlaylistActionStartsWith
+                    Case PUCoreConstants.SmartPlaylistRuleAction.kActionStartWith
                         ruleAction = "starts with"
-                    Case PUCoreConstants.SmartPlaylistRuleAction.kSmartPlaylistActionStringContains
+                    Case PUCoreConstants.SmartPlaylistRuleAction.kActionStringContains
                         ruleAction = "contains"
-                    Case PUCoreConstants.SmartPlaylistRuleAction.kSmartPlaylistActionStringDoesNotContain
+                    Case PUCoreConstants.SmartPlaylistRuleAction.kActionStringDoesNotContain
                         ruleAction = "does not contain"
-                    Case PUCoreConstants.SmartPlaylistRuleAction.kSmartPlaylistActionStringIs
+                    Case PUCoreConstants.SmartPlaylistRuleAction.kActionStringIsEqual
                         ruleAction = "is"
-                    Case PUCoreConstants.SmartPlaylistRuleAction.KSmartPlaylistActionStringNotIs
+                    Case PUCoreConstants.SmartPlaylistRuleAction.kActionStringIsNotEqual
                         ruleAction = "is not equal to"
                 End Select
                 ReDim Preserve rulePart(UBound(rulePart) + 1)
@@ -307,7 +307,7 @@ Public Class KNPlaylistProviderView
                     Dim fromValueString As String
                     Dim toValueString As String
 
-                    If rule.Field = PUCoreConstants.SmartPlaylistFieldType.kSmartPlaylistFieldRating Then
+                    If rule.Field = PUCoreConstants.SmartPlaylistFieldType.kFieldRating Then
                         ' Rating values are divided by 20 and floored, so 60 gives "3 Stars", 20
                         ' gives "1 Star" and 0 gives "0 Stars".
                         fromValueString = Math.Floor(rule.FromValue / 20) & " Star" & IIf(Math.Floor(rule.FromValue / 20) = 1, "", "s").ToString
@@ -321,7 +321,7 @@ Public Class KNPlaylistProviderView
                     ' action text, for example "is " followed by a token for 5.
                     If rule.FromValue = rule.ToValue Then
                         Select Case rule.Field
-                            Case PUCoreConstants.SmartPlaylistFieldType.kSmartPlaylistFieldVideoIsPodcast
+                            Case PUCoreConstants.SmartPlaylistFieldType.kFieldIsPodcast
                                 ReDim Preserve rulePart(UBound(rulePart) + 1)
                                 Dim valueString As String = System.Boolean.FalseString
                                 ' For the podcast field, the numeric value is shown as a Boolean.
@@ -338,7 +338,7 @@ Public Class KNPlaylistProviderView
                         ' A rating range becomes two tokens with a plain "and" string between
                         ' them. Any other range is folded into the action text, as in "is between
                         ' 5 and 10".
-                        If rule.Field = PUCoreConstants.SmartPlaylistFieldType.kSmartPlaylistFieldRating Then
+                        If rule.Field = PUCoreConstants.SmartPlaylistFieldType.kFieldRating Then
                             ReDim Preserve rulePart(UBound(rulePart) + 3)
                             rulePart(UBound(rulePart) - 2) = New RuleToken(fromValueString)
                             rulePart(UBound(rulePart) - 1) = "and"
@@ -572,7 +572,7 @@ Public Class KNPlaylistProviderView
                     Select Case CType(_track.CustomProperty("isIniTunes"), iTunesController.TrackComparisonResult)
                         Case iTunesController.TrackComparisonResult.kTrackFound
                             Return New Bitmap(Me.GetType, "iTunesStatusFound.png")
-                        Case iTunesController.TrackComparisonResult.kTrackSimilar
+                        Case iTunesController.TrackComparisonResult.kTrackSimilarFound
                             Return New Bitmap(Me.GetType, "iTunesStatusSimilar.png")
                         Case Else
                             Return New Bitmap(Me.GetType, "iTunesStatusNotFound.png")
@@ -599,7 +599,7 @@ Public Class KNPlaylistProviderView
 
         If column.Identifier = "shouldCopy" Then
             Dim stateIsOn As Boolean
-            If cell.State = KNCell.KNCellState.NSOnState Then
+            If cell.State = KNCell.KNCellState.KNCellStateOn Then
                 stateIsOn = True
             Else
                 stateIsOn = False

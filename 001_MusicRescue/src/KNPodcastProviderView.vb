@@ -319,7 +319,7 @@ Partial Public Class KNPodcastProviderView
         KnTableViewPodcasts.ReloadData()
     End Sub
 
-    Dim _notificationCentre As KNNotificationCentre
+    Dim _notificationCentre As KNControls.KNNotificationCentre
     Public Sub NotificationCentre(ByRef _documentNotificationCentre As KNControls.KNNotificationCentre) Implements DataProvider.NotificationCentre
         _notificationCentre = _documentNotificationCentre
         _notificationCentre.AddObserverForNotificationName(AddressOf TrackShouldBeShown, "MediaPlayer_TrackShouldBeShown")
@@ -449,11 +449,11 @@ Partial Public Class KNPodcastProviderView
                     ' CInt of an unset property gives 0. Any value other than Found or Similar
                     ' shows the not-found image.
                     Select Case (CInt(_filteredTracks(rowIndex).CustomProperty("isIniTunes")))
-                        Case iTunesController.TrackComparisonResult.Found
+                        Case iTunesController.TrackComparisonResult.kTrackFound
                             ' Each call loads a new Bitmap from an embedded resource found through
                             ' this type's namespace.
                             Return New Bitmap(Me.GetType, "iTunesStatusFound.png")
-                        Case iTunesController.TrackComparisonResult.Similar
+                        Case iTunesController.TrackComparisonResult.kTrackSimilarFound
                             Return New Bitmap(Me.GetType, "iTunesStatusSimilar.png")
                         Case Else
                             Return New Bitmap(Me.GetType, "iTunesStatusNotFound.png")
@@ -464,7 +464,7 @@ Partial Public Class KNPodcastProviderView
     End Function
 
     ' Column header has been clicked
-    Public Function ColumnHeaderClicked(ByRef tableView As KNControls.KNTableView, ByRef column As KNControls.KNTableColumn, ByVal suggestedNewSortOrder As System.Windows.Forms.SortOrder) As System.Windows.Forms.SortOrder Implements KNControls.KNTableViewDataSource.ColumnHeaderClicked
+    Public Function ColumnHeaderClicked(ByRef tableView As KNControls.KNTableView, ByRef column As KNControls.KNTableColumn, ByVal suggestedNewSortOrder As System.Windows.Forms.SortOrder) As System.Windows.Forms.SortOrder Implements KNControls.KNTableViewDelegate.ColumnHeaderClicked
         If Object.ReferenceEquals(tableView, KnTableViewPodcasts) Then
             Dim selectionClone As New ArrayList
             ' Selection is saved as Track objects rather than row numbers because sorting moves
@@ -484,22 +484,22 @@ Partial Public Class KNPodcastProviderView
                     Else
                         ' Without a selected podcast there is no source list for positions, so "#"
                         ' falls back to release date, always ascending.
-                        trackComparer = New TrackComparer(TrackComparer.SortKey.DateReleased, SortOrder.Ascending)
+                        trackComparer = New TrackComparer(MusicRescue.TrackComparer.SortKey.DateReleased, SortOrder.Ascending)
                     End If
                 Case "title"
-                    trackComparer = New TrackComparer(TrackComparer.SortKey.Title, suggestedNewSortOrder)
+                    trackComparer = New TrackComparer(MusicRescue.TrackComparer.SortKey.Title, suggestedNewSortOrder)
                 Case "rating"
-                    trackComparer = New TrackComparer(TrackComparer.SortKey.Rating, suggestedNewSortOrder)
+                    trackComparer = New TrackComparer(MusicRescue.TrackComparer.SortKey.Rating, suggestedNewSortOrder)
                 Case "artist"
-                    trackComparer = New TrackComparer(TrackComparer.SortKey.Artist, suggestedNewSortOrder)
+                    trackComparer = New TrackComparer(MusicRescue.TrackComparer.SortKey.Artist, suggestedNewSortOrder)
                 Case "album"
-                    trackComparer = New TrackComparer(TrackComparer.SortKey.Album, suggestedNewSortOrder)
+                    trackComparer = New TrackComparer(MusicRescue.TrackComparer.SortKey.Album, suggestedNewSortOrder)
                 Case "iTunesStatus"
-                    trackComparer = New TrackComparer(TrackComparer.SortKey.iTunesStatus, suggestedNewSortOrder)
+                    trackComparer = New TrackComparer(MusicRescue.TrackComparer.SortKey.iTunesStatus, suggestedNewSortOrder)
                 Case "time"
-                    trackComparer = New TrackComparer(TrackComparer.SortKey.Length, suggestedNewSortOrder)
+                    trackComparer = New TrackComparer(MusicRescue.TrackComparer.SortKey.Length, suggestedNewSortOrder)
                 Case "date"
-                    trackComparer = New TrackComparer(TrackComparer.SortKey.DateReleased, suggestedNewSortOrder)
+                    trackComparer = New TrackComparer(MusicRescue.TrackComparer.SortKey.DateReleased, suggestedNewSortOrder)
                 Case Else
                     ' Columns without a case here, such as isPlaying and shouldCopy, report
                     ' SortOrder.None.
@@ -519,7 +519,7 @@ Partial Public Class KNPodcastProviderView
     Private Sub KnTableViewPodcasts_CellPerformedAction(ByVal Row As Integer, ByRef Column As KNControls.KNTableColumn, ByVal Cell As KNControls.KNActionCell) Handles KnTableViewPodcasts.CellPerformedAction
         If Column.Identifier = "shouldCopy" Then
             Dim shouldCopy As Boolean
-            If Cell.State = KNCell.KNCellState.ON Then
+            If Cell.State = KNCell.KNCellState.KNCellStateOn Then
                 shouldCopy = True
             Else
                 shouldCopy = False
@@ -711,7 +711,7 @@ Partial Public Class KNPodcastProviderView
 #End Region
 
 #Region "Notifications"
-    Public Sub TrackShouldBeShown(ByRef _notification As KNNotification) Implements PlayableMediaProvider.TrackShouldBeShown
+    Public Sub TrackShouldBeShown(ByRef _notification As KNControls.KNNotification) Implements PlayableMediaProvider.TrackShouldBeShown
         Dim _properties As Dictionary(Of String, Object) = _notification.Properties
         If _properties.ContainsKey("provider") Then
             Dim _provider As DataProvider = _properties("provider")

@@ -79,7 +79,7 @@ Partial Class KNPrefiPodProfiles
         Me.KnTableViewiPodProfiles.Margin = New System.Windows.Forms.Padding(4, 4, 4, 4)
         Me.KnTableViewiPodProfiles.Name = "KnTableViewiPodProfiles"
         Me.KnTableViewiPodProfiles.SelectedRows = CType(resources.GetObject("KnTableViewiPodProfiles.SelectedRows"), System.Collections.ArrayList)
-        Me.KnTableViewiPodProfiles.SelectionStyling = KNControls.KNTableView.SelectionStyle.BlueGrey
+        Me.KnTableViewiPodProfiles.SelectionStyling = KNControls.KNTableView.SelectionStyle.LeopardStyle
         Me.KnTableViewiPodProfiles.Size = New System.Drawing.Size(189, 255)
         Me.KnTableViewiPodProfiles.TabIndex = 1
         Me.KnTableViewiPodProfiles.TableDelegate = Nothing
@@ -178,7 +178,7 @@ Partial Class KNPrefiPodProfiles
         Me.KnChoseiPod1.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.KnChoseiPod1.Location = New System.Drawing.Point(18, 190)
         Me.KnChoseiPod1.Name = "KnChoseiPod1"
-        Me.KnChoseiPod1.SelectediPod = PUCore.PUCoreConstants.iPodType.Type_ClassicOrUnknown
+        Me.KnChoseiPod1.SelectediPod = PUCore.PUCoreConstants.iPodType.kiPodTypeUnknown
         Me.KnChoseiPod1.Size = New System.Drawing.Size(268, 60)
         Me.KnChoseiPod1.TabIndex = 18
         '
@@ -208,7 +208,7 @@ Partial Class KNPrefiPodProfiles
         Me.KnButton1.Margin = New System.Windows.Forms.Padding(4, 3, 4, 3)
         Me.KnButton1.Name = "KnButton1"
         Me.KnButton1.Size = New System.Drawing.Size(165, 20)
-        Me.KnButton1.Style = KNControls.KNLeopardStyleHeaderButton.ButtonStyleEnum.NSSmallSquareBezelStyle
+        Me.KnButton1.Style = KNControls.KNLeopardStyleHeaderButton.ButtonStyleEnum.Header
         Me.KnButton1.TabIndex = 3
         Me.KnButton1.Text = " "
         Me.KnButton1.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
@@ -225,7 +225,7 @@ Partial Class KNPrefiPodProfiles
         Me.KnButtonRemoveProfile.Margin = New System.Windows.Forms.Padding(4, 3, 4, 3)
         Me.KnButtonRemoveProfile.Name = "KnButtonRemoveProfile"
         Me.KnButtonRemoveProfile.Size = New System.Drawing.Size(25, 20)
-        Me.KnButtonRemoveProfile.Style = KNControls.KNLeopardStyleHeaderButton.ButtonStyleEnum.NSSmallSquareBezelStyle
+        Me.KnButtonRemoveProfile.Style = KNControls.KNLeopardStyleHeaderButton.ButtonStyleEnum.Header
         Me.KnButtonRemoveProfile.TabIndex = 4
         Me.KnButtonRemoveProfile.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
         '

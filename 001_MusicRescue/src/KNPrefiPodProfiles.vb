@@ -98,7 +98,7 @@ Public Class KNPrefiPodProfiles
         Return ProfilesController.SharedInstance.Profiles.Length
     End Function
 
-    Public Function ColumnHeaderClicked(ByRef tableView As KNControls.KNTableView, ByRef column As KNControls.KNTableColumn, ByVal suggestedNewSortOrder As System.Windows.Forms.SortOrder) As System.Windows.Forms.SortOrder Implements KNControls.KNTableViewDataSource.ColumnHeaderClicked
+    Public Function ColumnHeaderClicked(ByRef tableView As KNControls.KNTableView, ByRef column As KNControls.KNTableColumn, ByVal suggestedNewSortOrder As System.Windows.Forms.SortOrder) As System.Windows.Forms.SortOrder Implements KNControls.KNTableViewDelegate.ColumnHeaderClicked
         Return System.Windows.Forms.SortOrder.None
     End Function
 
@@ -130,7 +130,7 @@ Public Class KNPrefiPodProfiles
         Return Nothing
     End Function
 
-    Public Function ShouldSelectRow(ByRef tableView As KNControls.KNTableView, ByVal rowIndex As Integer) As Boolean Implements KNControls.KNTableViewDataSource.ShouldSelectRow
+    Public Function ShouldSelectRow(ByRef tableView As KNControls.KNTableView, ByVal rowIndex As Integer) As Boolean Implements KNControls.KNTableViewDelegate.ShouldSelectRow
         Return True
     End Function
 #End Region

@@ -126,7 +126,7 @@ Partial Class KNRuleField
         Me.KnButtonSubtract.Margin = New System.Windows.Forms.Padding(4, 4, 4, 4)
         Me.KnButtonSubtract.Name = "KnButtonSubtract"
         Me.KnButtonSubtract.Size = New System.Drawing.Size(21, 19)
-        Me.KnButtonSubtract.Style = KNControls.KNLeopardStyleHeaderButton.ButtonStyleEnum.Pushbutton
+        Me.KnButtonSubtract.Style = KNControls.KNLeopardStyleHeaderButton.ButtonStyleEnum.Push
         Me.KnButtonSubtract.TabIndex = 4
         Me.KnButtonSubtract.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
         '
@@ -143,7 +143,7 @@ Partial Class KNRuleField
         Me.KNButtonAdd.Margin = New System.Windows.Forms.Padding(4, 4, 4, 4)
         Me.KNButtonAdd.Name = "KNButtonAdd"
         Me.KNButtonAdd.Size = New System.Drawing.Size(21, 19)
-        Me.KNButtonAdd.Style = KNControls.KNLeopardStyleHeaderButton.ButtonStyleEnum.Pushbutton
+        Me.KNButtonAdd.Style = KNControls.KNLeopardStyleHeaderButton.ButtonStyleEnum.Push
         Me.KNButtonAdd.TabIndex = 5
         Me.KNButtonAdd.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
         '

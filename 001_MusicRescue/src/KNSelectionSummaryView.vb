@@ -121,13 +121,13 @@ Public Class KNSelectionSummaryView
             If pCommon Then
                 Dim iTunesString As String = "Unknown"
                 Select Case iTunesStatus
-                    Case iTunesController.TrackComparisonResult.kTrackComparisonUnknown
+                    Case iTunesController.TrackComparisonResult.kTrackComparisonErr
                         iTunesString = "Unknown"
-                    Case iTunesController.TrackComparisonResult.kTrackComparisonIsIniTunes
+                    Case iTunesController.TrackComparisonResult.kTrackFound
                         iTunesString = "in iTunes"
-                    Case iTunesController.TrackComparisonResult.kTrackComparisonIsNotIniTunes
+                    Case iTunesController.TrackComparisonResult.kTrackNotFound
                         iTunesString = "not in iTunes"
-                    Case iTunesController.TrackComparisonResult.kTrackComparisonIsSimilarIniTunes
+                    Case iTunesController.TrackComparisonResult.kTrackSimilarFound
                         iTunesString = "similar in iTunes"
                 End Select
                 _summaryDict.Add("iTunes", iTunesString)
@@ -136,13 +136,13 @@ Public Class KNSelectionSummaryView
             ' The icon comes from the first track alone. Media types not listed here keep whatever
             ' icon was shown before.
             Select Case t(0).MediaType
-                Case Track.knmediaType.kMusic
+                Case Track.MediaTypes.Audio
                     pbIcon.Image = New Bitmap(Me.GetType(), "CopyMusic.png")
-                Case Track.knmediaType.kDigitalVideo
+                Case Track.MediaTypes.Video
                     pbIcon.Image = New Bitmap(Me.GetType(), "CopyMovie.png")
-                Case Track.knmediaType.kPodcast, Track.knmediaType.kTVShow
+                Case Track.MediaTypes.Podcast, Track.MediaTypes.TVShow
                     pbIcon.Image = New Bitmap(Me.GetType(), "CopyPodcast.png")
-                Case Track.knmediaType.kAudioBook
+                Case Track.MediaTypes.Audiobook
                     pbIcon.Image = New Bitmap(Me.GetType(), "CopyAudioBook.png")
             End Select
 

@@ -168,6 +168,22 @@ Partial Public Class KNStartupChooseiPod
         Me.ResumeLayout()
     End Sub
 
+    Private Sub iPodListView_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs)
+        If Me.iPodListView.InvokeRequired Then
+            Me.iPodListView.Invoke(New iPodListViewSelectedIndexChangedDelegate(AddressOf iPodListView_SelectedIndexChanged), sender, e)
+        Else
+            If Me.iPodListView.SelectedItems.Count > 0 Then
+                _selectediPodReference = CType(Me.iPodListView.SelectedItems(0).Tag, PUCore.iPodReference)
+            Else
+                _selectediPodReference = Nothing
+            End If
+            btnOpen.Enabled = _selectediPodReference IsNot Nothing
+            btnQuickRecover.Enabled = btnOpen.Enabled
+            Me.iPodListView.Invoke(New FocusDelegate(AddressOf Me.iPodListView.Focus))
+            Me.iPodListView.Invalidate()
+        End If
+    End Sub
+
     Private Sub iPodListView_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles iPodListView.LostFocus
         Me.Invalidate()
     End Sub

@@ -210,14 +210,14 @@ Public Class LastResortCopySource
                     End If
                     
                     'Check that this does not start with a full stop
-                    If Not Strings.Left(Strings.Right(_file, Len(_file) - _file.LastIndexOf("\") - 1), 1).Equals(".") Then
+                    If Not Path.GetFileName(_file).StartsWith(".") Then
                         
                         'Get the file information
                         Dim _fileInfo As New System.IO.FileInfo(_file)
                         
                         'Add to array
                         ReDim Preserve _scannedFiles(UBound(_scannedFiles) + 1)
-                        _scannedFiles(UBound(_scannedFiles)) = New LastResortCopyFile(_file, _fileInfo.Length)
+                        _scannedFiles(UBound(_scannedFiles)) = New LastResortCopyFile(_file, _fileInfo.Length, Path.DirectorySeparatorChar)
                         
                     End If
                     

@@ -45,7 +45,7 @@ Module Main
 		PopulateFileCheckCollection
 		
 		For Each _requiredFile As String In _requiredFiles
-			If Not File.Exists( _binaryPath & _requiredFile ) Then
+			If Not File.Exists(_binaryPath & _requiredFile.Replace("\"c, Path.DirectorySeparatorChar)) Then
 				Dim _td As TaskDialog = New TaskDialog()
 				_td.ShowDialog("Required Resource Files Missing", "Music Rescue cannot run without the required resource file " & _requiredFile & vbCrLf & vbCrLf & "Reinstall Music Rescue.", TaskDialog.Buttons.OneButton, TaskDialog.MessageType.Critical, True, "&OK", "&OK", "&OK", "&OK", False, "&Remember choice", False, "Music Rescue")
 				Environment.Exit(-1)
@@ -73,6 +73,8 @@ Module Main
 			End If
 		End If
 		
+		AddHandler PUCore.PUCore.Core().NonFatalExceptionRaised, AddressOf PUCoreNonFatalExceptionRaised
+
 		If (My.Computer.Keyboard.ShiftKeyDown) = True Then
 			Dim _diagnosticsWinReturn As DialogResult = DiagnosticsWindow.ShowDialog()
 			If _diagnosticsWinReturn = DialogResult.Abort Then

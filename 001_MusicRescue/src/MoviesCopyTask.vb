@@ -409,11 +409,11 @@ Public Class MoviesCopyTask
             ' Button order matches the captions above: unique name, skip, overwrite. Any other
             ' close of the dialog yields kUnknown.
             Select Case myResult
-                Case TaskDialog.CustomDialogResult.Button1
+                Case TaskDialog.CustomDialogResult.DialogButton1
                     Return FileCopier.OnFileExistsAction.kUniqueName
-                Case TaskDialog.CustomDialogResult.Button2
+                Case TaskDialog.CustomDialogResult.DialogButton2
                     Return FileCopier.OnFileExistsAction.kSkipFile
-                Case TaskDialog.CustomDialogResult.Button3
+                Case TaskDialog.CustomDialogResult.DialogButton3
                     Return FileCopier.OnFileExistsAction.kOverwrite
                 Case Else
                     Return FileCopier.OnFileExistsAction.kUnknown

@@ -442,11 +442,11 @@ Public Class MusicCopyTask : Implements CopyTask, CopyTaskWithiTunes, FileCopier
             ' those labels requires reordering these cases. Any other result, such as closing the
             ' dialog, gives kUnknown.
             Select Case theReply
-                Case TaskDialog.CustomDialogResult.kFirst
+                Case TaskDialog.CustomDialogResult.DialogButton1
                     Return FileCopier.OnFileExistsAction.kUniqueName 'copy the file to a unique name
-                Case TaskDialog.CustomDialogResult.kSecond
+                Case TaskDialog.CustomDialogResult.DialogButton2
                     Return FileCopier.OnFileExistsAction.kSkipFile 'skip this particular file
-                Case TaskDialog.CustomDialogResult.kThird
+                Case TaskDialog.CustomDialogResult.DialogButton3
                     Return FileCopier.OnFileExistsAction.kOverwrite 'overwrite the file
                 Case Else
                     Return FileCopier.OnFileExistsAction.kUnknown

@@ -359,11 +359,11 @@ Public Class NotesCopyTask
             dialog.Dispose()
             ' Buttons map in order to unique name, skip and overwrite.
             Select Case result
-                Case TaskDialog.CustomDialogResult.Button1
+                Case TaskDialog.CustomDialogResult.DialogButton1
                     Return FileCopier.OnFileExistsAction.kUniqueName
-                Case TaskDialog.CustomDialogResult.Button2
+                Case TaskDialog.CustomDialogResult.DialogButton2
                     Return FileCopier.OnFileExistsAction.kSkipFile
-                Case TaskDialog.CustomDialogResult.Button3
+                Case TaskDialog.CustomDialogResult.DialogButton3
                     Return FileCopier.OnFileExistsAction.kOverwrite
                 Case Else
                     ' Any other close, such as dismissing the dialog, gives kUnknown.

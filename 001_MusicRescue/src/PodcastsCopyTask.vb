@@ -428,11 +428,11 @@ Public Class PodcastsCopyTask
             ' Buttons map in order to unique name, skip and overwrite. Any other result, such as
             ' closing the dialog, gives kUnknown.
             Select Case customResult
-                Case TaskDialog.CustomDialogResult.tdOne
+                Case TaskDialog.CustomDialogResult.DialogButton1
                     Return FileCopier.OnFileExistsAction.kUniqueName
-                Case TaskDialog.CustomDialogResult.tdTwo
+                Case TaskDialog.CustomDialogResult.DialogButton2
                     Return FileCopier.OnFileExistsAction.kSkipFile
-                Case TaskDialog.CustomDialogResult.tdThree
+                Case TaskDialog.CustomDialogResult.DialogButton3
                     Return FileCopier.OnFileExistsAction.kOverwrite
                 Case Else
                     Return FileCopier.OnFileExistsAction.kUnknown

@@ -40,17 +40,17 @@ Public Class PreferenceDefaults
             ReDim Preserve folderTokens(UBound(folderTokens) + 1)
             folderTokens(UBound(folderTokens)) = ts1
 
-            fileTokens.Add(New KNControls.KNSortingPresetToken(KNControls.KNSortingPresetToken.TokenType.TrackNumber, 1))
+            fileTokens.Add(New KNControls.KNSortingPresetToken(KNControls.KNSortingPresetToken.TokenType.Track, 1))
             fileTokens.Add(" - ")
             fileTokens.Add(New KNControls.KNSortingPresetToken(KNControls.KNSortingPresetToken.TokenType.Title, 0))
-            fileTokens.Add(New KNControls.KNSortingPresetToken(KNControls.KNSortingPresetToken.TokenType.Extention, 0))
+            fileTokens.Add(New KNControls.KNSortingPresetToken(KNControls.KNSortingPresetToken.TokenType.Extension, 0))
 
             .FolderDescriptors = folderTokens
             .FileNameDescriptor = fileTokens
         End With
         With basicPreset
             Dim ts1 As New ArrayList
-            ts1.Add(New KNControls.KNSortingPresetToken(KNControls.KNSortingPresetToken.TokenType.FilenameWithExtension, 0))
+            ts1.Add(New KNControls.KNSortingPresetToken(KNControls.KNSortingPresetToken.TokenType.Filename, 0))
             .FileNameDescriptor = ts1
         End With
         ' Presets are stored as dictionaries, not as SortingPreset objects. Readers of

@@ -67,7 +67,7 @@ Partial Class PresetEditorWindow
         Me.PresetList.DrawVerticalGridLines = False
         Me.PresetList.GridColour = System.Drawing.Color.LightGray
         Me.PresetList.HeaderHeight = 18
-        Me.PresetList.HeaderSizingMode = KNControls.KNTableView.HeaderAutoSizing.NoHeader
+        Me.PresetList.HeaderSizingMode = KNControls.KNTableView.HeaderAutoSizing.None
         Me.PresetList.Location = New System.Drawing.Point(0, 0)
         Me.PresetList.Margin = New System.Windows.Forms.Padding(4)
         Me.PresetList.Name = "PresetList"
@@ -203,12 +203,12 @@ Partial Class PresetEditorWindow
         Me.KnTableViewTokenPalette.DrawVerticalGridLines = False
         Me.KnTableViewTokenPalette.GridColour = System.Drawing.Color.LightGray
         Me.KnTableViewTokenPalette.HeaderHeight = 0
-        Me.KnTableViewTokenPalette.HeaderSizingMode = KNControls.KNTableView.HeaderAutoSizing.NoHeader
+        Me.KnTableViewTokenPalette.HeaderSizingMode = KNControls.KNTableView.HeaderAutoSizing.None
         Me.KnTableViewTokenPalette.Location = New System.Drawing.Point(37, 39)
         Me.KnTableViewTokenPalette.Margin = New System.Windows.Forms.Padding(4)
         Me.KnTableViewTokenPalette.Name = "KnTableViewTokenPalette"
         Me.KnTableViewTokenPalette.SelectedRows = CType(resources.GetObject("KnTableViewTokenPalette.SelectedRows"), System.Collections.ArrayList)
-        Me.KnTableViewTokenPalette.SelectionStyling = KNControls.KNTableView.SelectionStyle.Minimal
+        Me.KnTableViewTokenPalette.SelectionStyling = KNControls.KNTableView.SelectionStyle.Normal
         Me.KnTableViewTokenPalette.Size = New System.Drawing.Size(490, 151)
         Me.KnTableViewTokenPalette.TabIndex = 0
         Me.KnTableViewTokenPalette.TableDelegate = Nothing

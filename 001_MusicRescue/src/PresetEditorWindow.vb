@@ -49,7 +49,7 @@ Public Class PresetEditorWindow
                         Case 4
                             Return New KNControls.KNSortingPresetToken(KNControls.KNSortingPresetToken.TokenType.Artist, 0)
                         Case 5
-                            Return New KNControls.KNSortingPresetToken(KNControls.KNSortingPresetToken.TokenType.File, 0)
+                            Return New KNControls.KNSortingPresetToken(KNControls.KNSortingPresetToken.TokenType.Filename, 0)
                         Case 6
                             Return New KNControls.KNSortingPresetToken(KNControls.KNSortingPresetToken.TokenType.CDTitle, 0)
                     End Select
@@ -66,14 +66,14 @@ Public Class PresetEditorWindow
                         Case 4
                             Return New KNControls.KNSortingPresetToken(KNControls.KNSortingPresetToken.TokenType.TotalTracks, 1)
                         Case 5
-                            Return New KNControls.KNSortingPresetToken(KNControls.KNSortingPresetToken.TokenType.TrackNumber, 0)
+                            Return New KNControls.KNSortingPresetToken(KNControls.KNSortingPresetToken.TokenType.Track, 0)
                         Case 6
-                            Return New KNControls.KNSortingPresetToken(KNControls.KNSortingPresetToken.TokenType.TrackCount, 0)
+                            Return New KNControls.KNSortingPresetToken(KNControls.KNSortingPresetToken.TokenType.TotalTracks, 0)
                     End Select
                 Case "col3"
                     Select Case rowIndex
                         Case 0
-                            Return New KNControls.KNSortingPresetToken(KNControls.KNSortingPresetToken.TokenType.Name, 0)
+                            Return New KNControls.KNSortingPresetToken(KNControls.KNSortingPresetToken.TokenType.Title, 0)
                         Case 1
                             Return New KNControls.KNSortingPresetToken(KNControls.KNSortingPresetToken.TokenType.Album, 0)
                         Case 2
@@ -123,7 +123,7 @@ Public Class PresetEditorWindow
         DisplayTokenFields()
     End Sub
 
-    Public Function ShouldSelectRow(ByRef tableView As KNControls.KNTableView, ByVal rowIndex As Integer) As Boolean
+    Public Function ShouldSelectRow(ByRef tableView As KNControls.KNTableView, ByVal rowIndex As Integer) As Boolean Implements KNControls.KNTableViewDelegate.ShouldSelectRow
         ' Only preset list rows may be selected; palette rows never are.
         If ReferenceEquals(tableView, PresetList) Then
             Return True

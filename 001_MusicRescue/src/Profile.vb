@@ -49,7 +49,7 @@ Public Class Profile
         ProfileChanged()
         ' Each instance registers its own observer, so every profile reloads the computer
         ' registration whenever licenses change.
-        KNNotificationCentre.DefaultNotificationCentre.AddObserverForNotificationName(AddressOf LicensesDidChange, "RegistrationController_LicensesDidChange")
+        KNControls.KNNotificationCentre.DefaultNotificationCentre.AddObserverForNotificationName(AddressOf LicensesDidChange, "RegistrationController_LicensesDidChange")
         ' Run once now so a profile created while the computer is already registered picks up the
         ' details immediately.
         LicensesDidChange()
@@ -80,7 +80,7 @@ Public Class Profile
         If _profileDict.ContainsKey("LocalRegistrationKey") Then _LocalRegistrationKey = _profileDict("LocalRegistrationKey")
 
         ProfileChanged()
-        KNNotificationCentre.DefaultNotificationCentre.AddObserverForNotificationName(AddressOf LicensesDidChange, "RegistrationController_LicensesDidChange")
+        KNControls.KNNotificationCentre.DefaultNotificationCentre.AddObserverForNotificationName(AddressOf LicensesDidChange, "RegistrationController_LicensesDidChange")
         LicensesDidChange()
     End Sub
 
@@ -89,7 +89,7 @@ Public Class Profile
     ''' </summary>
     ''' <param name="notification"></param>
     ''' <remarks></remarks>
-    Private Sub LicensesDidChange(Optional ByRef notification As KNNotification = Nothing)
+    Private Sub LicensesDidChange(Optional ByRef notification As KNControls.KNNotification = Nothing)
         ' Only overwrites when locally registered, so unregistered computers keep whatever the
         ' profile or roaming file supplied.
         If RegistrationController.SharedInstance.IsLocallyRegistered Then
@@ -423,7 +423,7 @@ Public Class Profile
                 _trackStatus.Add("Queued", CBool(_track.CustomProperty("shouldCopy")))
                 _trackStatus.Add("Copied", CBool(_track.CustomProperty("hasCopied")))
                 ' Keyed by track ID as text. Each value holds Queued and Copied Booleans.
-                _TrackStatuses.Add(_track.ID.ToString, _trackStatus)
+                _TrackStatuses.Add(_track.TrackID.ToString, _trackStatus)
             Next
         End If
         ' An empty or Nothing status set is omitted, and a reloaded profile then keeps its empty
@@ -441,7 +441,7 @@ Public Class Profile
         Dim _info As New Dictionary(Of String, Object)
         ' The serial number is included only when non-empty. Observers must handle its absence.
         If Not SerialNumber Is Nothing AndAlso Not SerialNumber Is String.Empty Then _info.Add("SerialNumber", SerialNumber)
-        KNNotificationCentre.DefaultNotificationCentre.PostNotificationWithName("Profile_ProfileDidChange", Me, _info)
+        KNControls.KNNotificationCentre.DefaultNotificationCentre.PostNotificationWithName("Profile_ProfileDidChange", Me, _info)
     End Sub
 #End Region
 

@@ -166,7 +166,7 @@ Public Class ProfilesController
             Dim _userInfo As New Dictionary(Of String, Object)
             _userInfo.Add("SerialNumber", _SerialNumber)
             ' The notification is posted with the controller as sender, not the profile.
-            KNNotificationCentre.DefaultNotificationCentre().PostNotificationWithName("Profile_ProfileDidChange", Me, _userInfo)
+            KNControls.KNNotificationCentre.DefaultNotificationCentre().PostNotificationWithName("Profile_ProfileDidChange", Me, _userInfo)
 
         End If
     End Sub

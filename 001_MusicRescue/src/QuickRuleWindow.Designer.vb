@@ -23,7 +23,7 @@ Partial Class QuickRuleWindow
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(QuickRuleWindow))
-        Dim Rule1 As KNFoundation.Rule = New KNFoundation.Rule()
+        Dim Rule1 As MusicRescue.Rule = New MusicRescue.Rule()
         Me.btnApply = New System.Windows.Forms.Button()
         Me.btnCancel = New System.Windows.Forms.Button()
         Me.Label1 = New System.Windows.Forms.Label()
@@ -96,8 +96,8 @@ Partial Class QuickRuleWindow
         Me.KnRuleField1.Location = New System.Drawing.Point(4, 6)
         Me.KnRuleField1.Margin = New System.Windows.Forms.Padding(2)
         Me.KnRuleField1.Name = "KnRuleField1"
-        Rule1.Key = KNFoundation.Rule.RuleKey.kAlbum
-        Rule1.Modifier = KNFoundation.Rule.RuleModifier.kIs
+        Rule1.Key = MusicRescue.Rule.RuleKey.kAlbum
+        Rule1.Modifier = MusicRescue.Rule.RuleStringModifier.kIs
         Rule1.Value = New Object() {"", Nothing}
         Me.KnRuleField1.Rule = Rule1
         Me.KnRuleField1.RuleDelegate = Nothing

@@ -8,8 +8,8 @@ Public Class QuickRuleWindow
 
     End Sub
 
-    Public Sub DescriptorChanged(ByVal RuleField As KNRuleField, ByVal Rule As KNFoundation.Rule) Implements KNRuleDelegate.DescriptorChanged
-
+    Public Sub DescriptorChanged(ByVal RuleField As KNRuleField, ByVal Rule As Rule) Implements KNRuleDelegate.DescriptorChanged
+        Me._quickRuleset.Rules(0) = Rule
     End Sub
 
     Public Sub RemoveClicked(ByVal RuleField As KNRuleField) Implements KNRuleDelegate.RemoveClicked
@@ -18,6 +18,7 @@ Public Class QuickRuleWindow
 
     Public Overloads Sub ShowDialog(ByVal _iPod As PUCore.iPod)
         Me.KnRuleField1.iPod = _iPod
+        Me.KnRuleField1.RuleDelegate = Me
         MyBase.ShowDialog()
     End Sub
 

@@ -73,7 +73,7 @@ Partial Class RuntimeInformationWindow
         Me.KnTableViewRuntime.Margin = New System.Windows.Forms.Padding(4)
         Me.KnTableViewRuntime.Name = "KnTableViewRuntime"
         Me.KnTableViewRuntime.SelectedRows = CType(resources.GetObject("KnTableViewRuntime.SelectedRows"), System.Collections.ArrayList)
-        Me.KnTableViewRuntime.SelectionStyling = KNControls.KNTableView.SelectionStyle.RedSelectionStyle
+        Me.KnTableViewRuntime.SelectionStyling = KNControls.KNTableView.SelectionStyle.Normal
         Me.KnTableViewRuntime.Size = New System.Drawing.Size(585, 184)
         Me.KnTableViewRuntime.TabIndex = 1
         Me.KnTableViewRuntime.TableDelegate = Nothing

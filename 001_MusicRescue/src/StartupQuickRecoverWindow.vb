@@ -46,14 +46,14 @@ Public Class StartupQuickRecoverWindow
             ' Preference values other than these two fall through to the normal chooser.
             Select Case Preferences.SharedInstance.GetInt("StartupOneiPodAction")
 
-                Case PreferenceKeys.OneiPodActionEnum.OpenRegular
+                Case PreferenceKeys.OneiPodActionEnum.kOpen
                     _quickRecover = False
                     Call OpeniPod(_selectediPodReference)
                     ' Exiting skips the button and list setup, since the window switches to the
                     ' creating view.
                     Exit Sub
 
-                Case PreferenceKeys.OneiPodActionEnum.OpenQuickRecover
+                Case PreferenceKeys.OneiPodActionEnum.kQuickRecover
                     _quickRecover = True
                     Call OpeniPod(_selectediPodReference)
                     Exit Sub
@@ -255,8 +255,8 @@ Public Class StartupQuickRecoverWindow
             ' "Queued" is restored only in regular mode, so quick recover starts without the saved
             ' queue. "Copied" is always restored.
             For Each _track As Track In _selectediPod.Tracks
-                If _trackStatuses.ContainsKey(_track.ID) Then
-                    Dim _savedTrack As Dictionary(Of String, Object) = _trackStatuses(_track.ID)
+                If _trackStatuses.ContainsKey(_track.TrackID) Then
+                    Dim _savedTrack As Dictionary(Of String, Object) = _trackStatuses(_track.TrackID)
                     If Not _quickRecover Then
                         If _savedTrack.ContainsKey("Queued") Then _track.CustomProperty("shouldCopy") = CBool(_savedTrack("Queued"))
                     End If
@@ -264,7 +264,7 @@ Public Class StartupQuickRecoverWindow
                 End If
                 Select Case _track.MediaType
 
-                    Case Track.MediaTypes.Video, Track.MediaTypes.TVShow, Track.MediaTypes.Movie, Track.MediaTypes.MusicVideo
+                    Case Track.MediaTypes.Video, Track.MediaTypes.TVShow, Track.MediaTypes.SharedTVShow, Track.MediaTypes.MusicVideo
                         ' The arrays start empty with UBound -1. Each match grows them by one, so
                         ' the first match lands at index 0.
                         ReDim Preserve _videoTracks(UBound(_videoTracks) + 1)

@@ -14,7 +14,7 @@ Public Class UnknowniPodTypeWindow
         _profile.OverriddenType = TheiPodSelected
         pbiPod.Image = iPodUtils.ImageForiPod(Me.GetType, _profile.iPodType, iPodUtils.ImageSize.Large128px)
         ' An UNKNOWN choice unchecks the box so an unknown model is never submitted.
-        If KnChoseiPod1.SelectediPod = PUCore.PUCoreConstants.iPodType.UNKNOWN Then
+        If KnChoseiPod1.SelectediPod = PUCore.PUCoreConstants.iPodType.kiPodTypeUnknown Then
             chBoxSubmit.Checked = False
             chBoxSubmit.Enabled = False
         Else

@@ -27,7 +27,7 @@ Partial Class VideoOverlayWindow
         Me.KnVideoButtonRev = New MusicRescue.KNVideoButton()
         Me.KnVideoButtonFF = New MusicRescue.KNVideoButton()
         Me.KnVideoButtonPlayPause = New MusicRescue.KNVideoButton()
-        Me.KnTrackbar1 = New KNControls.KNTrackbar()
+        Me.KnTrackbar1 = New MusicRescue.KNTrackbar()
         Me.SuspendLayout()
         '
         'lblDuration
@@ -115,7 +115,7 @@ Partial Class VideoOverlayWindow
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents KnTrackbar1 As KNControls.KNTrackbar
+    Friend WithEvents KnTrackbar1 As MusicRescue.KNTrackbar
     Friend WithEvents lblDuration As System.Windows.Forms.Label
     Friend WithEvents lblRemaining As System.Windows.Forms.Label
     Friend WithEvents KnVideoButtonPlayPause As MusicRescue.KNVideoButton

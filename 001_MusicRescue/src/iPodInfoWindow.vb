@@ -53,13 +53,13 @@ Public Class iPodInfoWindow
             ' A profile override wins over the detected type. An override of iPodUnknown counts as
             ' none and falls back to the player's own type. Any failure, such as no serial number
             ' or no profile, leaves the type as iPodUnknown.
-            If ProfilesController.SharedInstance.ProfileForSerialNumber(Me._iPod.SerialNumber.Trim()).OverriddenType = PUCoreConstants.iPodType.iPodUnknown Then
+            If ProfilesController.SharedInstance.ProfileForSerialNumber(Me._iPod.SerialNumber.Trim()).OverriddenType = PUCoreConstants.iPodType.kiPodTypeUnknown Then
                 Me._iPodType = Me._iPod.Type
             Else
                 Me._iPodType = ProfilesController.SharedInstance.ProfileForSerialNumber(Me._iPod.SerialNumber.Trim()).OverriddenType
             End If
         Catch ex As Exception
-            Me._iPodType = PUCoreConstants.iPodType.iPodUnknown
+            Me._iPodType = PUCoreConstants.iPodType.kiPodTypeUnknown
         End Try
 
         Try
@@ -71,10 +71,10 @@ Public Class iPodInfoWindow
         End Try
 
         If (img Is Nothing) Then
-            img = iPodUtils.ImageForiPod(MyBase.GetType, PUCoreConstants.iPodType.iPodUnknown, iPodUtils.ImageSize.Large128px)
+            img = iPodUtils.ImageForiPod(MyBase.GetType, PUCoreConstants.iPodType.kiPodTypeUnknown, iPodUtils.ImageSize.Large128px)
         End If
         If (smallIcon Is Nothing) Then
-            smallIcon = System.Drawing.Icon.FromHandle(New Bitmap(iPodUtils.ImageForiPod(MyBase.GetType, PUCoreConstants.iPodType.iPodUnknown, iPodUtils.ImageSize.Small16px)).GetHicon)
+            smallIcon = System.Drawing.Icon.FromHandle(New Bitmap(iPodUtils.ImageForiPod(MyBase.GetType, PUCoreConstants.iPodType.kiPodTypeUnknown, iPodUtils.ImageSize.Small16px)).GetHicon)
         End If
 
         Me.pbiPod.Image = img

@@ -237,126 +237,126 @@ Public Class iPodUtils
     ''' </summary>
     Private Shared Function LargeiPodImage(theType As Type, _iPodType As Int32) As Drawing.Bitmap
         Select Case _iPodType
-            Case iPodType_1stGen
+            Case iPodType.kiPodType1G
                 Return New System.Drawing.Bitmap(theType, "iPod1G128.png")
-            Case iPodType_2ndGen
+            Case iPodType.kiPodType2G
                 Return New System.Drawing.Bitmap(theType, "iPod2G128.png")
-            Case iPodType_3rdGen
+            Case iPodType.kiPodType3G
                 Return New System.Drawing.Bitmap(theType, "iPod3G128.png")
-            Case iPodType_4thGen
+            Case iPodType.kiPodType4G
                 Return New System.Drawing.Bitmap(theType, "iPod4G128.png")
-            Case iPodType_4thGenColor
+            Case iPodType.kiPodType4GColour
                 Return New System.Drawing.Bitmap(theType, "iPod4GColor128.png")
-            Case iPodType_4thGenU2Color
+            Case iPodType.kiPodType4GColourU2
                 Return New System.Drawing.Bitmap(theType, "iPod4GU2Color128.png")
-            Case iPodType_4thGenU2
+            Case iPodType.kiPodType4GU2
                 Return New System.Drawing.Bitmap(theType, "iPod4GU2128.png")
-            Case iPodType_5thGenWhite
+            Case iPodType.kiPodType5GWhite
                 Return New System.Drawing.Bitmap(theType, "iPod5GWhite128.png")
-            Case iPodType_5thGenBlack
+            Case iPodType.kiPodType5GBlack
                 Return New System.Drawing.Bitmap(theType, "iPod5GBlack128.png")
-            Case iPodType_U2
+            Case iPodType.kiPodType5GU2
                 Return New System.Drawing.Bitmap(theType, "iPod5GU2128.png")
-            Case iPodType_classicThick
+            Case iPodType.kiPodTypeClassicSilver
                 Return New System.Drawing.Bitmap(theType, "iPodClassicSilver128.png")
-            Case iPodType_classicThin
+            Case iPodType.kiPodTypeClassicBlack
                 Return New System.Drawing.Bitmap(theType, "iPodClassicBlack128.png")
-            Case iPodType_iPodTouch
+            Case iPodType.kiPodTypeTouch
                 Return New System.Drawing.Bitmap(theType, "iPodTouch128.png")
-            Case iPodType_MiniBlue
+            Case iPodType.kiPodTypeMiniBlue
                 Return New System.Drawing.Bitmap(theType, "iPodMiniBlue128.png")
-            Case iPodType_MiniGold
+            Case iPodType.kiPodTypeMiniGold
                 Return New System.Drawing.Bitmap(theType, "iPodMiniGold128.png")
-            Case iPodType_MiniGreen
+            Case iPodType.kiPodTypeMiniGreen
                 Return New System.Drawing.Bitmap(theType, "iPodMiniGreen128.png")
-            Case iPodType_MiniPink
+            Case iPodType.kiPodTypeMiniPink
                 Return New System.Drawing.Bitmap(theType, "iPodMiniPink128.png")
-            Case iPodType_MiniSilver
+            Case iPodType.kiPodTypeMiniSilver
                 Return New System.Drawing.Bitmap(theType, "iPodMiniSilver128.png")
-            Case iPodType_Nano1GBlack
+            Case iPodType.kiPodTypeNano1GBlack
                 Return New System.Drawing.Bitmap(theType, "iPodNano1GBlack128.png")
-            Case iPodType_Nano1GWhite
+            Case iPodType.kiPodTypeNano1GWhite
                 Return New System.Drawing.Bitmap(theType, "iPodNano1GWhite128.png")
-            Case iPodType_Nano2GBlack
+            Case iPodType.kiPodTypeNano2GBlack
                 Return New System.Drawing.Bitmap(theType, "iPodNano2GBlack128.png")
-            Case iPodType_Nano2GBlue
+            Case iPodType.kiPodTypeNano2GBlue
                 Return New System.Drawing.Bitmap(theType, "iPodNano2GBlue128.png")
-            Case iPodType_Nano2GGreen
+            Case iPodType.kiPodTypeNano2GGreen
                 Return New System.Drawing.Bitmap(theType, "iPodNano2GGreen128.png")
-            Case iPodType_Nano2GPink
+            Case iPodType.kiPodTypeNano2GPink
                 Return New System.Drawing.Bitmap(theType, "iPodNano2GPink128.png")
-            Case iPodType_Nano2GRed
+            Case iPodType.kiPodTypeNano2GRed
                 Return New System.Drawing.Bitmap(theType, "iPodNano2GRed128.png")
-            Case iPodType_Nano2GSilver
+            Case iPodType.kiPodTypeNano2GSilver
                 Return New System.Drawing.Bitmap(theType, "iPodNano2GSilver128.png")
-            Case iPodType_Nano3GBlack
+            Case iPodType.kiPodTypeNano3GBlack
                 Return New System.Drawing.Bitmap(theType, "iPodNano3GBlack128.png")
-            Case iPodType_Nano3GBlue
+            Case iPodType.kiPodTypeNano3GBlue
                 Return New System.Drawing.Bitmap(theType, "iPodNano3GBlue128.png")
-            Case iPodType_Nano3GGreen
+            Case iPodType.kiPodTypeNano3GGreen
                 Return New System.Drawing.Bitmap(theType, "iPodNano3GGreen128.png")
-            Case iPodType_Nano3GRed
+            Case iPodType.kiPodTypeNano3GRed
                 Return New System.Drawing.Bitmap(theType, "iPodNano3GRed128.png")
-            Case iPodType_Nano3GPink
+            Case iPodType.kiPodTypeNano3GPink
                 Return New System.Drawing.Bitmap(theType, "iPodNano3GPink128.png")
-            Case iPodType_Nano3GSilver
+            Case iPodType.kiPodTypeNano3GSilver
                 Return New System.Drawing.Bitmap(theType, "iPodNano3GSilver128.png")
-            Case iPodType_Nano4GSilver
+            Case iPodType.kiPodTypeNano4GSilver
                 Return New System.Drawing.Bitmap(theType, "iPodNano4GSilver128.png")
-            Case iPodType_Nano4GBlack
+            Case iPodType.kiPodTypeNano4GBlack
                 Return New System.Drawing.Bitmap(theType, "iPodNano4GBlack128.png")
-            Case iPodType_Nano4GPurple
+            Case iPodType.kiPodTypeNano4GPurple
                 Return New System.Drawing.Bitmap(theType, "iPodNano4GPurple128.png")
-            Case iPodType_Nano4GBlue
+            Case iPodType.kiPodTypeNano4GBlue
                 Return New System.Drawing.Bitmap(theType, "iPodNano4GBlue128.png")
-            Case iPodType_Nano4GGreen
+            Case iPodType.kiPodTypeNano4GGreen
                 Return New System.Drawing.Bitmap(theType, "iPodNano4GGreen128.png")
-            Case iPodType_Nano4GYellow
+            Case iPodType.kiPodTypeNano4GYellow
                 Return New System.Drawing.Bitmap(theType, "iPodNano4GYellow128.png")
-            Case iPodType_Nano4GOrange
+            Case iPodType.kiPodTypeNano4GOrange
                 Return New System.Drawing.Bitmap(theType, "iPodNano4GOrange128.png")
-            Case iPodType_Nano4GRed
+            Case iPodType.kiPodTypeNano4GRed
                 Return New System.Drawing.Bitmap(theType, "iPodNano4GRed128.png")
-            Case iPodType_Nano4GPink
+            Case iPodType.kiPodTypeNano4GPink
                 Return New System.Drawing.Bitmap(theType, "iPodNano4GPink128.png")
             ' Nano 5th generation types reuse the 4th generation pictures at every size, so no
             ' separate Nano5G files are loaded.
-            Case iPodType_Nano5GSilver
+            Case iPodType.kiPodTypeNano5GSilver
                 Return New System.Drawing.Bitmap(theType, "iPodNano4GSilver128.png")
-            Case iPodType_Nano5GBlack
+            Case iPodType.kiPodTypeNano5GBlack
                 Return New System.Drawing.Bitmap(theType, "iPodNano4GBlack128.png")
-            Case iPodType_Nano5GPurple
+            Case iPodType.kiPodTypeNano5GPurple
                 Return New System.Drawing.Bitmap(theType, "iPodNano4GPurple128.png")
-            Case iPodType_Nano5GBlue
+            Case iPodType.kiPodTypeNano5GBlue
                 Return New System.Drawing.Bitmap(theType, "iPodNano4GBlue128.png")
-            Case iPodType_Nano5GGreen
+            Case iPodType.kiPodTypeNano5GGreen
                 Return New System.Drawing.Bitmap(theType, "iPodNano4GGreen128.png")
-            Case iPodType_Nano5GYellow
+            Case iPodType.kiPodTypeNano5GYellow
                 Return New System.Drawing.Bitmap(theType, "iPodNano4GYellow128.png")
-            Case iPodType_Nano5GOrange
+            Case iPodType.kiPodTypeNano5GOrange
                 Return New System.Drawing.Bitmap(theType, "iPodNano4GOrange128.png")
-            Case iPodType_Nano5GRed
+            Case iPodType.kiPodTypeNano5GRed
                 Return New System.Drawing.Bitmap(theType, "iPodNano4GRed128.png")
-            Case iPodType_Nano5GPink
+            Case iPodType.kiPodTypeNano5GPink
                 Return New System.Drawing.Bitmap(theType, "iPodNano4GPink128.png")
-            Case iPodType_shuffle1Gen
+            Case iPodType.kiPodTypeShuffle1G
                 Return New System.Drawing.Bitmap(theType, "iPodShuffle128.png")
-            Case iPodType_shuffle2GenBlue
+            Case iPodType.kiPodTypeShuffle2GBlue
                 Return New System.Drawing.Bitmap(theType, "iPodShuffle2GBlue128.png")
-            Case iPodType_shuffle2GenGreen
+            Case iPodType.kiPodTypeShuffle2GGreen
                 Return New System.Drawing.Bitmap(theType, "iPodShuffle2GGreen128.png")
-            Case iPodType_shuffle2GenOrange
+            Case iPodType.kiPodTypeShuffle2GOrange
                 Return New System.Drawing.Bitmap(theType, "iPodShuffle2GOrange128.png")
-            Case iPodType_shuffle2GenPink
+            Case iPodType.kiPodTypeShuffle2GPink
                 Return New System.Drawing.Bitmap(theType, "iPodShuffle2GPink128.png")
-            Case iPodType_shuffle2GenSilver
+            Case iPodType.kiPodTypeShuffle2GSilver
                 Return New System.Drawing.Bitmap(theType, "iPodShuffle2GSilver128.png")
-            Case iPodType_shuffle3GenPurple
+            Case iPodType.kiPodTypeShuffle25GPurple
                 Return New System.Drawing.Bitmap(theType, "iPodShuffle3GPurple128.png")
-            Case iPodType_shuffle3GenRed
+            Case iPodType.kiPodTypeShuffle25GRed
                 Return New System.Drawing.Bitmap(theType, "iPodShuffle3GRed128.png")
             ' iPhone shares the iPod touch picture at every size.
-            Case iPodType_iPhone
+            Case iPodType.kiPodTypeiPhone
                 Return New System.Drawing.Bitmap(theType, "iPodTouch128.png")
             ' Every type not listed, including the shuffle 3rd generation colours other than
             ' purple and red, the shuffle 4th generation and the nano 6th generation, gets the
@@ -368,123 +368,123 @@ Public Class iPodUtils
 
     Private Shared Function MediumiPodImage(theType As Type, _iPodType As Int32) As Drawing.Bitmap
         Select Case _iPodType
-            Case iPodType_1stGen
+            Case iPodType.kiPodType1G
                 Return New System.Drawing.Bitmap(theType, "iPod1G32.png")
-            Case iPodType_2ndGen
+            Case iPodType.kiPodType2G
                 Return New System.Drawing.Bitmap(theType, "iPod2G32.png")
-            Case iPodType_3rdGen
+            Case iPodType.kiPodType3G
                 Return New System.Drawing.Bitmap(theType, "iPod3G32.png")
-            Case iPodType_4thGen
+            Case iPodType.kiPodType4G
                 Return New System.Drawing.Bitmap(theType, "iPod4G32.png")
-            Case iPodType_4thGenColor
+            Case iPodType.kiPodType4GColour
                 Return New System.Drawing.Bitmap(theType, "iPod4GColor32.png")
-            Case iPodType_4thGenU2Color
+            Case iPodType.kiPodType4GColourU2
                 Return New System.Drawing.Bitmap(theType, "iPod4GU2Color32.png")
-            Case iPodType_4thGenU2
+            Case iPodType.kiPodType4GU2
                 Return New System.Drawing.Bitmap(theType, "iPod4GU232.png")
-            Case iPodType_5thGenWhite
+            Case iPodType.kiPodType5GWhite
                 Return New System.Drawing.Bitmap(theType, "iPod5GWhite32.png")
-            Case iPodType_5thGenBlack
+            Case iPodType.kiPodType5GBlack
                 Return New System.Drawing.Bitmap(theType, "iPod5GBlack32.png")
-            Case iPodType_U2
+            Case iPodType.kiPodType5GU2
                 Return New System.Drawing.Bitmap(theType, "iPod5GU232.png")
-            Case iPodType_classicThick
+            Case iPodType.kiPodTypeClassicSilver
                 Return New System.Drawing.Bitmap(theType, "iPodClassicSilver32.png")
-            Case iPodType_classicThin
+            Case iPodType.kiPodTypeClassicBlack
                 Return New System.Drawing.Bitmap(theType, "iPodClassicBlack32.png")
-            Case iPodType_iPodTouch
+            Case iPodType.kiPodTypeTouch
                 Return New System.Drawing.Bitmap(theType, "iPodTouch32.png")
-            Case iPodType_MiniBlue
+            Case iPodType.kiPodTypeMiniBlue
                 Return New System.Drawing.Bitmap(theType, "iPodMiniBlue32.png")
-            Case iPodType_MiniGold
+            Case iPodType.kiPodTypeMiniGold
                 Return New System.Drawing.Bitmap(theType, "iPodMiniGold32.png")
-            Case iPodType_MiniGreen
+            Case iPodType.kiPodTypeMiniGreen
                 Return New System.Drawing.Bitmap(theType, "iPodMiniGreen32.png")
-            Case iPodType_MiniPink
+            Case iPodType.kiPodTypeMiniPink
                 Return New System.Drawing.Bitmap(theType, "iPodMiniPink32.png")
-            Case iPodType_MiniSilver
+            Case iPodType.kiPodTypeMiniSilver
                 Return New System.Drawing.Bitmap(theType, "iPodMiniSilver32.png")
-            Case iPodType_Nano1GBlack
+            Case iPodType.kiPodTypeNano1GBlack
                 Return New System.Drawing.Bitmap(theType, "iPodNano1GBlack32.png")
-            Case iPodType_Nano1GWhite
+            Case iPodType.kiPodTypeNano1GWhite
                 Return New System.Drawing.Bitmap(theType, "iPodNano1GWhite32.png")
-            Case iPodType_Nano2GBlack
+            Case iPodType.kiPodTypeNano2GBlack
                 Return New System.Drawing.Bitmap(theType, "iPodNano2GBlack32.png")
-            Case iPodType_Nano2GBlue
+            Case iPodType.kiPodTypeNano2GBlue
                 Return New System.Drawing.Bitmap(theType, "iPodNano2GBlue32.png")
-            Case iPodType_Nano2GGreen
+            Case iPodType.kiPodTypeNano2GGreen
                 Return New System.Drawing.Bitmap(theType, "iPodNano2GGreen32.png")
-            Case iPodType_Nano2GPink
+            Case iPodType.kiPodTypeNano2GPink
                 Return New System.Drawing.Bitmap(theType, "iPodNano2GPink32.png")
-            Case iPodType_Nano2GRed
+            Case iPodType.kiPodTypeNano2GRed
                 Return New System.Drawing.Bitmap(theType, "iPodNano2GRed32.png")
-            Case iPodType_Nano2GSilver
+            Case iPodType.kiPodTypeNano2GSilver
                 Return New System.Drawing.Bitmap(theType, "iPodNano2GSilver32.png")
-            Case iPodType_Nano3GBlack
+            Case iPodType.kiPodTypeNano3GBlack
                 Return New System.Drawing.Bitmap(theType, "iPodNano3GBlack32.png")
-            Case iPodType_Nano3GBlue
+            Case iPodType.kiPodTypeNano3GBlue
                 Return New System.Drawing.Bitmap(theType, "iPodNano3GBlue32.png")
-            Case iPodType_Nano3GGreen
+            Case iPodType.kiPodTypeNano3GGreen
                 Return New System.Drawing.Bitmap(theType, "iPodNano3GGreen32.png")
-            Case iPodType_Nano3GRed
+            Case iPodType.kiPodTypeNano3GRed
                 Return New System.Drawing.Bitmap(theType, "iPodNano3GRed32.png")
-            Case iPodType_Nano3GSilver
+            Case iPodType.kiPodTypeNano3GSilver
                 Return New System.Drawing.Bitmap(theType, "iPodNano3GSilver32.png")
-            Case iPodType_Nano3GPink
+            Case iPodType.kiPodTypeNano3GPink
                 Return New System.Drawing.Bitmap(theType, "iPodNano3GPink32.png")
-            Case iPodType_Nano4GSilver
+            Case iPodType.kiPodTypeNano4GSilver
                 Return New System.Drawing.Bitmap(theType, "iPodNano4GSilver32.png")
-            Case iPodType_Nano4GBlack
+            Case iPodType.kiPodTypeNano4GBlack
                 Return New System.Drawing.Bitmap(theType, "iPodNano4GBlack32.png")
-            Case iPodType_Nano4GPurple
+            Case iPodType.kiPodTypeNano4GPurple
                 Return New System.Drawing.Bitmap(theType, "iPodNano4GPurple32.png")
-            Case iPodType_Nano4GBlue
+            Case iPodType.kiPodTypeNano4GBlue
                 Return New System.Drawing.Bitmap(theType, "iPodNano4GBlue32.png")
-            Case iPodType_Nano4GGreen
+            Case iPodType.kiPodTypeNano4GGreen
                 Return New System.Drawing.Bitmap(theType, "iPodNano4GGreen32.png")
-            Case iPodType_Nano4GYellow
+            Case iPodType.kiPodTypeNano4GYellow
                 Return New System.Drawing.Bitmap(theType, "iPodNano4GYellow32.png")
-            Case iPodType_Nano4GOrange
+            Case iPodType.kiPodTypeNano4GOrange
                 Return New System.Drawing.Bitmap(theType, "iPodNano4GOrange32.png")
-            Case iPodType_Nano4GRed
+            Case iPodType.kiPodTypeNano4GRed
                 Return New System.Drawing.Bitmap(theType, "iPodNano4GRed32.png")
-            Case iPodType_Nano4GPink
+            Case iPodType.kiPodTypeNano4GPink
                 Return New System.Drawing.Bitmap(theType, "iPodNano4GPink32.png")
-            Case iPodType_Nano5GSilver
+            Case iPodType.kiPodTypeNano5GSilver
                 Return New System.Drawing.Bitmap(theType, "iPodNano4GSilver32.png")
-            Case iPodType_Nano5GBlack
+            Case iPodType.kiPodTypeNano5GBlack
                 Return New System.Drawing.Bitmap(theType, "iPodNano4GBlack32.png")
-            Case iPodType_Nano5GPurple
+            Case iPodType.kiPodTypeNano5GPurple
                 Return New System.Drawing.Bitmap(theType, "iPodNano4GPurple32.png")
-            Case iPodType_Nano5GBlue
+            Case iPodType.kiPodTypeNano5GBlue
                 Return New System.Drawing.Bitmap(theType, "iPodNano4GBlue32.png")
-            Case iPodType_Nano5GGreen
+            Case iPodType.kiPodTypeNano5GGreen
                 Return New System.Drawing.Bitmap(theType, "iPodNano4GGreen32.png")
-            Case iPodType_Nano5GYellow
+            Case iPodType.kiPodTypeNano5GYellow
                 Return New System.Drawing.Bitmap(theType, "iPodNano4GYellow32.png")
-            Case iPodType_Nano5GOrange
+            Case iPodType.kiPodTypeNano5GOrange
                 Return New System.Drawing.Bitmap(theType, "iPodNano4GOrange32.png")
-            Case iPodType_Nano5GRed
+            Case iPodType.kiPodTypeNano5GRed
                 Return New System.Drawing.Bitmap(theType, "iPodNano4GRed32.png")
-            Case iPodType_Nano5GPink
+            Case iPodType.kiPodTypeNano5GPink
                 Return New System.Drawing.Bitmap(theType, "iPodNano4GPink32.png")
-            Case iPodType_shuffle1Gen
+            Case iPodType.kiPodTypeShuffle1G
                 Return New System.Drawing.Bitmap(theType, "iPodShuffle32.png")
-            Case iPodType_shuffle2GenBlue
+            Case iPodType.kiPodTypeShuffle2GBlue
                 Return New System.Drawing.Bitmap(theType, "iPodShuffle2GBlue32.png")
-            Case iPodType_shuffle2GenGreen
+            Case iPodType.kiPodTypeShuffle2GGreen
                 Return New System.Drawing.Bitmap(theType, "iPodShuffle2GGreen32.png")
-            Case iPodType_shuffle2GenOrange
+            Case iPodType.kiPodTypeShuffle2GOrange
                 Return New System.Drawing.Bitmap(theType, "iPodShuffle2GOrange32.png")
-            Case iPodType_shuffle2GenPink
+            Case iPodType.kiPodTypeShuffle2GPink
                 Return New System.Drawing.Bitmap(theType, "iPodShuffle2GPink32.png")
-            Case iPodType_shuffle2GenSilver
+            Case iPodType.kiPodTypeShuffle2GSilver
                 Return New System.Drawing.Bitmap(theType, "iPodShuffle2GSilver32.png")
-            Case iPodType_shuffle3GenPurple
+            Case iPodType.kiPodTypeShuffle25GPurple
                 Return New System.Drawing.Bitmap(theType, "iPodShuffle3GPurple32.png")
-            Case iPodType_shuffle3GenRed
+            Case iPodType.kiPodTypeShuffle25GRed
                 Return New System.Drawing.Bitmap(theType, "iPodShuffle3GRed32.png")
-            Case iPodType_iPhone
+            Case iPodType.kiPodTypeiPhone
                 Return New System.Drawing.Bitmap(theType, "iPodTouch32.png")
             Case Else 'iPodType_unknown = 0 'Unknown type
                 Return New System.Drawing.Bitmap(theType, "iPodUnknown32.png")
@@ -493,123 +493,123 @@ Public Class iPodUtils
 
     Private Shared Function SmalliPodImage(theType As Type, _iPodType As Int32) As Drawing.Bitmap
         Select Case _iPodType
-            Case iPodType_1stGen
+            Case iPodType.kiPodType1G
                 Return New System.Drawing.Bitmap(theType, "iPod1G16.png")
-            Case iPodType_2ndGen
+            Case iPodType.kiPodType2G
                 Return New System.Drawing.Bitmap(theType, "iPod2G16.png")
-            Case iPodType_3rdGen
+            Case iPodType.kiPodType3G
                 Return New System.Drawing.Bitmap(theType, "iPod3G16.png")
-            Case iPodType_4thGen
+            Case iPodType.kiPodType4G
                 Return New System.Drawing.Bitmap(theType, "iPod4G16.png")
-            Case iPodType_4thGenColor
+            Case iPodType.kiPodType4GColour
                 Return New System.Drawing.Bitmap(theType, "iPod4GColor16.png")
-            Case iPodType_4thGenU2Color
+            Case iPodType.kiPodType4GColourU2
                 Return New System.Drawing.Bitmap(theType, "iPod4GU2Color16.png")
-            Case iPodType_4thGenU2
+            Case iPodType.kiPodType4GU2
                 Return New System.Drawing.Bitmap(theType, "iPod4GU216.png")
-            Case iPodType_5thGenWhite
+            Case iPodType.kiPodType5GWhite
                 Return New System.Drawing.Bitmap(theType, "iPod5GWhite16.png")
-            Case iPodType_5thGenBlack
+            Case iPodType.kiPodType5GBlack
                 Return New System.Drawing.Bitmap(theType, "iPod5GBlack16.png")
-            Case iPodType_U2
+            Case iPodType.kiPodType5GU2
                 Return New System.Drawing.Bitmap(theType, "iPod5GU216.png")
-            Case iPodType_classicThick
+            Case iPodType.kiPodTypeClassicSilver
                 Return New System.Drawing.Bitmap(theType, "iPodClassicSilver16.png")
-            Case iPodType_classicThin
+            Case iPodType.kiPodTypeClassicBlack
                 Return New System.Drawing.Bitmap(theType, "iPodClassicBlack16.png")
-            Case iPodType_iPodTouch
+            Case iPodType.kiPodTypeTouch
                 Return New System.Drawing.Bitmap(theType, "iPodTouch16.png")
-            Case iPodType_MiniBlue
+            Case iPodType.kiPodTypeMiniBlue
                 Return New System.Drawing.Bitmap(theType, "iPodMiniBlue16.png")
-            Case iPodType_MiniGold
+            Case iPodType.kiPodTypeMiniGold
                 Return New System.Drawing.Bitmap(theType, "iPodMiniGold16.png")
-            Case iPodType_MiniGreen
+            Case iPodType.kiPodTypeMiniGreen
                 Return New System.Drawing.Bitmap(theType, "iPodMiniGreen16.png")
-            Case iPodType_MiniPink
+            Case iPodType.kiPodTypeMiniPink
                 Return New System.Drawing.Bitmap(theType, "iPodMiniPink16.png")
-            Case iPodType_MiniSilver
+            Case iPodType.kiPodTypeMiniSilver
                 Return New System.Drawing.Bitmap(theType, "iPodMiniSilver16.png")
-            Case iPodType_Nano1GBlack
+            Case iPodType.kiPodTypeNano1GBlack
                 Return New System.Drawing.Bitmap(theType, "iPodNano1GBlack16.png")
-            Case iPodType_Nano1GWhite
+            Case iPodType.kiPodTypeNano1GWhite
                 Return New System.Drawing.Bitmap(theType, "iPodNano1GWhite16.png")
-            Case iPodType_Nano2GBlack
+            Case iPodType.kiPodTypeNano2GBlack
                 Return New System.Drawing.Bitmap(theType, "iPodNano2GBlack16.png")
-            Case iPodType_Nano2GBlue
+            Case iPodType.kiPodTypeNano2GBlue
                 Return New System.Drawing.Bitmap(theType, "iPodNano2GBlue16.png")
-            Case iPodType_Nano2GGreen
+            Case iPodType.kiPodTypeNano2GGreen
                 Return New System.Drawing.Bitmap(theType, "iPodNano2GGreen16.png")
-            Case iPodType_Nano2GPink
+            Case iPodType.kiPodTypeNano2GPink
                 Return New System.Drawing.Bitmap(theType, "iPodNano2GPink16.png")
-            Case iPodType_Nano2GRed
+            Case iPodType.kiPodTypeNano2GRed
                 Return New System.Drawing.Bitmap(theType, "iPodNano2GRed16.png")
-            Case iPodType_Nano2GSilver
+            Case iPodType.kiPodTypeNano2GSilver
                 Return New System.Drawing.Bitmap(theType, "iPodNano2GSilver16.png")
-            Case iPodType_Nano3GBlack
+            Case iPodType.kiPodTypeNano3GBlack
                 Return New System.Drawing.Bitmap(theType, "iPodNano3GBlack16.png")
-            Case iPodType_Nano3GBlue
+            Case iPodType.kiPodTypeNano3GBlue
                 Return New System.Drawing.Bitmap(theType, "iPodNano3GBlue16.png")
-            Case iPodType_Nano3GGreen
+            Case iPodType.kiPodTypeNano3GGreen
                 Return New System.Drawing.Bitmap(theType, "iPodNano3GGreen16.png")
-            Case iPodType_Nano3GRed
+            Case iPodType.kiPodTypeNano3GRed
                 Return New System.Drawing.Bitmap(theType, "iPodNano3GRed16.png")
-            Case iPodType_Nano3GPink
+            Case iPodType.kiPodTypeNano3GPink
                 Return New System.Drawing.Bitmap(theType, "iPodNano3GPink16.png")
-            Case iPodType_Nano3GSilver
+            Case iPodType.kiPodTypeNano3GSilver
                 Return New System.Drawing.Bitmap(theType, "iPodNano3GSilver16.png")
-            Case iPodType_Nano4GSilver
+            Case iPodType.kiPodTypeNano4GSilver
                 Return New System.Drawing.Bitmap(theType, "iPodNano4GSilver16.png")
-            Case iPodType_Nano4GBlack
+            Case iPodType.kiPodTypeNano4GBlack
                 Return New System.Drawing.Bitmap(theType, "iPodNano4GBlack16.png")
-            Case iPodType_Nano4GPurple
+            Case iPodType.kiPodTypeNano4GPurple
                 Return New System.Drawing.Bitmap(theType, "iPodNano4GPurple16.png")
-            Case iPodType_Nano4GBlue
+            Case iPodType.kiPodTypeNano4GBlue
                 Return New System.Drawing.Bitmap(theType, "iPodNano4GBlue16.png")
-            Case iPodType_Nano4GGreen
+            Case iPodType.kiPodTypeNano4GGreen
                 Return New System.Drawing.Bitmap(theType, "iPodNano4GGreen16.png")
-            Case iPodType_Nano4GYellow
+            Case iPodType.kiPodTypeNano4GYellow
                 Return New System.Drawing.Bitmap(theType, "iPodNano4GYellow16.png")
-            Case iPodType_Nano4GOrange
+            Case iPodType.kiPodTypeNano4GOrange
                 Return New System.Drawing.Bitmap(theType, "iPodNano4GOrange16.png")
-            Case iPodType_Nano4GRed
+            Case iPodType.kiPodTypeNano4GRed
                 Return New System.Drawing.Bitmap(theType, "iPodNano4GRed16.png")
-            Case iPodType_Nano4GPink
+            Case iPodType.kiPodTypeNano4GPink
                 Return New System.Drawing.Bitmap(theType, "iPodNano4GPink16.png")
-            Case iPodType_Nano5GSilver
+            Case iPodType.kiPodTypeNano5GSilver
                 Return New System.Drawing.Bitmap(theType, "iPodNano4GSilver16.png")
-            Case iPodType_Nano5GBlack
+            Case iPodType.kiPodTypeNano5GBlack
                 Return New System.Drawing.Bitmap(theType, "iPodNano4GBlack16.png")
-            Case iPodType_Nano5GPurple
+            Case iPodType.kiPodTypeNano5GPurple
                 Return New System.Drawing.Bitmap(theType, "iPodNano4GPurple16.png")
-            Case iPodType_Nano5GBlue
+            Case iPodType.kiPodTypeNano5GBlue
                 Return New System.Drawing.Bitmap(theType, "iPodNano4GBlue16.png")
-            Case iPodType_Nano5GGreen
+            Case iPodType.kiPodTypeNano5GGreen
                 Return New System.Drawing.Bitmap(theType, "iPodNano4GGreen16.png")
-            Case iPodType_Nano5GYellow
+            Case iPodType.kiPodTypeNano5GYellow
                 Return New System.Drawing.Bitmap(theType, "iPodNano4GYellow16.png")
-            Case iPodType_Nano5GOrange
+            Case iPodType.kiPodTypeNano5GOrange
                 Return New System.Drawing.Bitmap(theType, "iPodNano4GOrange16.png")
-            Case iPodType_Nano5GRed
+            Case iPodType.kiPodTypeNano5GRed
                 Return New System.Drawing.Bitmap(theType, "iPodNano4GRed16.png")
-            Case iPodType_Nano5GPink
+            Case iPodType.kiPodTypeNano5GPink
                 Return New System.Drawing.Bitmap(theType, "iPodNano4GPink16.png")
-            Case iPodType_shuffle1Gen
+            Case iPodType.kiPodTypeShuffle1G
                 Return New System.Drawing.Bitmap(theType, "iPodShuffle16.png")
-            Case iPodType_shuffle2GenBlue
+            Case iPodType.kiPodTypeShuffle2GBlue
                 Return New System.Drawing.Bitmap(theType, "iPodShuffle2GBlue16.png")
-            Case iPodType_shuffle2GenGreen
+            Case iPodType.kiPodTypeShuffle2GGreen
                 Return New System.Drawing.Bitmap(theType, "iPodShuffle2GGreen16.png")
-            Case iPodType_shuffle2GenOrange
+            Case iPodType.kiPodTypeShuffle2GOrange
                 Return New System.Drawing.Bitmap(theType, "iPodShuffle2GOrange16.png")
-            Case iPodType_shuffle2GenPink
+            Case iPodType.kiPodTypeShuffle2GPink
                 Return New System.Drawing.Bitmap(theType, "iPodShuffle2GPink16.png")
-            Case iPodType_shuffle2GenSilver
+            Case iPodType.kiPodTypeShuffle2GSilver
                 Return New System.Drawing.Bitmap(theType, "iPodShuffle2GSilver16.png")
-            Case iPodType_shuffle3GenPurple
+            Case iPodType.kiPodTypeShuffle25GPurple
                 Return New System.Drawing.Bitmap(theType, "iPodShuffle3GPurple16.png")
-            Case iPodType_shuffle3GenRed
+            Case iPodType.kiPodTypeShuffle25GRed
                 Return New System.Drawing.Bitmap(theType, "iPodShuffle3GRed16.png")
-            Case iPodType_iPhone
+            Case iPodType.kiPodTypeiPhone
                 Return New System.Drawing.Bitmap(theType, "iPodTouch16.png")
             Case Else 'iPodType_unknown = 0 'Unknown type
                 Return New System.Drawing.Bitmap(theType, "iPodUnknown16.png")
@@ -622,159 +622,159 @@ Public Class iPodUtils
     ''' </summary>
     Public Shared Function FriendlyNameForiPod(_iPodType As iPodType) As String
         Select Case _iPodType
-            Case iPodType_1stGen
+            Case iPodType.kiPodType1G
                 Return "1st Generation (Scroll Wheel)"
-            Case iPodType_2ndGen
+            Case iPodType.kiPodType2G
                 Return "2nd Generation (Touch Wheel)"
-            Case iPodType_3rdGen
+            Case iPodType.kiPodType3G
                 Return "3rd Generation (Click Wheel)"
-            Case iPodType_4thGen
+            Case iPodType.kiPodType4G
                 Return "4th Generation"
-            Case iPodType_4thGenU2
+            Case iPodType.kiPodType4GU2
                 Return "4th Generation U2 Edition"
-            Case iPodType_4thGenColor
+            Case iPodType.kiPodType4GColour
                 Return "4th Generation (Colour Display)"
-            Case iPodType_4thGenU2Color
+            Case iPodType.kiPodType4GColourU2
                 Return "4th Generation U2 Edition (Colour Display)"
-            Case iPodType_5thGenBlack
+            Case iPodType.kiPodType5GBlack
                 Return "5th Generation (Black)"
-            Case iPodType_5thGenWhite
+            Case iPodType.kiPodType5GWhite
                 Return "5th Generation (White)"
-            Case iPodType_U2
+            Case iPodType.kiPodType5GU2
                 Return "5th Generation U2 Edition"
-            Case iPodType_classicThin
+            Case iPodType.kiPodTypeClassicBlack
                 Return "iPod classic (Black)"
-            Case iPodType_classicThick
+            Case iPodType.kiPodTypeClassicSilver
                 Return "iPod classic (Silver)"
-            Case iPodType_iPodTouch
+            Case iPodType.kiPodTypeTouch
                 Return "iPod touch"
-            Case iPodType_iPhone
+            Case iPodType.kiPodTypeiPhone
                 Return "iPhone"
-            Case iPodType_shuffle1Gen
+            Case iPodType.kiPodTypeShuffle1G
                 Return "iPod shuffle 1st Generation"
-            Case iPodType_shuffle2GenSilver
+            Case iPodType.kiPodTypeShuffle2GSilver
                 Return "iPod shuffle 2nd Generation (Silver)"
-            Case iPodType_shuffle2GenBlue
+            Case iPodType.kiPodTypeShuffle2GBlue
                 Return "iPod shuffle 2nd Generation (Blue)"
-            Case iPodType_shuffle2GenGreen
+            Case iPodType.kiPodTypeShuffle2GGreen
                 Return "iPod shuffle 2nd Generation (Green)"
-            Case iPodType_shuffle2GenOrange
+            Case iPodType.kiPodTypeShuffle2GOrange
                 Return "iPod shuffle 2nd Generation (Orange)"
-            Case iPodType_shuffle2GenPink
+            Case iPodType.kiPodTypeShuffle2GPink
                 Return "iPod shuffle 2nd Generation (Pink)"
-            Case iPodType_shuffle3GenPurple
+            Case iPodType.kiPodTypeShuffle25GPurple
                 Return "iPod shuffle 2nd Generation (Purple)"
-            Case iPodType_shuffle3GenRed
+            Case iPodType.kiPodTypeShuffle25GRed
                 Return "iPod shuffle 2nd Generation (Red)"
-            Case iPodType_shuffle3GenSilver
+            Case iPodType.kiPodTypeShuffle3GSilver
                 Return "iPod shuffle 3rd Generation (Silver)"
-            Case iPodType_shuffle3GenBlack
+            Case iPodType.kiPodTypeShuffle3GBlack
                 Return "iPod shuffle 3rd Generation (Black)"
-            Case iPodType_shuffle3GenBlue
+            Case iPodType.kiPodTypeShuffle3GBlue
                 Return "iPod shuffle 3rd Generation (Blue)"
-            Case iPodType_shuffle3GenGreen
+            Case iPodType.kiPodTypeShuffle3GGreen
                 Return "iPod shuffle 3rd Generation (Green)"
-            Case iPodType_shuffle3GenPink
+            Case iPodType.kiPodTypeShuffle3GPink
                 Return "iPod shuffle 3rd Generation (Pink)"
-            Case iPodType_shuffle3GenPolishedSteel
+            Case iPodType.kiPodTypeShuffle3GPolishedSteel
                 Return "iPod shuffle 3rd Generation (Polished Steel)"
-            Case iPodType_shuffle4GenSilver
+            Case iPodType.kiPodTypeShuffle4GSilver
                 Return "iPod shuffle 4th Generation (Silver)"
-            Case iPodType_shuffle4GenBlue
+            Case iPodType.kiPodTypeShuffle4GBlue
                 Return "iPod shuffle 4th Generation (Blue)"
-            Case iPodType_shuffle4GenGreen
+            Case iPodType.kiPodTypeShuffle4GGreen
                 Return "iPod shuffle 4th Generation (Green)"
-            Case iPodType_shuffle4GenOrange
+            Case iPodType.kiPodTypeShuffle4GOrange
                 Return "iPod shuffle 4th Generation (Orange)"
-            Case iPodType_shuffle4GenPink
+            Case iPodType.kiPodTypeShuffle4GPink
                 Return "iPod shuffle 4th Generation (Pink)"
-            Case iPodType_MiniSilver
+            Case iPodType.kiPodTypeMiniSilver
                 Return "iPod mini (Silver)"
-            Case iPodType_MiniGold
+            Case iPodType.kiPodTypeMiniGold
                 Return "iPod mini (Gold)"
-            Case iPodType_MiniBlue
+            Case iPodType.kiPodTypeMiniBlue
                 Return "iPod mini (Blue)"
-            Case iPodType_MiniGreen
+            Case iPodType.kiPodTypeMiniGreen
                 Return "iPod mini (Green)"
-            Case iPodType_MiniPink
+            Case iPodType.kiPodTypeMiniPink
                 Return "iPod mini (Pink)"
-            Case iPodType_Nano1GBlack
+            Case iPodType.kiPodTypeNano1GBlack
                 Return "iPod nano 1st Generation (Black)"
-            Case iPodType_Nano1GWhite
+            Case iPodType.kiPodTypeNano1GWhite
                 Return "iPod nano 1st Generation (White)"
-            Case iPodType_Nano2GSilver
+            Case iPodType.kiPodTypeNano2GSilver
                 Return "iPod nano 1st Generation (Silver)"
-            Case iPodType_Nano2GBlack
+            Case iPodType.kiPodTypeNano2GBlack
                 Return "iPod nano 2nd Generation (Black)"
-            Case iPodType_Nano2GBlue
+            Case iPodType.kiPodTypeNano2GBlue
                 Return "iPod nano 2nd Generation (Blue)"
-            Case iPodType_Nano2GGreen
+            Case iPodType.kiPodTypeNano2GGreen
                 Return "iPod nano 2nd Generation (Green)"
-            Case iPodType_Nano2GPink
+            Case iPodType.kiPodTypeNano2GPink
                 Return "iPod nano 2nd Generation (Pink)"
-            Case iPodType_Nano2GRed
+            Case iPodType.kiPodTypeNano2GRed
                 Return "iPod nano 2nd Generation (Red)"
-            Case iPodType_Nano3GSilver
+            Case iPodType.kiPodTypeNano3GSilver
                 Return "iPod nano 3rd Generation (Silver)"
-            Case iPodType_Nano3GBlue
+            Case iPodType.kiPodTypeNano3GBlue
                 Return "iPod nano 3rd Generation (Blue)"
-            Case iPodType_Nano3GBlack
+            Case iPodType.kiPodTypeNano3GBlack
                 Return "iPod nano 3rd Generation (Black)"
-            Case iPodType_Nano3GGreen
+            Case iPodType.kiPodTypeNano3GGreen
                 Return "iPod nano 3rd Generation (Green)"
-            Case iPodType_Nano3GPink
+            Case iPodType.kiPodTypeNano3GPink
                 Return "iPod nano 3rd Generation (Pink)"
-            Case iPodType_Nano3GRed
+            Case iPodType.kiPodTypeNano3GRed
                 Return "iPod nano 3rd Generation (Red)"
-            Case iPodType_Nano4GSilver
+            Case iPodType.kiPodTypeNano4GSilver
                 Return "iPod nano 4th Generation (Silver)"
-            Case iPodType_Nano4GBlack
+            Case iPodType.kiPodTypeNano4GBlack
                 Return "iPod nano 4th Generation (Black)"
-            Case iPodType_Nano4GPurple
+            Case iPodType.kiPodTypeNano4GPurple
                 Return "iPod nano 4th Generation (Purple)"
-            Case iPodType_Nano4GBlue
+            Case iPodType.kiPodTypeNano4GBlue
                 Return "iPod nano 4th Generation (Blue)"
-            Case iPodType_Nano4GGreen
+            Case iPodType.kiPodTypeNano4GGreen
                 Return "iPod nano 4th Generation (Green)"
-            Case iPodType_Nano4GYellow
+            Case iPodType.kiPodTypeNano4GYellow
                 Return "iPod nano 4th Generation (Yellow)"
-            Case iPodType_Nano4GOrange
+            Case iPodType.kiPodTypeNano4GOrange
                 Return "iPod nano 4th Generation (Orange)"
-            Case iPodType_Nano4GRed
+            Case iPodType.kiPodTypeNano4GRed
                 Return "iPod nano 4th Generation (Red)"
-            Case iPodType_Nano4GPink
+            Case iPodType.kiPodTypeNano4GPink
                 Return "iPod nano 4th Generation (Pink)"
-            Case iPodType_Nano5GSilver
+            Case iPodType.kiPodTypeNano5GSilver
                 Return "iPod nano 5th Generation (Silver)"
-            Case iPodType_Nano5GBlack
+            Case iPodType.kiPodTypeNano5GBlack
                 Return "iPod nano 5th Generation (Black)"
-            Case iPodType_Nano5GPurple
+            Case iPodType.kiPodTypeNano5GPurple
                 Return "iPod nano 5th Generation (Purple)"
-            Case iPodType_Nano5GBlue
+            Case iPodType.kiPodTypeNano5GBlue
                 Return "iPod nano 5th Generation (Blue)"
-            Case iPodType_Nano5GGreen
+            Case iPodType.kiPodTypeNano5GGreen
                 Return "iPod nano 5th Generation (Green)"
-            Case iPodType_Nano5GYellow
+            Case iPodType.kiPodTypeNano5GYellow
                 Return "iPod nano 5th Generation (Yellow)"
-            Case iPodType_Nano5GOrange
+            Case iPodType.kiPodTypeNano5GOrange
                 Return "iPod nano 5th Generation (Orange)"
-            Case iPodType_Nano5GRed
+            Case iPodType.kiPodTypeNano5GRed
                 Return "iPod nano 5th Generation (Red)"
-            Case iPodType_Nano5GPink
+            Case iPodType.kiPodTypeNano5GPink
                 Return "iPod nano 5th Generation (Pink)"
-            Case iPodType_Nano6GSilver
+            Case iPodType.kiPodTypeNano6GSilver
                 Return "iPod nano 6th Generation (Silver)"
-            Case iPodType_Nano6GGraphite
+            Case iPodType.kiPodTypeNano6GGraphite
                 Return "iPod nano 6th Generation (Graphite)"
-            Case iPodType_Nano6GBlue
+            Case iPodType.kiPodTypeNano6GBlue
                 Return "iPod nano 6th Generation (Blue)"
-            Case iPodType_Nano6GGreen
+            Case iPodType.kiPodTypeNano6GGreen
                 Return "iPod nano 6th Generation (Green)"
-            Case iPodType_Nano6GOrange
+            Case iPodType.kiPodTypeNano6GOrange
                 Return "iPod nano 6th Generation (Orange)"
-            Case iPodType_Nano6GPink
+            Case iPodType.kiPodTypeNano6GPink
                 Return "iPod nano 6th Generation (Pink)"
-            Case iPodType_Nano6GRed
+            Case iPodType.kiPodTypeNano6GRed
                 Return "iPod nano 6th Generation (Red)"
             Case Else
                 Return "Unknown"

@@ -265,7 +265,7 @@ Friend Class ArtworkRep
         If TypeOf ParentiPod Is AFCiPod Then
             ' Width and Height were both set to the larger side just above, so the bitmap is
             ' square.
-            bitMap = New Bitmap(Me.Width, Me.Height, PixelFormat.Format16bppRgb555)
+            bitMap = New Bitmap(Me.Width, Me.Height, PixelFormat.Format32bppRgb)
             For x As Int32 = 0 To Length - 2 Step 2 'this could be length-1 due to the increment at the end of the loop
                 If dbFileStream.BaseStream.Length > 0 AndAlso dbFileStream.BaseStream.Position <= dbFileStream.BaseStream.Length Then
                     val = dbFileStream.ReadInt16()
@@ -289,7 +289,7 @@ Friend Class ArtworkRep
                 End If
             Next
         Else
-            bitMap = New Bitmap(Me.Width, Me.Height, PixelFormat.Format16bppRgb565)
+            bitMap = New Bitmap(Me.Width, Me.Height, PixelFormat.Format32bppRgb)
             For x As Int32 = 0 To Length - 2 Step 2 'this could be length-1 due to the increment at the end of the loop
                 ' RGB565 uses bits 0-4 for blue, 5-10 for green (six bits, scaled by 3.98) and
                 ' 11-15 for red.

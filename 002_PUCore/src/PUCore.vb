@@ -221,7 +221,7 @@ Public Class PUCore
         Dim buffer As IntPtr = Marshal.AllocHGlobal(DBI.dbcc_size)
         System.Runtime.InteropServices.Marshal.StructureToPtr(DBI, buffer, True)
         ' The handle must exist before registration because Me.Handle is the recipient.
-        Me.CreateHandle(New CreateParams)
+        Me.CreateHandle(New CreateParams With {.Caption = ""})
         Dim iHandle As IntPtr
         iHandle = RegisterDeviceNotificationW(Me.Handle, buffer, DEVICE_NOTIFY_WINDOW_HANDLE)
         If iHandle = IntPtr.Zero Then

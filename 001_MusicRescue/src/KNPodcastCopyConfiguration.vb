@@ -1,0 +1,14 @@
+''' <summary>
+''' Settings view for a podcast copy task: the video settings view with the podcast wording.
+''' </summary>
+Public Class KNPodcastCopyConfiguration
+	Inherits KNMovieCopyConfiguration
+
+	Public Sub New(ByVal _copyTask As PodcastsCopyTask)
+		MyBase.New(_copyTask)
+		lblCopyTo.Text = "Copy Podcasts to:"
+		ckboxRecopyTracks.Text = "Copy previously copied episodes"
+		ckboxAddToiTunes.Text = "Add episodes to iTunes"
+	End Sub
+
+End Class

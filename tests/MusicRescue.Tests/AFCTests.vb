@@ -1,0 +1,96 @@
+Imports System.Diagnostics
+Imports System.Linq
+Imports System.Threading
+Imports PUCore
+
+''' <summary>
+''' iPhones through PUCore's AFC classes, against the mobile-device stand-in (stubs/MobileDevice),
+''' which serves the folder named by MUSICRESCUE_PHONE_ROOT as one connected iPhone.
+''' </summary>
+Public Class AFCTests
+
+	Private Const PhoneRoot As String = "MUSICRESCUE_PHONE_ROOT"
+	Private ReadOnly _connected As New ManualResetEvent(False)
+	Private _device As IntPtr
+
+	Private Sub DeviceConnected(ByRef sender As Object, ByVal args As ConnectEventArgs)
+		_device = args.Device
+		_connected.Set()
+	End Sub
+
+	''' <summary>
+	''' A stand-in phone laid out by stubs/MobileDevice/makephone.sh; each media file holds its name.
+	''' </summary>
+	Private Shared Function MakePhone() As String
+		Dim _repository As String = AppDomain.CurrentDomain.BaseDirectory
+		While Not File.Exists(Path.Combine(_repository, "stubs", "MobileDevice", "makephone.sh"))
+			_repository = Path.GetDirectoryName(_repository.TrimEnd(Path.DirectorySeparatorChar))
+		End While
+		Dim _phone As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
+		Dim _arguments As String = """" & Path.Combine(_repository, "stubs", "MobileDevice", "makephone.sh") & """ """ & _phone & """"
+		Directory.CreateDirectory(_phone & ".media")
+		For Each _name As String In {"song1", "song2", "song3", "episode", "memo"}
+			File.WriteAllText(Path.Combine(_phone & ".media", _name), _name)
+			_arguments &= " """ & Path.Combine(_phone & ".media", _name) & """"
+		Next
+		Using _make As Process = Process.Start(New ProcessStartInfo("sh", _arguments) With {.UseShellExecute = False})
+			_make.WaitForExit()
+			Assert.Equal(0, _make.ExitCode)
+		End Using
+		Return _phone
+	End Function
+
+	<Fact>
+	Public Sub StandInPhoneIsFoundAndItsLibraryReadThroughAFC()
+		Dim _phone As String = MakePhone()
+		MobileDevice.Initialise()
+		AddHandler AFCFactory.Factory.DeviceConnected, AddressOf DeviceConnected
+		Environment.SetEnvironmentVariable(PhoneRoot, _phone)
+		Try
+			Assert.True(_connected.WaitOne(10000), "The stand-in phone was not reported.")
+			Dim _ref As New AFCiPodReference(New AFCDevice(_device))
+			Assert.Equal("STANDIN0001", _ref.SerialNumber)
+			Dim _iPhone As New AFCiPod(_ref)
+			Assert.Equal(PUCoreConstants.iPodType.kiPodTypeiPhone, _iPhone.Type)
+			Assert.Equal({"Difference Engine", "Episode 1", "Opening", "Second Song"}, _iPhone.Tracks.Select(Function(t) t.Title).OrderBy(Function(t) t))
+			Dim _song As Track = _iPhone.Tracks.First(Function(t) t.Title = "Difference Engine")
+			Assert.Equal({"Ada Lovelace", "Engines", "Classical", "/iTunes_Control/Music/F01/IJKL.mp3"}, {_song.Artist, _song.Album, _song.Genre, _song.Path})
+			Assert.Equal({1843, 100, 7}, {_song.Year, _song.Rating, _song.Playcount})
+			Dim _playlist As Playlist = Assert.Single(_iPhone.Playlists)
+			Assert.Equal("Road Trip", _playlist.Name)
+			Assert.Equal({"Difference Engine", "Opening"}, _playlist.Tracks.Select(Function(t) t.Title))
+			Assert.Same(_song, _playlist.Tracks(0))
+			Assert.Equal({"Morning Show"}, _iPhone.Podcasts.Select(Function(p) p.Name))
+			Assert.Equal({"20120314 101500.m4a"}, _ref.AFCProvider.GetFiles("/Recordings"))
+
+			Using _stream As Stream = _song.ReadStreamToFile(), _reader As New StreamReader(_stream)
+				Assert.IsType(Of iPhoneFile)(_stream)
+				Assert.Equal("song3", _reader.ReadToEnd())
+			End Using
+
+			' A library that is not SQLite, with no older library beside it, fails the device's load.
+			File.WriteAllText(Path.Combine(_phone, "iTunes_Control", "iTunes", "MediaLibrary.sqlitedb"), "not a database")
+			Assert.Equal("Could not read database.", Assert.ThrowsAny(Of Exception)(Function() New AFCiPod(_ref)).Message)
+		Finally
+			Environment.SetEnvironmentVariable(PhoneRoot, Nothing)
+			RemoveHandler AFCFactory.Factory.DeviceConnected, AddressOf DeviceConnected
+			Directory.Delete(_phone, True)
+			Directory.Delete(_phone & ".media", True)
+		End Try
+	End Sub
+
+	<Fact>
+	Public Sub WithoutAStandInPhonePUCoreStartsAndReportsNoDevice()
+		Environment.SetEnvironmentVariable(PhoneRoot, Nothing)
+		Dim _core As Global.PUCore.PUCore = Global.PUCore.PUCore.Core()
+		Assert.True(_core.SupportsAFCDevices())
+		AddHandler AFCFactory.Factory.DeviceConnected, AddressOf DeviceConnected
+		Try
+			Assert.False(_connected.WaitOne(1500))
+			Assert.NotNull(_core.connectediPods())
+		Finally
+			RemoveHandler AFCFactory.Factory.DeviceConnected, AddressOf DeviceConnected
+		End Try
+	End Sub
+
+End Class
