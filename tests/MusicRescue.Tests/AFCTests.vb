@@ -11,6 +11,7 @@ Public Class AFCTests
 
 	Private Const PhoneRoot As String = "MUSICRESCUE_PHONE_ROOT"
 	Private ReadOnly _connected As New ManualResetEvent(False)
+	Private ReadOnly _disconnected As New ManualResetEvent(False)
 	Private _device As IntPtr
 
 	Private Sub DeviceConnected(ByRef sender As Object, ByVal args As ConnectEventArgs)
@@ -45,6 +46,7 @@ Public Class AFCTests
 		Dim _phone As String = MakePhone()
 		MobileDevice.Initialise()
 		AddHandler AFCFactory.Factory.DeviceConnected, AddressOf DeviceConnected
+		KNFoundation.KNNotificationCentre.SharedCentre().AddObserverForNotificationName(Sub(n) _disconnected.Set(), "AFCFactory_AFCDeviceWasDisconnected")
 		Environment.SetEnvironmentVariable(PhoneRoot, _phone)
 		Try
 			Assert.True(_connected.WaitOne(10000), "The stand-in phone was not reported.")
@@ -71,8 +73,13 @@ Public Class AFCTests
 			' A library that is not SQLite, with no older library beside it, fails the device's load.
 			File.WriteAllText(Path.Combine(_phone, "iTunes_Control", "iTunes", "MediaLibrary.sqlitedb"), "not a database")
 			Assert.Equal("Could not read database.", Assert.ThrowsAny(Of Exception)(Function() New AFCiPod(_ref)).Message)
-		Finally
+
 			Environment.SetEnvironmentVariable(PhoneRoot, Nothing)
+			Assert.True(_disconnected.WaitOne(10000), "The stand-in phone's leaving was not reported.")
+		Finally
+			' No notification may still be on its way when the test run ends.
+			Environment.SetEnvironmentVariable(PhoneRoot, Nothing)
+			_disconnected.WaitOne(2000)
 			RemoveHandler AFCFactory.Factory.DeviceConnected, AddressOf DeviceConnected
 			Directory.Delete(_phone, True)
 			Directory.Delete(_phone & ".media", True)
