@@ -144,7 +144,8 @@ Public Class VideoWindow
 
     Public Sub ForceClose()
         _forceClose = True
-        Me.Close()
+        ' Posted: under Mono the tool window's own close button still uses the window after Close returns.
+        Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close))
     End Sub
 
 #Region "Display and hide the overlay window"

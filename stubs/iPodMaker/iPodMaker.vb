@@ -5,8 +5,8 @@
 
 ''' <summary>
 ''' Usage: iPodMaker TARGET [name=NAME] [model=xA446] [serial=SERIAL] [playlist=NAME] [smart=GENRE]
-''' "FILE|Title|Artist|Album|Genre[|playlist][|podcast]" ...
-''' A podcast item's album is its show. smart= adds a smart playlist "Genre contains GENRE".
+''' "FILE|Title|Artist|Album|Genre[|playlist][|podcast][|video]" ...
+''' A podcast item's album is its show; a video item has the media type of a video (2). smart= adds a smart playlist "Genre contains GENRE".
 ''' </summary>
 Public Class iPodMaker
 
@@ -21,11 +21,13 @@ Public Class iPodMaker
 		Public Genre As String
 		Public InPlaylist As Boolean
 		Public IsPodcast As Boolean
+		''' <summary>The iTunesDB media type; 0 gives audio, or podcast for a podcast item.</summary>
+		Public MediaType As Integer
 	End Class
 
 	Public Shared Function Main(ByVal args() As String) As Integer
 		If args.Length < 2 Then
-			Console.Error.WriteLine("usage: iPodMaker TARGET [name=NAME] [model=xA446] [serial=SERIAL] [playlist=NAME] [smart=GENRE] ""FILE|Title|Artist|Album|Genre[|playlist][|podcast]"" ...")
+			Console.Error.WriteLine("usage: iPodMaker TARGET [name=NAME] [model=xA446] [serial=SERIAL] [playlist=NAME] [smart=GENRE] ""FILE|Title|Artist|Album|Genre[|playlist][|podcast][|video]"" ...")
 			Return 2
 		End If
 		Dim _options As New Dictionary(Of String, String) From {{"name", "Stand-in iPod"}, {"model", "xA446"}, {"serial", "8K7000STAND"}, {"playlist", "Stand-in Playlist"}, {"smart", Nothing}}
@@ -34,7 +36,7 @@ Public Class iPodMaker
 			If _arg.Contains("|") Then
 				Dim _parts() As String = (_arg & "||||").Split("|"c)
 				_items.Add(New Item With {.File = _parts(0), .Title = _parts(1), .Artist = _parts(2), .Album = _parts(3), .Genre = _parts(4),
-					.InPlaylist = _parts.Skip(5).Contains("playlist"), .IsPodcast = _parts.Skip(5).Contains("podcast")})
+					.InPlaylist = _parts.Skip(5).Contains("playlist"), .IsPodcast = _parts.Skip(5).Contains("podcast"), .MediaType = If(_parts.Skip(5).Contains("video"), 2, 0)})
 			ElseIf _arg.Contains("=") Then
 				_options(_arg.Substring(0, _arg.IndexOf("="c))) = _arg.Substring(_arg.IndexOf("="c) + 1)
 			End If
@@ -69,7 +71,7 @@ Public Class iPodMaker
 			Dim _strings As Byte() = Join(Text(1, _item.Title), Text(2, ":iPod_Control:Music:" & _folder & ":" & _fileName), Text(3, _item.Album),
 				Text(4, _item.Artist), Text(5, _item.Genre), Text(6, _kind))
 			_tracks.Add(Rec("mhit", &H184, -1, _strings, 12, 6, 16, 100 + _index, 20, 1, 32, _now, 36, CInt(New FileInfo(_item.File).Length),
-				44, 1, 48, 1, 104, _now, 112, _baseID + _index, 140, _now, 167, CByte(If(_item.IsPodcast, 1, 0)), 208, If(_item.IsPodcast, 4, 1)))
+				44, 1, 48, 1, 104, _now, 112, _baseID + _index, 140, _now, 167, CByte(If(_item.IsPodcast, 1, 0)), 208, If(_item.MediaType <> 0, _item.MediaType, If(_item.IsPodcast, 4, 1))))
 		Next
 		Dim _all As New List(Of Integer)
 		For _index As Integer = 0 To items.Count - 1
