@@ -325,20 +325,7 @@ Partial Public Class iPod
                 ParsePlaylistList(db, _set + I32(db, _set + 4), ChunkEnd(db, _set, "mhsd", _dbEnd), _type = mhsdTypePodcastList, _hasPodcastList, _byID)
             End If
         Next
-        ' Without podcast groups, episodes are gathered into one podcast per album (show).
-        If _podcasts.Count = 0 Then
-            Dim _shows As New Dictionary(Of String, Podcast)
-            For Each _track As Track In _tracks
-                If (_track.MediaType And Track.MediaTypes.Podcast) <> 0 Then
-                    Dim _show As String = If(String.IsNullOrEmpty(_track.Album), "Podcasts", _track.Album)
-                    If Not _shows.ContainsKey(_show) Then
-                        _shows(_show) = New Podcast With {.Name = _show, .ID = _shows.Count + 1}
-                        _podcasts.Add(_shows(_show))
-                    End If
-                    _shows(_show).addTrack(_track)
-                End If
-            Next
-        End If
+        If _podcasts.Count = 0 Then GroupPodcastsByAlbum()
     End Sub
 
     ''' <summary>

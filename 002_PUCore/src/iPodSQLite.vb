@@ -253,8 +253,8 @@ Partial Public Class iPod
     End Sub
 
     ''' <summary>
-    ''' The SQLite libraries keep no podcast groups, so the episodes are gathered into one Podcast
-    ''' per show (album).
+    ''' For a library without podcast groups (the SQLite ones, an iTunesDB without them): the
+    ''' episodes are gathered into one Podcast per show (album).
     ''' </summary>
     Private Sub GroupPodcastsByAlbum()
         Dim _shows As New Dictionary(Of String, Podcast)

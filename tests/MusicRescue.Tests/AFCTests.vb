@@ -44,12 +44,14 @@ Public Class AFCTests
 	<Fact>
 	Public Sub StandInPhoneIsFoundAndItsLibraryReadThroughAFC()
 		Dim _phone As String = MakePhone()
-		MobileDevice.Initialise()
+		' PUCore subscribes first, so it has listed the phone when this test hears of it.
+		Dim _core As Global.PUCore.PUCore = Global.PUCore.PUCore.Core()
 		AddHandler AFCFactory.Factory.DeviceConnected, AddressOf DeviceConnected
 		KNFoundation.KNNotificationCentre.SharedCentre().AddObserverForNotificationName(Sub(n) _disconnected.Set(), "AFCFactory_AFCDeviceWasDisconnected")
 		Environment.SetEnvironmentVariable(PhoneRoot, _phone)
 		Try
 			Assert.True(_connected.WaitOne(10000), "The stand-in phone was not reported.")
+			Assert.Contains(_core.connectediPods(), Function(r) TypeOf r Is AFCiPodReference AndAlso r.SerialNumber = "STANDIN0001")
 			Dim _ref As New AFCiPodReference(New AFCDevice(_device))
 			Assert.Equal("STANDIN0001", _ref.SerialNumber)
 			Dim _iPhone As New AFCiPod(_ref)
