@@ -1,0 +1,57 @@
+Imports System.Drawing
+Imports System.Linq
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports MusicRescue
+
+<Collection("Preferences")>
+Public Class SmallWindowsTests
+
+	' The search field's Designer loads its image list from the resources; its icons are blank
+	' placeholders, so no pixel of them shows.
+	<Fact>
+	Public Sub SearchFieldLoadsItsBlankIcons()
+		Using _form As New Form, _field As New KNSearchfield
+			_form.Controls.Add(_field)
+			_form.Show()
+			Dim _icon As Bitmap = DirectCast(DirectCast(_field.Controls.Find("pbMagnifyingGlass", True)(0), PictureBox).Image, Bitmap)
+			Assert.Equal(New Size(16, 16), _icon.Size)
+			Assert.All(Enumerable.Range(0, 256), Sub(i) Assert.Equal(0, CInt(_icon.GetPixel(i Mod 16, i \ 16).A)))
+		End Using
+	End Sub
+
+	' Diagnostics' Extract iTunes Databases, with the device picked in its list and the folder
+	' named in the save dialog, copies the device's iTunesDB unchanged.
+	<Fact>
+	Public Sub ExtractediTunesDBIsTheDevicesByteForByte()
+		Dim _root As String = Path.Combine(Path.GetTempPath(), "mr-diag-" & Guid.NewGuid().ToString("N")) & Path.DirectorySeparatorChar
+		iPodMaker.Make(_root, New iPodMaker.Item() {}, "Diagnosed iPod")
+		Dim _folder As String = Environment.CurrentDirectory
+		Environment.CurrentDirectory = _root
+		Using _window As New DiagnosticsWindow, _timer As New Timer With {.Interval = 100}
+			_window.Show()
+			GetType(DiagnosticsWindow).GetField("_DiagnosticiPods", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(_window, {New PUCore.iPodReference(_root)})
+			Dim _list As ComboBox = DirectCast(_window.Controls.Find("cmbiPods", True)(0), ComboBox)
+			_list.Items.Clear()
+			_list.Items.Add("Diagnosed iPod")
+			_list.SelectedIndex = 0
+			AddHandler _timer.Tick, Sub()
+										For Each _dialog As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) f.Text = "Save iTunes Database As...").ToList()
+											AllButtons(_dialog).First(Function(b) b.Text = "Save").PerformClick()
+										Next
+									End Sub
+			_timer.Start()
+			DirectCast(_window.Controls.Find("btnExtractiTunes", True)(0), Button).PerformClick()
+			DirectCast(_window.Controls.Find("btnContinue", True)(0), Button).PerformClick()
+		End Using
+		Environment.CurrentDirectory = _folder
+
+		Assert.Equal(File.ReadAllBytes(_root & "iPod_Control/iTunes/iTunesDB"), File.ReadAllBytes(_root & "iTunes Database from Diagnosed iPod/iTunesDB"))
+		Directory.Delete(_root, True)
+	End Sub
+
+	Private Shared Function AllButtons(ByVal parent As Control) As IEnumerable(Of Button)
+		Return parent.Controls.Cast(Of Control).SelectMany(Function(c) If(TypeOf c Is Button, {DirectCast(c, Button)}, AllButtons(c)))
+	End Function
+
+End Class
