@@ -82,6 +82,8 @@ Partial Public Class KNStartupChooseiPod
             If Me.iPodListView.Items.Count > 0 And Me.iPodListView.SelectedIndices.Count = 0 Then
                 Me.iPodListView.SelectedIndices.Add(0)
             End If
+            ' Mono raises no SelectedIndexChanged when Clear drops the selected device.
+            If Me.iPodListView.Items.Count = 0 Then iPodListView_SelectedIndexChanged(Me.iPodListView, EventArgs.Empty)
 
             ' Three icons fit per row, e.g. 4 devices need 2 rows. No devices give 0 rows, which
             ' shows the no-device hints.
@@ -179,7 +181,7 @@ Partial Public Class KNStartupChooseiPod
             End If
             btnOpen.Enabled = _selectediPodReference IsNot Nothing
             btnQuickRecover.Enabled = btnOpen.Enabled
-            Me.iPodListView.Invoke(New FocusDelegate(AddressOf Me.iPodListView.Focus))
+            If Me.iPodListView.IsHandleCreated Then Me.iPodListView.Invoke(New FocusDelegate(AddressOf Me.iPodListView.Focus))
             Me.iPodListView.Invalidate()
         End If
     End Sub

@@ -13,6 +13,8 @@ Public Class MainWindowController
 	Private _iPodProfile As Profile
 	Private _documentNotificationCentre As New KNControls.KNNotificationCentre
 	Private _mainWindow As MainWindow
+	Private WithEvents _core As PUCore.PUCore
+	Private _disconnected As Boolean
 
 	Public Sub New(ByVal _iPod As PUCore.iPod, ByVal _dataProviders As DataProvider())
 		Me._iPod = _iPod
@@ -49,6 +51,10 @@ Public Class MainWindowController
 		_mainWindow.CreateDocument(_iPod, _dataProviders)
 		_mainWindow.Show()
 		_mainWindow.SourceList.SetSelectedRow(1)
+		' Opening stopped the device polling; without device notifications (off Windows) polling is
+		' what notices the device going away.
+		_core = PUCore.PUCore.Core()
+		_core.BeginCheckingForNewiPods()
 
 		If _iPodProfile.iPodType = PUCore.PUCoreConstants.iPodType.kiPodTypeUnknown AndAlso Preferences.SharedInstance().GetBool(PreferenceKeys.StartupWarnIfiPodTypeUnknown) Then
 			Dim _unknownWindow As New UnknowniPodTypeWindow(_iPodProfile)
@@ -58,7 +64,28 @@ Public Class MainWindowController
 		End If
 	End Sub
 
+	''' <summary>
+	''' When the open device is no longer listed, the disconnected window waits for it; closing that
+	''' window closes the main window.
+	''' </summary>
+	Private Sub Core_iPodsChanged() Handles _core.iPodsChanged
+		If _mainWindow.InvokeRequired Then
+			_mainWindow.BeginInvoke(New MethodInvoker(AddressOf Core_iPodsChanged))
+		ElseIf Not _disconnected AndAlso Not Array.Exists(_core.connectediPods(), Function(r) r.SerialNumber = _iPod.SerialNumber) Then
+			_disconnected = True
+			Dim _window As New DisconnectedWindow
+			If _window.ShowDialog(_iPod, _mainWindow) <> DialogResult.OK Then
+				' Gone, so closing writes no roaming profile to it.
+				_iPodProfile.iPodIsConnected = False
+				_mainWindow.Close()
+			End If
+			_window.Dispose()
+			_disconnected = False
+		End If
+	End Sub
+
 	Public Sub CloseMainWindow()
+		_core = Nothing
 		' Written while still connected, so the profile keeps the track statuses and the roaming copy.
 		ProfilesController.SharedInstance().UpdateProfile(_iPodProfile)
 		ProfilesController.SharedInstance().Write()
@@ -200,8 +227,8 @@ Public Class MainWindowController
 	End Sub
 
 	''' <summary>
-	''' Asks what to export, then where. The complete list joins every top-level provider's list
-	''' under one header.
+	''' Asks what to export, then where. The complete list joins every top-level provider's list,
+	''' each under its own header (the categories have different columns), a blank line between.
 	''' </summary>
 	Public Sub exportTracks(ByVal sender As DataProvider) Implements DataProviderDelegate.exportTracks
 		Dim _exportWindow As New ExportTrackListWindow
@@ -220,11 +247,8 @@ Public Class MainWindowController
 				Dim _partFile As String = System.IO.Path.GetTempFileName()
 				For Each _provider As DataProvider In _dataProviders
 					_provider.ExportTrackList(_partFile, False)
-					Dim _partLines As String() = System.IO.File.ReadAllLines(_partFile)
-					' Each part starts with the same header line; it is kept once.
-					For i As Integer = CInt(IIf(_lines.Count = 0, 0, 1)) To _partLines.Length - 1
-						_lines.Add(_partLines(i))
-					Next
+					If _lines.Count > 0 Then _lines.Add("")
+					_lines.AddRange(System.IO.File.ReadAllLines(_partFile))
 				Next
 				System.IO.File.Delete(_partFile)
 				System.IO.File.WriteAllLines(_saveDialog.FileName, _lines.ToArray())

@@ -33,7 +33,7 @@ Public Class iPodInfoWindow
     End Sub
 
     Private Sub iPodProfileChangedListener(ByRef notification As KNControls.KNNotification)
-        If (Not (Me._iPod.SerialNumber Is Nothing)) Or (Not (Me._iPod.SerialNumber Is String.Empty) AndAlso UCase(CType(notification.Properties.Item("SerialNumber"), String)).Equals(UCase(Me._iPod.SerialNumber))) Then
+        If (Not (Me._iPod.SerialNumber Is Nothing)) AndAlso (Not (Me._iPod.SerialNumber Is String.Empty) AndAlso notification.Properties.ContainsKey("SerialNumber") AndAlso UCase(CType(notification.Properties.Item("SerialNumber"), String)).Equals(UCase(Me._iPod.SerialNumber))) Then
             Me.PopulateiPodDetails()
         End If
     End Sub

@@ -69,7 +69,7 @@ Public Class iPodMaker
 			Dim _strings As Byte() = Join(Text(1, _item.Title), Text(2, ":iPod_Control:Music:" & _folder & ":" & _fileName), Text(3, _item.Album),
 				Text(4, _item.Artist), Text(5, _item.Genre), Text(6, _kind))
 			_tracks.Add(Rec("mhit", &H184, -1, _strings, 12, 6, 16, 100 + _index, 20, 1, 32, _now, 36, CInt(New FileInfo(_item.File).Length),
-				44, 1, 48, 1, 104, _now, 112, _baseID + _index, 140, _now, 167, CByte(If(_item.IsPodcast, 1, 0)), 208, If(_item.IsPodcast, 4, 1)))
+				40, Mp3Length(_item.File), 44, 1, 48, 1, 104, _now, 112, _baseID + _index, 140, _now, 167, CByte(If(_item.IsPodcast, 1, 0)), 208, If(_item.IsPodcast, 4, 1)))
 		Next
 		Dim _all As New List(Of Integer)
 		For _index As Integer = 0 To items.Count - 1
@@ -128,6 +128,20 @@ Public Class iPodMaker
 		Dim _value As Byte() = Encoding.BigEndianUnicode.GetBytes(genre)
 		Dim _rules As Byte() = Join(Encoding.ASCII.GetBytes("SLst"), BE(0), BE(1), BE(0), New Byte(119) {}, BE(8), BE(&H1000002), New Byte(43) {}, BE(_value.Length), _value)
 		Return Join(Rec("mhod", &H18, -1, Join(New Byte() {1, 1}, New Byte(69) {}), 12, 50), Rec("mhod", &H18, -1, _rules, 12, 51))
+	End Function
+
+	''' <summary>
+	''' The play time in ms of an MPEG-1 Layer III file from its first frame's bit rate (constant bit rate
+	''' assumed, after any ID3v2 tag); 0 when the file does not start with such a frame.
+	''' </summary>
+	Private Shared Function Mp3Length(ByVal file As String) As Integer
+		Dim _data As Byte() = IO.File.ReadAllBytes(file)
+		Dim _start As Integer = 0
+		If _data.Length > 10 AndAlso Encoding.ASCII.GetString(_data, 0, 3) = "ID3" Then _start = 10 + (CInt(_data(6)) << 21 Or CInt(_data(7)) << 14 Or CInt(_data(8)) << 7 Or _data(9))
+		If _data.Length < _start + 4 OrElse _data(_start) <> &HFF OrElse (_data(_start + 1) And &HFE) <> &HFA Then Return 0
+		Dim _kbps As Integer = {0, 32, 40, 48, 56, 64, 80, 96, 112, 128, 160, 192, 224, 256, 320, 0}(_data(_start + 2) >> 4)
+		If _kbps = 0 Then Return 0
+		Return CInt(CLng(_data.Length - _start) * 8 \ _kbps)
 	End Function
 
 	''' <summary>
