@@ -293,7 +293,7 @@ Public Class PUCore
         Next
         Dim removals As ArrayList = New ArrayList
         For Each ref As iPodReference In Me.iPodRefs
-            If TypeOf ref Is AFCiPodReference OrElse System.IO.Directory.Exists(ref.Location) Then
+            If TypeOf ref Is AFCiPodReference OrElse iPodExistsAtDrive(ref.Location) Then
                 'Do nothing
             Else
                 removals.Add(ref)

@@ -91,6 +91,7 @@ Public Class PreferencesTests
 			_window.Show()
 			DirectCast(_window.Controls.Find("btnDelPrefFile", True)(0), Button).PerformClick()
 			DirectCast(_window.Controls.Find("btnContinue", True)(0), Button).PerformClick()
+			SmallWindowsTests.StopListening(_window)
 		End Using
 
 		Assert.True(Preferences.SharedInstance().GetBool(PreferenceKeys.GeneralIgnoreThe))

@@ -43,6 +43,7 @@ Public Class SmallWindowsTests
 			_timer.Start()
 			DirectCast(_window.Controls.Find("btnExtractiTunes", True)(0), Button).PerformClick()
 			DirectCast(_window.Controls.Find("btnContinue", True)(0), Button).PerformClick()
+			StopListening(_window)
 		End Using
 		Environment.CurrentDirectory = _folder
 
@@ -53,5 +54,13 @@ Public Class SmallWindowsTests
 	Private Shared Function AllButtons(ByVal parent As Control) As IEnumerable(Of Button)
 		Return parent.Controls.Cast(Of Control).SelectMany(Function(c) If(TypeOf c Is Button, {DirectCast(c, Button)}, AllButtons(c)))
 	End Function
+
+	''' <summary>
+	''' A closed window stays subscribed to the shared PUCore's events through its WithEvents field;
+	''' clearing the field lets later device events pass it by.
+	''' </summary>
+	Friend Shared Sub StopListening(ByVal _window As DiagnosticsWindow)
+		GetType(DiagnosticsWindow).GetProperty("_PUCore", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(_window, Nothing)
+	End Sub
 
 End Class
