@@ -168,6 +168,7 @@ Public Class PresetEditorWindow
     End Sub
 
     Private Sub PresetEditorWindow_FormClosed(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+        SortingPresetsController.SharedInstance.Write()
         ' The owner is enabled again on close whatever its state, and the form then disposes
         ' itself.
         If Me.Owner IsNot Nothing Then

@@ -212,7 +212,7 @@ Public Class Rule
             Case 0 'Is
                 Return CDbl(Me._value(0)) = TrackNumber
             Case 1 'Isnt
-                Return Not Me._value(0).Equals(TrackNumber)
+                Return Not CDbl(Me._value(0)) = TrackNumber
             Case 2 'Is more than
                 Return TrackNumber > CDbl(Me._value(0))
             Case 3 'Is less than
@@ -220,7 +220,8 @@ Public Class Rule
             Case 4 'Is between
                 ' Sorting puts the lower bound first, so the bounds may be entered in either
                 ' order; values 10 and 2 give the inclusive range 2 to 10. The stored array is
-                ' reordered in place, so the saved order changes too.
+                ' replaced by the bounds as numbers, sorted, so the saved order changes too.
+                Me._value = New Object() {CDbl(Me._value(0)), CDbl(Me._value(1))}
                 Array.Sort(Me._value)
                 Return (TrackNumber >= CDbl(Me._value(0)) And TrackNumber <= CDbl(Me._value(1)))
             Case Else
