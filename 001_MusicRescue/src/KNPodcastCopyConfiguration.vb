@@ -6,7 +6,10 @@ Public Class KNPodcastCopyConfiguration
 
 	Public Sub New(ByVal _copyTask As PodcastsCopyTask)
 		MyBase.New(_copyTask)
+		' The longer label keeps its right edge beside the list.
+		Dim _right As Integer = lblCopyTo.Right
 		lblCopyTo.Text = "Copy Podcasts to:"
+		lblCopyTo.Left = _right - lblCopyTo.Width
 		ckboxRecopyTracks.Text = "Copy previously copied episodes"
 		ckboxAddToiTunes.Text = "Add episodes to iTunes"
 	End Sub

@@ -30,6 +30,7 @@ Public Class MainWindowController
 			End If
 		Next
 		_dataSubProviders = _groups.ToArray()
+		KNControls.KNNotificationCentre.DefaultNotificationCentre().AddObserverForNotificationName(AddressOf iTunesLibraryWasScanned, "iTunesXMLController_iTunesXMLWasScanned")
 
 		If Preferences.SharedInstance().GetBool(PreferenceKeys.StartupQueueTracks) Then
 			For Each _provider As DataProvider In _dataProviders
@@ -64,6 +65,7 @@ Public Class MainWindowController
 		ProfilesController.SharedInstance().Write()
 		Preferences.SharedInstance().Write()
 		_iPodProfile.iPodIsConnected = False
+		KNControls.KNNotificationCentre.DefaultNotificationCentre().RemoveObserver(Me)
 
 		For Each _profile As Profile In ProfilesController.SharedInstance().Profiles
 			If _profile.iPodIsConnected Then Exit Sub
@@ -78,6 +80,16 @@ Public Class MainWindowController
 		Next
 		ProfilesController.SharedInstance().UpdateProfile(_iPodProfile)
 		If _mainWindow.SelectedProviderView IsNot Nothing Then CType(_mainWindow.SelectedProviderView, DataProvider).UpdateInterface()
+	End Sub
+
+	''' <summary>
+	''' After each iTunes library scan every track is compared with the library again.
+	''' </summary>
+	Private Sub iTunesLibraryWasScanned(ByRef _notification As KNControls.KNNotification)
+		For Each _track As PUCore.Track In _iPod.Tracks
+			_track.CustomProperty("isIniTunes") = iTunesController.SharedInstance().compareiPodTrack(_track)
+		Next
+		If _mainWindow IsNot Nothing AndAlso _mainWindow.SelectedProviderView IsNot Nothing Then CType(_mainWindow.SelectedProviderView, DataProvider).UpdateInterface()
 	End Sub
 
 	''' <summary>
