@@ -97,7 +97,7 @@ Module Main
 		If _isMRREGKeyLaunch Then
 			mrregController.SharedInstance().ProcessMrregSentence(System.Uri.UnescapeDataString(_sentence), _previousInstanceExists)
 		End If
-		If Not _isMRREGKeyLaunch And Not _previousInstanceExists Then
+		If Not _previousInstanceExists Then
 			Application.Run()
 		End If
 

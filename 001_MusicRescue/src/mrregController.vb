@@ -11,9 +11,14 @@ Public Class mrregController
     Private Shared _sharedInstance As mrregController
 
     ''' <summary>
-    ''' Details from a sentence that arrived while another instance was running; the next start checks them.
+    ''' Details from a sentence that arrived while another instance was running, kept beside the
+    ''' preferences; the next start checks them.
     ''' </summary>
-    Private ReadOnly _savedDetailsPath As String = Path.Combine(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Music Rescue"), "SavedRegistration.txt")
+    Private ReadOnly Property SavedDetailsPath As String
+        Get
+            Return Path.Combine(KNFoundation.KNUserDefaults.DefaultsFolder, "SavedRegistration.txt")
+        End Get
+    End Property
 
     Public Shared Function SharedInstance() As mrregController
         If _sharedInstance Is Nothing Then
@@ -28,12 +33,12 @@ Public Class mrregController
     ''' telling the user whether they were accepted.
     ''' </summary>
     Public Sub CheckForSavedRegistrationDetails()
-        If Not File.Exists(_savedDetailsPath) Then Return
+        If Not File.Exists(SavedDetailsPath) Then Return
 
         Dim _lines As String()
         Try
-            _lines = File.ReadAllLines(_savedDetailsPath)
-            File.Delete(_savedDetailsPath)
+            _lines = File.ReadAllLines(SavedDetailsPath)
+            File.Delete(SavedDetailsPath)
         Catch ex As IOException
             ' Left for the next start.
             Return
@@ -44,7 +49,7 @@ Public Class mrregController
     ''' <summary>
     ''' The running instance would overwrite this start's preferences when it writes its own, so with
     ''' another instance running the details are saved for the next start. Otherwise they are registered
-    ''' now; Main has already opened the startup window and leaves the message loop to this start.
+    ''' now, and Main then runs the startup window it has opened.
     ''' </summary>
     Public Sub ProcessMrregSentence(ByVal _sentence As String, ByVal _previousInstanceExists As Boolean)
         Dim _name As String = Nothing
@@ -53,14 +58,12 @@ Public Class mrregController
         If Not ParseSentence(_sentence, _name, _key) Then
             ShowMessage("The registration details could not be read.", "The registration link is incomplete. Enter your name and license key exactly as received in your order confirmation using the registration window instead.", TaskDialog.MessageType.Exclamation)
         ElseIf _previousInstanceExists Then
-            Directory.CreateDirectory(Path.GetDirectoryName(_savedDetailsPath))
-            File.WriteAllLines(_savedDetailsPath, New String() {_name, _key})
+            Directory.CreateDirectory(Path.GetDirectoryName(SavedDetailsPath))
+            File.WriteAllLines(SavedDetailsPath, New String() {_name, _key})
             ShowMessage("Music Rescue is already running.", "The registration details for " & _name & " have been saved. Quit Music Rescue and start it again to complete the registration.", TaskDialog.MessageType.Information)
         Else
             Register(_name, _key)
         End If
-
-        If Not _previousInstanceExists Then Application.Run()
     End Sub
 
     Private Function ParseSentence(ByVal _sentence As String, ByRef _name As String, ByRef _key As String) As Boolean
