@@ -125,6 +125,7 @@ Partial Class CopyLogsWindow
         Me.Name = "CopyLogsWindow"
         Me.ShowIcon = False
         Me.ShowInTaskbar = False
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.Manual
         Me.Text = "Copy Logs"
         Me.pnlLog.ResumeLayout(False)
         Me.pnlButtons.ResumeLayout(False)

@@ -60,6 +60,7 @@ Partial Class KNQRCopying
         '
         Me.pnlProgress.Dock = System.Windows.Forms.DockStyle.Fill
         Me.pnlProgress.Name = "pnlProgress"
+        Me.pnlProgress.Padding = New System.Windows.Forms.Padding(20, 0, 20, 0)
         Me.pnlProgress.TabIndex = 1
         '
         'pnlCancel

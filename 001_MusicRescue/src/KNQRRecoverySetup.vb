@@ -1,6 +1,7 @@
 ''' <summary>
 ''' The Quick Recover page that chooses which copy tasks run. It is ready when at least one task
-''' is ticked and every ticked task is ready to copy, as CopyConfigWindow judges.
+''' is ticked and every ticked task is ready to copy, as CopyConfigWindow judges. Choose... sets one
+''' folder as every task's destination; each task's own page can still change it.
 ''' </summary>
 Public Class KNQRRecoverySetup
 	Implements QuickRecoverView
@@ -15,6 +16,23 @@ Public Class KNQRRecoverySetup
 		For Each _task As CopyTask In _copyTasks
 			clbTasks.Items.Add(_task.Name() & " - " & _task.Status(), _task.ShouldCopy())
 		Next
+	End Sub
+
+	Private Sub btnChoose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnChoose.Click
+		If FolderBrowserDialog1.ShowDialog() = DialogResult.OK Then CopyEverythingTo(FolderBrowserDialog1.SelectedPath)
+	End Sub
+
+	Public Sub CopyEverythingTo(ByVal _path As String)
+		Dim _destination As New CopyDestination(New IO.DirectoryInfo(_path).Name, _path, True, True, True)
+		For _i As Integer = 0 To _copyTasks.Length - 1
+			Dim _shouldCopy As Boolean = _copyTasks(_i).ShouldCopy()
+			_copyTasks(_i).SelectedCopyDestination = _destination
+			' Replacing an item clears its tick, so the task's choice is put back.
+			clbTasks.Items(_i) = _copyTasks(_i).Name() & " - " & _copyTasks(_i).Status()
+			clbTasks.SetItemChecked(_i, _shouldCopy)
+		Next
+		lblDestination.Text = "Copy everything to: " & _path
+		RaiseEvent ReadyChanged(IsReady())
 	End Sub
 
 	Public Function IsReady() As Boolean

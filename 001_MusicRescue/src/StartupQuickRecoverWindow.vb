@@ -108,6 +108,11 @@ Public Class StartupQuickRecoverWindow
         End If
     End Sub
 
+    Private Sub StartupQuickRecoverWindow_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
+        ' A closed window stops listening, or the next device change would reach its disposed list.
+        _PUCore = Nothing
+    End Sub
+
 #End Region
 
 #Region "Cancel Clicked"

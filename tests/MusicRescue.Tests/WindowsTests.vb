@@ -2,7 +2,15 @@ Imports System.Linq
 Imports System.Windows.Forms
 Imports MusicRescue
 
+' A modal dialog disables every other open form under Mono, so test classes that show forms must
+' not run side by side.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 Public Class WindowsTests
+
+	Public Sub New()
+		KNFoundation.KNUserDefaults.DefaultsFolder = Path.Combine(Path.GetTempPath(), "mr-windows-defaults")
+	End Sub
 
 	' The Startup pane saves each choice at once, and the iTunes controller then reads the library
 	' file chosen by hand.
@@ -50,7 +58,58 @@ Public Class WindowsTests
 		Directory.Delete(_root, True)
 	End Sub
 
-	Private Shared Sub WaitFor(ByVal done As Func(Of Boolean))
+	' A model the library does not know, opened from the start window, opens the unknown-type window
+	' over the new main window (the licence reminder before it is closed too).
+	<Fact>
+	Public Sub UnknownModelOpensTheUnknownTypeWindow()
+		Dim _root As String = LayOutiPod("xZ999", "8K7000ODD", "One")
+		Dim _shown As Boolean = False
+		Dim _closer As New Timer With {.Interval = 50}
+		AddHandler _closer.Tick, Sub()
+									 For Each _form As Form In Application.OpenForms.OfType(Of Form)().ToArray()
+										 If TypeOf _form Is UnknowniPodTypeWindow Then _shown = True
+										 If TypeOf _form Is UnknowniPodTypeWindow OrElse TypeOf _form Is CopyingRegisterWindow Then _form.Close()
+									 Next
+								 End Sub
+		_closer.Start()
+		Dim _window As New StartupQuickRecoverWindow
+		_window.Show()
+		ChooseiPod(_window, _root, "btnOpen")
+		WaitFor(Function() _shown)
+		_closer.Dispose()
+
+		Assert.True(_shown)
+		' Left connected, the profile would be written back to the deleted folder by the next test.
+		ProfilesController.SharedInstance().ProfileForSerialNumber("8K7000ODD").iPodIsConnected = False
+		For Each _main As MainWindow In Application.OpenForms.OfType(Of MainWindow)().ToArray()
+			_main.Dispose()
+		Next
+		Directory.Delete(_root, True)
+	End Sub
+
+	''' <summary>
+	''' Lays out a stand-in iPod with one track per title in a new temporary folder, whose Defaults
+	''' subfolder then holds the preferences and profiles, and returns its root.
+	''' </summary>
+	Friend Shared Function LayOutiPod(ByVal model As String, ByVal serial As String, ByVal ParamArray titles() As String) As String
+		Dim _root As String = Path.Combine(Path.GetTempPath(), "mr-ipod-" & Guid.NewGuid().ToString("N")) & Path.DirectorySeparatorChar
+		KNFoundation.KNUserDefaults.DefaultsFolder = _root & "Defaults"
+		Directory.CreateDirectory(_root)
+		File.WriteAllBytes(_root & "in.mp3", New Byte(999) {})
+		iPodMaker.Make(_root, titles.Select(Function(t) New iPodMaker.Item With {.Title = t, .Artist = "Artist " & t, .Album = "Album", .Genre = "Rock", .File = _root & "in.mp3"}).ToList(), "Test iPod", model, serial)
+		Return _root
+	End Function
+
+	''' <summary>
+	''' Lists only the iPod at root in the start window's chooser and clicks the named button.
+	''' </summary>
+	Friend Shared Sub ChooseiPod(ByVal _window As StartupQuickRecoverWindow, ByVal root As String, ByVal button As String)
+		Dim _chooser As KNStartupChooseiPod = CType(_window.Controls.Find("KnStartupChooseiPod1", True)(0), KNStartupChooseiPod)
+		_chooser.iPodReferences = {New PUCore.iPodReference(root)}
+		CType(_chooser.Controls.Find(button, True)(0), Button).PerformClick()
+	End Sub
+
+	Friend Shared Sub WaitFor(ByVal done As Func(Of Boolean))
 		Dim _until As DateTime = DateTime.Now.AddSeconds(20)
 		Do Until done() OrElse DateTime.Now > _until
 			Application.DoEvents()

@@ -1,0 +1,51 @@
+Imports System.Linq
+Imports System.Windows.Forms
+Imports MusicRescue
+
+Public Class QuickRecoverTests
+
+	' From the start window's Quick Recover button the wizard walks the welcome page, the media
+	' choice (Next held back while nothing is ticked), the music page and back, the summary, copies
+	' every queued track into the chosen folder and shows the result.
+	<Fact>
+	Public Sub QuickRecoverCopiesEverythingQueuedIntoTheChosenFolder()
+		Dim _root As String = WindowsTests.LayOutiPod("xA446", "8K7000QRTEST", "One", "Two")
+		Dim _destination As String = Directory.CreateDirectory(_root & "Copies").FullName
+
+		Dim _window As New StartupQuickRecoverWindow
+		_window.Show()
+		WindowsTests.ChooseiPod(_window, _root, "btnQuickRecover")
+		WindowsTests.WaitFor(Function() _window.Controls.OfType(Of KNQRBase)().Any())
+		Dim _base As KNQRBase = _window.Controls.OfType(Of KNQRBase)().Single()
+		Dim _next As Button = CType(_base.Controls.Find("btnNext", True)(0), Button)
+		Dim _back As Button = CType(_base.Controls.Find("btnBack", True)(0), Button)
+		Assert.IsType(Of KNQRWelcome)(_base.DisplayedView)
+		' The controller leaves only the left strip beside the wizard.
+		Assert.Equal({"pnlLeft", "KNQRBase"}, _window.Controls.Cast(Of Control)().Select(Function(c) c.Name).OrderByDescending(Function(n) n))
+
+		_next.PerformClick()
+		Dim _setup As KNQRRecoverySetup = CType(_base.DisplayedView, KNQRRecoverySetup)
+		Dim _tasks As CheckedListBox = CType(_setup.Controls.Find("clbTasks", True)(0), CheckedListBox)
+		_tasks.SetItemChecked(0, False)
+		Assert.False(_next.Enabled)
+		_tasks.SetItemChecked(0, True)
+		_setup.CopyEverythingTo(_destination)
+		Assert.True(_next.Enabled)
+
+		_next.PerformClick()
+		Assert.IsType(Of KNMusicCopyConfiguration)(_base.DisplayedView)
+		_back.PerformClick()
+		Assert.Same(_setup, _base.DisplayedView)
+		_next.PerformClick()
+		_next.PerformClick()
+		Assert.IsType(Of KNQRSummary)(_base.DisplayedView)
+		_next.PerformClick()
+		WindowsTests.WaitFor(Function() TypeOf _base.DisplayedView Is KNQRCopyComplete)
+		Assert.Equal("Recovery Complete", CType(_base.DisplayedView, QuickRecoverView).Title)
+		_window.Close()
+
+		Assert.Equal(2, Directory.GetFiles(_destination, "*.mp3", SearchOption.AllDirectories).Length)
+		Directory.Delete(_root, True)
+	End Sub
+
+End Class
