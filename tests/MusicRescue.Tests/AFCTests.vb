@@ -10,14 +10,7 @@ Imports PUCore
 Public Class AFCTests
 
 	Private Const PhoneRoot As String = "MUSICRESCUE_PHONE_ROOT"
-	Private ReadOnly _connected As New ManualResetEvent(False)
 	Private ReadOnly _disconnected As New ManualResetEvent(False)
-	Private _device As IntPtr
-
-	Private Sub DeviceConnected(ByRef sender As Object, ByVal args As ConnectEventArgs)
-		_device = args.Device
-		_connected.Set()
-	End Sub
 
 	''' <summary>
 	''' A stand-in phone laid out by stubs/MobileDevice/makephone.sh; each media file holds its name.
@@ -44,16 +37,18 @@ Public Class AFCTests
 	<Fact>
 	Public Sub StandInPhoneIsFoundAndItsLibraryReadThroughAFC()
 		Dim _phone As String = MakePhone()
-		' PUCore subscribes first, so it has listed the phone when this test hears of it.
 		Dim _core As Global.PUCore.PUCore = Global.PUCore.PUCore.Core()
-		AddHandler AFCFactory.Factory.DeviceConnected, AddressOf DeviceConnected
 		KNFoundation.KNNotificationCentre.SharedCentre().AddObserverForNotificationName(Sub(n) _disconnected.Set(), "AFCFactory_AFCDeviceWasDisconnected")
 		Environment.SetEnvironmentVariable(PhoneRoot, _phone)
 		Try
-			Assert.True(_connected.WaitOne(10000), "The stand-in phone was not reported.")
-			Assert.Contains(_core.connectediPods(), Function(r) TypeOf r Is AFCiPodReference AndAlso r.SerialNumber = "STANDIN0001")
-			Dim _ref As New AFCiPodReference(New AFCDevice(_device))
-			Assert.Equal("STANDIN0001", _ref.SerialNumber)
+			' PUCore lists the phone as soon as the device library reports it.
+			Dim _ref As AFCiPodReference = Nothing
+			Dim _until As DateTime = DateTime.Now.AddSeconds(10)
+			Do While _ref Is Nothing AndAlso DateTime.Now < _until
+				Thread.Sleep(50)
+				_ref = _core.connectediPods().OfType(Of AFCiPodReference)().FirstOrDefault(Function(r) r.SerialNumber = "STANDIN0001")
+			Loop
+			Assert.True(_ref IsNot Nothing, "The stand-in phone was not reported.")
 			Dim _iPhone As New AFCiPod(_ref)
 			Assert.Equal(PUCoreConstants.iPodType.kiPodTypeiPhone, _iPhone.Type)
 			Assert.Equal({"Difference Engine", "Episode 1", "Opening", "Second Song"}, _iPhone.Tracks.Select(Function(t) t.Title).OrderBy(Function(t) t))
@@ -82,7 +77,6 @@ Public Class AFCTests
 			' No notification may still be on its way when the test run ends.
 			Environment.SetEnvironmentVariable(PhoneRoot, Nothing)
 			_disconnected.WaitOne(2000)
-			RemoveHandler AFCFactory.Factory.DeviceConnected, AddressOf DeviceConnected
 			Directory.Delete(_phone, True)
 			Directory.Delete(_phone & ".media", True)
 		End Try
@@ -93,13 +87,9 @@ Public Class AFCTests
 		Environment.SetEnvironmentVariable(PhoneRoot, Nothing)
 		Dim _core As Global.PUCore.PUCore = Global.PUCore.PUCore.Core()
 		Assert.True(_core.SupportsAFCDevices())
-		AddHandler AFCFactory.Factory.DeviceConnected, AddressOf DeviceConnected
-		Try
-			Assert.False(_connected.WaitOne(1500))
-			Assert.NotNull(_core.connectediPods())
-		Finally
-			RemoveHandler AFCFactory.Factory.DeviceConnected, AddressOf DeviceConnected
-		End Try
+		Dim _phones As Integer = _core.connectediPods().OfType(Of AFCiPodReference)().Count()
+		Thread.Sleep(1500)
+		Assert.Equal(_phones, _core.connectediPods().OfType(Of AFCiPodReference)().Count())
 	End Sub
 
 End Class

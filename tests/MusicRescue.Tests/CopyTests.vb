@@ -52,6 +52,10 @@ Public Class CopyTests
 		Dim _podcasts As New KNPodcastProviderView(_iPod.Podcasts)
 		Dim _controller As New MainWindowController(_iPod, New DataProvider() {_music, _podcasts})
 		Dim _tasks As CopyTask() = {DirectCast(_music, DataCopier).createTask(), DirectCast(_podcasts, DataCopier).createTask()}
+		' Ticked as in the settings pages; an earlier choice is kept in the preferences.
+		For Each _task As CopyTaskWithiTunes In _tasks
+			_task.ShouldAddToiTunes = True
+		Next
 		Dim _log As CopyLog = RunCopy(_iPod, _tasks)
 
 		Dim _songA As String = Path.Combine(_copies, "Artist A", "Album A", "01 - Song A.mp3")

@@ -43,6 +43,8 @@ Public Class QuickRecoverTests
 		WindowsTests.WaitFor(Function() TypeOf _base.DisplayedView Is KNQRCopyComplete)
 		Assert.Equal("Recovery Complete", CType(_base.DisplayedView, QuickRecoverView).Title)
 		_window.Close()
+		' Closed before Done, so the profile is still marked connected to a device about to go.
+		ProfilesController.SharedInstance().ProfileForSerialNumber("8K7000QRTEST").iPodIsConnected = False
 
 		Assert.Equal(2, Directory.GetFiles(_destination, "*.mp3", SearchOption.AllDirectories).Length)
 		Directory.Delete(_root, True)
