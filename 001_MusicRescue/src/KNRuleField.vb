@@ -203,6 +203,9 @@ Public Class KNRuleField
 
             Case Rule.RuleKey.kBitRate, Rule.RuleKey.kFileSize, Rule.RuleKey.kPlayCount, Rule.RuleKey.kRating, Rule.RuleKey.kTrackNumber, Rule.RuleKey.kYear
                 NumberModifier()
+                ' An empty number is 0, as the boxes make it when they lose the focus.
+                txt1.Text = "0"
+                txt2.Text = "0"
 
             Case Rule.RuleKey.kCompilation
                 BooleanModifier()

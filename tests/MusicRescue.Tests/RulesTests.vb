@@ -55,6 +55,16 @@ Public Class RulesTests
 		Assert.Equal({"Song A", "Song B", "Song D"}, Queued(_tracks))
 	End Sub
 
+	' A number key picked in a rule field and applied without a value typed is "0", as the field
+	' makes an empty number, so the rule is "year is 0", not a failed comparison.
+	<Fact>
+	Public Sub NumberRuleLeftEmptyInTheFieldIsZero()
+		Using _field As New KNRuleField
+			DirectCast(_field.Controls.Find("cmbKey", True)(0), Windows.Forms.ComboBox).SelectedIndex = Rule.RuleKey.kYear
+			Assert.Equal({"Song A", "Song B", "Song C", "Song D"}, Matching(StandInTracks(), _field.Rule))
+		End Using
+	End Sub
+
 	' String rules ignore case unless asked; an empty value is compared as the empty string, so
 	' "contains" and "begins with" match every track and "is" none.
 	<Fact>
