@@ -2,10 +2,6 @@ Imports System.Linq
 Imports System.Windows.Forms
 Imports MusicRescue
 
-' A modal dialog disables every other open form under Mono, so test classes that show forms must
-' not run side by side.
-<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
-
 Public Class WindowsTests
 
 	Public Sub New()
