@@ -3,11 +3,11 @@
 ''' </summary>
 Public Class KNCreatingiPod
 
-	Public Sub New(ByVal _name As String, ByVal _type As PUCore.PUCoreConstants.iPodType)
-		InitializeComponent()
-		pbiPod.Image = iPodUtils.ImageForiPod(Me.GetType, _type, iPodUtils.ImageSize.Large128px)
-		lblOpening.Text = "Opening """ & _name & """..."
-		KnProgressWheel1.Visible = True
-	End Sub
+    Public Sub New(ByVal _name As String, ByVal _type As PUCore.PUCoreConstants.iPodType)
+        InitializeComponent()
+        pbiPod.Image = iPodUtils.ImageForiPod(Me.GetType, _type, iPodUtils.ImageSize.Large128px)
+        lblOpening.Text = "Opening """ & _name & """..."
+        KnProgressWheel1.Visible = True
+    End Sub
 
 End Class
