@@ -95,19 +95,4 @@ Public Class RegistrationController
         Return False
     End Function
 
-    ''' <summary>
-    ''' Registers an order from the store window as it arrives. Stops at the first licence that
-    ''' registers, so later items in the same order are never tried; tells the user when none does.
-    ''' </summary>
-    Public Function AttemptOrderRegistration(ByVal _order As FsprgEmbeddedStore.Model.Order) As Boolean
-        For Each _item As FsprgEmbeddedStore.Model.OrderItem In _order.OrderItems
-            If AttemptRegistration(_item.License.FirstLicenseCode, _item.License.LicenseName, False) Then Return True
-        Next
-
-        Dim _td As New TaskDialog
-        _td.ShowDialog("The license from your order could not be registered.", "Enter your name and license key exactly as received in your order confirmation in the registration window. Please visit our support site at http://support.vendor.example/ for assistance.", TaskDialog.Buttons.OneButton, TaskDialog.MessageType.Exclamation, True, "&OK", "&OK", "&OK", "&OK", False, "&Remember choice", False, "Music Rescue")
-        _td.Dispose()
-        Return False
-    End Function
-
 End Class

@@ -269,7 +269,7 @@ Public Class StartupQuickRecoverWindow
                 End If
                 Select Case _track.MediaType
 
-                    Case Track.MediaTypes.Video, Track.MediaTypes.TVShow, Track.MediaTypes.SharedTVShow, Track.MediaTypes.MusicVideo
+                    Case Track.MediaTypes.Video, Track.MediaTypes.TVShow, Track.MediaTypes.Movie, Track.MediaTypes.MusicVideo
                         ' The arrays start empty with UBound -1. Each match grows them by one, so
                         ' the first match lands at index 0.
                         ReDim Preserve _videoTracks(UBound(_videoTracks) + 1)

@@ -94,7 +94,13 @@ Partial Public Class StoreWindow
     End Sub
 
     Private Sub OrderDidComplete(sender As Object, e As DidReceiveOrderEventArgs) Handles storeController.DidReceiveOrder
-        RegistrationController.SharedInstance.AttemptOrderRegistration(e.Order)
+        For Each anItem In e.Order.OrderItems
+            Dim didRegister As Boolean = RegistrationController.SharedInstance.AttemptRegistration(anItem.License.FirstLicenseCode, anItem.License.LicenseName, False)
+
+            ' Stops at the first licence that registers, so later items in the same order are
+            ' never tried.
+            If didRegister Then Exit For
+        Next anItem
         ' The window closes after an order whether or not any code registered.
         Me.Close()
     End Sub

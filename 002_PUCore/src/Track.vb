@@ -7,13 +7,15 @@ Public Class Track
 
     ''' <summary>
     ''' The media-type bit flags of the iTunesDB (mhit offset 208), valued as the
-    ''' PUCoreConstants.MediaType* constants. VideoPodcast is Video Or Podcast, SharedTVShow is
+    ''' PUCoreConstants.MediaType* constants. Movie is Video's value (2), the one a movie has in
+    ''' the iTunesDB and the SQLite libraries. VideoPodcast is Video Or Podcast, SharedTVShow is
     ''' MusicVideo Or TVShow.
     ''' </summary>
     Public Enum MediaTypes As Integer
         Unknown = PUCoreConstants.MediaTypeUnknown
         Audio = PUCoreConstants.MediaTypeAudio
         Video = PUCoreConstants.MediaType5G
+        Movie = PUCoreConstants.MediaType5G
         Podcast = PUCoreConstants.MediaTypePodcast
         VideoPodcast = PUCoreConstants.MediaType5GPodcast
         Audiobook = PUCoreConstants.MediaTypeAudiobook
@@ -82,9 +84,7 @@ Public Class Track
     ''' </summary>
     Public Property SampleRate As Integer
     Public Property Compilation As Boolean
-    Public Property DateAdded As Date
     Public Property LastModified As Date
-    Public Property LastPlayed As Date
     ''' <summary>
     ''' The release date a podcast episode shows.
     ''' </summary>

@@ -1,6 +1,5 @@
 ' Stand-in for the embedded-store library's Controller (FsprgEmbeddedStore.dll): it loads the store page in the
-' window's WPF browser and says when it has loaded. It never reports an order by itself: DidReceiveOrder is raised
-' only by ReceiveOrder, which a caller (a test) gives its own order.
+' window's WPF browser and says when it has loaded. It never reports an order: DidReceiveOrder is never raised.
 Imports System.Windows.Controls
 Imports System.Windows.Navigation
 
@@ -48,11 +47,6 @@ Public Class Controller
 		If Not _loadingStore Then Return
 		_loadingStore = False
 		RaiseEvent DidLoadStore(Me, EventArgs.Empty)
-	End Sub
-
-	''' <summary>Reports the given order as received. Nothing in the stand-in calls this.</summary>
-	Public Sub ReceiveOrder(ByVal order As Model.Order)
-		RaiseEvent DidReceiveOrder(Me, New DidReceiveOrderEventArgs(order))
 	End Sub
 
 End Class

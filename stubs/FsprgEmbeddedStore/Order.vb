@@ -1,5 +1,5 @@
 ' Stand-in for the embedded-store library's order model (FsprgEmbeddedStore.Model in FsprgEmbeddedStore.dll): an
-' order's items and each item's licence. Only a caller's own order is ever made.
+' order's items and each item's licence. The stand-in's Controller never makes one.
 
 Namespace Model
 

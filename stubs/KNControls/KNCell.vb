@@ -90,7 +90,7 @@ Public Class KNCell
 	''' <summary>
 	''' The frame the cell was last drawn in, in the parent control's client coordinates.
 	''' </summary>
-	Public ReadOnly Property LastDrawnFrame() As Rectangle
+	Friend ReadOnly Property LastDrawnFrame() As Rectangle
 		Get
 			Return _lastFrame
 		End Get

@@ -1,5 +1,5 @@
 ' Stand-in (replacement written for this repository) for the maker's KNControls.KNNotificationCentre,
-' KNNotification and KNNotificationDelegate: named notifications posted by a sender with a property
+' KNNotification and KNNotificationDelegate: named notifications posted with a property
 ' dictionary, delivered to every observer of that name on the same centre.
 
 Public Delegate Sub KNNotificationDelegate(ByRef notification As KNNotification)
@@ -47,7 +47,7 @@ Public Class KNNotificationCentre
 			Next
 		End SyncLock
 		For Each _handler As KNNotificationDelegate In _handlers
-			Dim _notification As New KNNotification(name, sender, properties)
+			Dim _notification As New KNNotification(name, properties)
 			_handler(_notification)
 		Next
 	End Sub
@@ -57,24 +57,16 @@ End Class
 Public Class KNNotification
 
 	Private ReadOnly _name As String
-	Private ReadOnly _sender As Object
 	Private ReadOnly _properties As Dictionary(Of String, Object)
 
-	Public Sub New(ByVal name As String, ByVal sender As Object, ByVal properties As Dictionary(Of String, Object))
+	Public Sub New(ByVal name As String, ByVal properties As Dictionary(Of String, Object))
 		_name = name
-		_sender = sender
 		_properties = If(properties, New Dictionary(Of String, Object))
 	End Sub
 
 	Public ReadOnly Property Name() As String
 		Get
 			Return _name
-		End Get
-	End Property
-
-	Public ReadOnly Property Sender() As Object
-		Get
-			Return _sender
 		End Get
 	End Property
 

@@ -69,7 +69,7 @@
 		End Set
 	End Property
 
-	Public ReadOnly Property DisplayName() As String
+	Private ReadOnly Property DisplayName() As String
 		Get
 			Select Case _type
 				Case TokenType.AlbumArtist : Return "Album Artist"

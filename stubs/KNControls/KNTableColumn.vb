@@ -35,7 +35,7 @@ Public Class KNTableColumn
 		End Get
 	End Property
 
-	Public ReadOnly Property HeaderCell() As KNHeaderCell
+	Friend ReadOnly Property HeaderCell() As KNHeaderCell
 		Get
 			Return _headerCell
 		End Get

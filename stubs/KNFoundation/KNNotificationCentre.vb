@@ -25,7 +25,7 @@ Public Class KNNotificationCentre
 	''' Calls every observer of name at once, on the posting thread, in the order they were added.
 	''' </summary>
 	Public Sub PostNotificationWithNameAndProperties(ByVal name As String, ByVal sender As Object, ByVal properties As Dictionary(Of String, Object))
-		Dim _notification As New KNNotification(name, sender, properties)
+		Dim _notification As New KNNotification(name, properties)
 		Dim _handlers As New List(Of KNNotificationHandler)
 		SyncLock _observers
 			For Each _observer As KeyValuePair(Of String, KNNotificationHandler) In _observers
@@ -42,24 +42,16 @@ End Class
 Public Class KNNotification
 
 	Private ReadOnly _name As String
-	Private ReadOnly _sender As Object
 	Private ReadOnly _properties As Dictionary(Of String, Object)
 
-	Public Sub New(ByVal name As String, ByVal sender As Object, ByVal properties As Dictionary(Of String, Object))
+	Public Sub New(ByVal name As String, ByVal properties As Dictionary(Of String, Object))
 		_name = name
-		_sender = sender
 		_properties = If(properties, New Dictionary(Of String, Object))
 	End Sub
 
 	Public ReadOnly Property Name As String
 		Get
 			Return _name
-		End Get
-	End Property
-
-	Public ReadOnly Property Sender As Object
-		Get
-			Return _sender
 		End Get
 	End Property
 

@@ -1,6 +1,7 @@
 -- Stand-in: the iOS 5 media library (MediaLibrary.sqlitedb) of a stand-in iPhone, with only the
 -- tables and columns PUCore's loader reads: three songs by different artists, a podcast episode,
 -- the hidden library playlist naming the phone and one playlist. Dates: seconds from 2001-01-01.
+-- Each item's file_size is the parameter @size<item_pid>, which makephone.sh sets to its file's size.
 CREATE TABLE item (item_pid INTEGER PRIMARY KEY, media_type INTEGER, item_artist_pid INTEGER, album_pid INTEGER, album_artist_pid INTEGER, composer_pid INTEGER, genre_id INTEGER, disc_number INTEGER, track_number INTEGER, location_kind_id INTEGER, base_location_id INTEGER);
 CREATE TABLE item_extra (item_pid INTEGER PRIMARY KEY, title TEXT, disc_count INTEGER, track_count INTEGER, artwork_cache_id INTEGER, location_type INTEGER, location TEXT, date_created INTEGER, file_size INTEGER, file_type INTEGER, media_kind INTEGER, date_modified INTEGER, year INTEGER, is_user_disabled INTEGER, exclude_from_shuffle INTEGER, total_time_ms INTEGER, bpm INTEGER, comment TEXT, grouping TEXT, description TEXT, description_long TEXT, is_compilation INTEGER, copyright TEXT, is_podcast INTEGER, audio_format INTEGER, sample_rate INTEGER, season_number INTEGER, bit_rate INTEGER, eq_preset TEXT, start_time_ms INTEGER, stop_time_ms INTEGER, relative_volume INTEGER, sort_title TEXT);
 CREATE TABLE item_stats (item_pid INTEGER PRIMARY KEY, date_played INTEGER, play_count_user INTEGER, play_count_recent INTEGER, user_rating INTEGER);
@@ -25,10 +26,10 @@ INSERT INTO item VALUES
  (101, 8, 1, 1, 1, 1, 1, 1, 1, 1, 1), (102, 8, 1, 1, 1, 1, 1, 1, 2, 1, 1),
  (103, 8, 2, 2, 2, NULL, 2, 1, 1, 1, 2), (104, 2, 3, 3, NULL, NULL, 3, 1, 1, 1, 2);
 INSERT INTO item_extra (item_pid, title, disc_count, track_count, location, date_created, file_size, media_kind, date_modified, year, total_time_ms, bpm, is_compilation, is_podcast, sample_rate, bit_rate) VALUES
- (101, 'Opening', 1, 2, 'ABCD.mp3', 350000000, 14, 1, 350000000, 2011, 185000, 120, 0, 0, 44100, 128),
- (102, 'Second Song', 1, 2, 'EFGH.mp3', 350000000, 14, 1, 350000000, 2011, 201000, 96, 0, 0, 44100, 128),
- (103, 'Difference Engine', 1, 1, 'IJKL.mp3', 350000000, 14, 1, 350000000, 1843, 240000, 0, 0, 0, 44100, 192),
- (104, 'Episode 1', 1, 1, 'MNOP.mp3', 350000000, 14, 4, 350000000, 2012, 1800000, 0, 0, 1, 44100, 64);
+ (101, 'Opening', 1, 2, 'ABCD.mp3', 350000000, @size101, 1, 350000000, 2011, 185000, 120, 0, 0, 44100, 128),
+ (102, 'Second Song', 1, 2, 'EFGH.mp3', 350000000, @size102, 1, 350000000, 2011, 201000, 96, 0, 0, 44100, 128),
+ (103, 'Difference Engine', 1, 1, 'IJKL.mp3', 350000000, @size103, 1, 350000000, 1843, 240000, 0, 0, 0, 44100, 192),
+ (104, 'Episode 1', 1, 1, 'MNOP.mp3', 350000000, @size104, 4, 350000000, 2012, 1800000, 0, 0, 1, 44100, 64);
 INSERT INTO item_stats VALUES (101, 351000000, 3, 1, 80), (102, NULL, 0, 0, 0), (103, 351000000, 7, 2, 100), (104, NULL, 0, 0, 0);
 INSERT INTO container (container_pid, distinguished_kind, name, parent_pid, is_hidden, play_order) VALUES
  (1, 0, 'Stand-in iPhone', 0, 1, 0), (2, 0, 'Road Trip', 0, 0, 0);

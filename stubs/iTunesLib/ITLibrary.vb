@@ -4,8 +4,7 @@
 Imports System.Globalization
 Imports System.Runtime.InteropServices
 Imports System.Text
-Imports System.Xml
-Imports System.Xml.Linq
+Imports KNFoundation
 
 Friend Class ITLibrary
 	Implements IITSourceCollection, IITSource, IITPlaylistCollection
@@ -56,7 +55,7 @@ Friend Class ITLibrary
 			{"iTunes Library XML Location:1", Encoding.Unicode.GetBytes(_library.XMLPath)},
 			{"Music Folder Location:11345", Encoding.Unicode.GetBytes(_library.MediaFolder)}}
 		Dim _prefs As New Dictionary(Of String, Object) From {{"User Preferences", _userPreferences}}
-		WritePlist(Path.Combine(_prefsFolder, "iTunesPrefs.xml"), Sub(writer As XmlWriter) PlistElement(_prefs).WriteTo(writer))
+		WritePlist(Path.Combine(_prefsFolder, "iTunesPrefs.xml"), _prefs)
 		Return _library
 	End Function
 
@@ -68,10 +67,7 @@ Friend Class ITLibrary
 #Region "Reading and writing"
 
 	Private Sub Load()
-		Dim _root As Dictionary(Of String, Object)
-		Using _reader As XmlReader = XmlReader.Create(XMLPath, New XmlReaderSettings With {.DtdProcessing = DtdProcessing.Ignore, .XmlResolver = Nothing})
-			_root = DirectCast(ReadPlist(XDocument.Load(_reader).Root.Elements().First()), Dictionary(Of String, Object))
-		End Using
+		Dim _root As Dictionary(Of String, Object) = DirectCast(KNPropertyListSerialization.PropertyListWithData(File.ReadAllBytes(XMLPath)), Dictionary(Of String, Object))
 		Dim _byID As New Dictionary(Of Integer, ITTrack)
 		For Each _values As Dictionary(Of String, Object) In DirectCast(_root("Tracks"), Dictionary(Of String, Object)).Values
 			Dim _track As New ITTrack(Me, _values)
@@ -79,7 +75,7 @@ Friend Class ITLibrary
 			_byID(_track.ID) = _track
 			_nextID = Math.Max(_nextID, _track.ID + 1)
 		Next
-		For Each _values As Dictionary(Of String, Object) In DirectCast(_root("Playlists"), List(Of Object))
+		For Each _values As Dictionary(Of String, Object) In DirectCast(_root("Playlists"), ArrayList)
 			Dim _id As Integer = CInt(_values("Playlist ID"))
 			_nextID = Math.Max(_nextID, _id + 1)
 			If _values.ContainsKey("Master") Then
@@ -88,7 +84,7 @@ Friend Class ITLibrary
 			End If
 			Dim _playlist As New ITUserPlaylist(Me, CStr(_values("Name")), _id, If(_values.ContainsKey("Distinguished Kind"), CInt(_values("Distinguished Kind")), 0))
 			If _values.ContainsKey("Playlist Items") Then
-				For Each _item As Dictionary(Of String, Object) In DirectCast(_values("Playlist Items"), List(Of Object))
+				For Each _item As Dictionary(Of String, Object) In DirectCast(_values("Playlist Items"), ArrayList)
 					_playlist.Items.Add(_byID(CInt(_item("Track ID"))))
 				Next
 			End If
@@ -97,84 +93,24 @@ Friend Class ITLibrary
 	End Sub
 
 	''' <summary>
-	''' Writes the library XML (each track's part is kept from its last change); a failed write is raised as the
-	''' COM error a busy iTunes gives.
+	''' Writes the library XML; a failed write is raised as the COM error a busy iTunes gives.
 	''' </summary>
 	Friend Sub Save()
-		Dim _head As New Dictionary(Of String, Object) From {
-			{"Major Version", 1}, {"Minor Version", 1}, {"Music Folder", New Uri(MediaFolder & Path.DirectorySeparatorChar).AbsoluteUri}}
-		WritePlist(XMLPath, Sub(writer As XmlWriter)
-								writer.WriteStartElement("dict")
-								For Each _entry As KeyValuePair(Of String, Object) In _head
-									writer.WriteElementString("key", _entry.Key)
-									PlistElement(_entry.Value).WriteTo(writer)
-								Next
-								writer.WriteElementString("key", "Tracks")
-								writer.WriteStartElement("dict")
-								For Each _track As ITTrack In Tracks
-									writer.WriteElementString("key", _track.ID.ToString(CultureInfo.InvariantCulture))
-									writer.WriteRaw(_track.Xml)
-								Next
-								writer.WriteEndElement()
-								writer.WriteElementString("key", "Playlists")
-								PlistElement(Playlists.Select(Function(p) CObj(p.ToPlist())).ToList()).WriteTo(writer)
-								writer.WriteEndElement()
-							End Sub)
+		WritePlist(XMLPath, New Dictionary(Of String, Object) From {
+			{"Major Version", 1}, {"Minor Version", 1}, {"Music Folder", New Uri(MediaFolder & Path.DirectorySeparatorChar).AbsoluteUri},
+			{"Tracks", Tracks.ToDictionary(Function(t) t.ID.ToString(CultureInfo.InvariantCulture), Function(t) CObj(t.Values))},
+			{"Playlists", Playlists.Select(Function(p) p.ToPlist()).ToList()}})
 	End Sub
 
-	Private Shared Sub WritePlist(ByVal filePath As String, ByVal writeRoot As Action(Of XmlWriter))
+	Private Shared Sub WritePlist(ByVal filePath As String, ByVal plist As Dictionary(Of String, Object))
 		Try
-			Using _writer As XmlWriter = XmlWriter.Create(filePath & ".tmp", New XmlWriterSettings With {.Encoding = New UTF8Encoding(False), .Indent = True, .IndentChars = vbTab})
-				_writer.WriteStartDocument()
-				_writer.WriteDocType("plist", "-//Apple Computer//DTD PLIST 1.0//EN", "http://www.apple.com/DTDs/PropertyList-1.0.dtd", Nothing)
-				_writer.WriteStartElement("plist")
-				_writer.WriteAttributeString("version", "1.0")
-				writeRoot(_writer)
-				_writer.WriteEndElement()
-			End Using
+			File.WriteAllBytes(filePath & ".tmp", KNPropertyListSerialization.DataWithPropertyList(plist))
 			If File.Exists(filePath) Then File.Delete(filePath)
 			File.Move(filePath & ".tmp", filePath)
 		Catch ex As Exception When TypeOf ex Is IOException OrElse TypeOf ex Is UnauthorizedAccessException
 			Throw New COMException("iTunes could not write " & filePath & ": " & ex.Message, &H80004005)
 		End Try
 	End Sub
-
-	Friend Shared Function PlistElement(ByVal value As Object) As XElement
-		If TypeOf value Is String Then Return New XElement("string", value)
-		If TypeOf value Is Boolean Then Return New XElement(If(CBool(value), "true", "false"))
-		If TypeOf value Is Date Then Return New XElement("date", CDate(value).ToUniversalTime().ToString("yyyy-MM-dd'T'HH:mm:ss'Z'", CultureInfo.InvariantCulture))
-		If TypeOf value Is Byte() Then Return New XElement("data", Convert.ToBase64String(DirectCast(value, Byte())))
-		If TypeOf value Is Dictionary(Of String, Object) Then
-			Return New XElement("dict", DirectCast(value, Dictionary(Of String, Object)).Select(Function(e) {New XElement("key", e.Key), PlistElement(e.Value)}))
-		End If
-		If TypeOf value Is IEnumerable(Of Object) Then Return New XElement("array", DirectCast(value, IEnumerable(Of Object)).Select(AddressOf PlistElement))
-		Return New XElement("integer", Convert.ToInt64(value).ToString(CultureInfo.InvariantCulture))
-	End Function
-
-	Private Shared Function ReadPlist(ByVal element As XElement) As Object
-		Select Case element.Name.LocalName
-			Case "dict"
-				Dim _dict As New Dictionary(Of String, Object)
-				Dim _children As List(Of XElement) = element.Elements().ToList()
-				For _i As Integer = 0 To _children.Count - 2 Step 2
-					_dict(_children(_i).Value) = ReadPlist(_children(_i + 1))
-				Next
-				Return _dict
-			Case "array"
-				Return element.Elements().Select(AddressOf ReadPlist).ToList()
-			Case "integer"
-				Dim _long As Long = Long.Parse(element.Value, CultureInfo.InvariantCulture)
-				If _long >= Integer.MinValue AndAlso _long <= Integer.MaxValue Then Return CInt(_long)
-				Return _long
-			Case "true", "false"
-				Return element.Name.LocalName = "true"
-			Case "date"
-				Return Date.Parse(element.Value, CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal).ToLocalTime()
-			Case "data"
-				Return Convert.FromBase64String(element.Value)
-		End Select
-		Return element.Value
-	End Function
 
 #End Region
 

@@ -6,7 +6,6 @@ Friend Class ITTrack
 
 	Private ReadOnly _library As ITLibrary
 	Friend ReadOnly Values As Dictionary(Of String, Object)
-	Private _xml As String
 
 	Friend Sub New(ByVal library As ITLibrary, ByVal values As Dictionary(Of String, Object))
 		_library = library
@@ -34,14 +33,6 @@ Friend Class ITTrack
 		End Get
 	End Property
 
-	''' <summary>The track's dict in the library XML, made again after a change.</summary>
-	Friend ReadOnly Property Xml As String
-		Get
-			If _xml Is Nothing Then _xml = ITLibrary.PlistElement(Values).ToString(System.Xml.Linq.SaveOptions.DisableFormatting)
-			Return _xml
-		End Get
-	End Property
-
 	Private Function GetValue(ByVal key As String, ByVal empty As Object) As Object
 		If Values.ContainsKey(key) Then Return Values(key)
 		Return empty
@@ -55,7 +46,6 @@ Friend Class ITTrack
 		If _isEmpty AndAlso Not Values.ContainsKey(key) Then Return
 		If Not _isEmpty AndAlso Values.ContainsKey(key) AndAlso Values(key).Equals(value) Then Return
 		If _isEmpty Then Values.Remove(key) Else Values(key) = value
-		_xml = Nothing
 		_library.Save()
 	End Sub
 

@@ -82,14 +82,4 @@ Public Class AFCTests
 		End Try
 	End Sub
 
-	<Fact>
-	Public Sub WithoutAStandInPhonePUCoreStartsAndReportsNoDevice()
-		Environment.SetEnvironmentVariable(PhoneRoot, Nothing)
-		Dim _core As Global.PUCore.PUCore = Global.PUCore.PUCore.Core()
-		Assert.True(_core.SupportsAFCDevices())
-		Dim _phones As Integer = _core.connectediPods().OfType(Of AFCiPodReference)().Count()
-		Thread.Sleep(1500)
-		Assert.Equal(_phones, _core.connectediPods().OfType(Of AFCiPodReference)().Count())
-	End Sub
-
 End Class

@@ -74,7 +74,7 @@ Public Class CopyTests
 	' replaced.
 	<Fact>
 	Public Sub FolderAndFileNamesComeFromTheSortingPreset()
-		Dim _iPod As iPod = LayOut(Song("Why?", "AC/DC", "Live", False))
+		Dim _iPod As iPod = LayOut(Song("Song A?", "Artist A/B", "Album A", False))
 		Dim _preset As New SortingPreset("Genre\Artist - Title")
 		_preset.SetFolderDescriptor(0, New ArrayList From {New KNSortingPresetToken(KNSortingPresetToken.TokenType.genre, 0)})
 		_preset.FileNameDescriptor = New ArrayList From {New KNSortingPresetToken(KNSortingPresetToken.TokenType.artist, 0), " - ",
@@ -84,7 +84,7 @@ Public Class CopyTests
 		RunCopy(_iPod, {_task})
 		SortingPresetsController.SharedInstance().RemovePreset(_preset)
 
-		Assert.Equal({Path.Combine(_copies, "Rock", "AC-DC - Why.mp3")}, Directory.GetFiles(_copies, "*", SearchOption.AllDirectories))
+		Assert.Equal({Path.Combine(_copies, "Rock", "Artist A-B - Song A.mp3")}, Directory.GetFiles(_copies, "*", SearchOption.AllDirectories))
 	End Sub
 
 	' A track copied before is skipped unless previously copied tracks are copied again; then the

@@ -1,7 +1,6 @@
 Imports System.Linq
 Imports System.Windows.Forms
 Imports MusicRescue
-Imports FsprgEmbeddedStore.Model
 
 ' Runs alone, so that no other test's window or message is taken for one of these.
 <CollectionDefinition("Registration", DisableParallelization:=True)>
@@ -67,16 +66,6 @@ Public Class RegistrationTests
 		_timer.Dispose()
 		Assert.Equal("Music Rescue isn't free!", _reminder)
 		Directory.Delete(_root, True)
-	End Sub
-
-	' The store window hands each order it receives to RegistrationController.AttemptOrderRegistration.
-	<Fact>
-	Public Sub StoreOrderWhoseCodeDoesNotFitIsReportedAndNotRegistered()
-		Dim _order As New Order({New OrderItem(New License("Jane Doe", kWrongKey)), New OrderItem(New License("Jane Doe", "1A2B"))})
-		Dim _registered As Boolean = True
-		Assert.Equal({"The license from your order could not be registered."}, Answered(Sub() _registered = RegistrationController.SharedInstance().AttemptOrderRegistration(_order)))
-		Assert.False(_registered)
-		Assert.False(RegistrationController.SharedInstance().IsLocallyRegistered())
 	End Sub
 
 	' Runs the action while a timer reads and answers each message this thread shows.

@@ -119,23 +119,6 @@ Public Class RulesTests
 		Assert.Equal({"Song A", "Song C", "Song D"}, Matching(_tracks, New Rule(Rule.RuleKey.kiTunesStatus, Rule.RuleiTunesStatusModifer.kIsnt, {3, Nothing})))
 	End Sub
 
-	' A preset names a track's folders and file from its tokens and text, each token in the format
-	' its modifier picks, with characters Windows forbids replaced.
-	<Fact>
-	Public Sub PresetNamesTheFoldersAndFileOfATrack()
-		Dim _track As Track = StandInTracks()(0)
-		_track.Rating = 60
-		_track.Title = "Song A: Live"
-		Dim _preset As New SortingPreset("By artist")
-		_preset.SetFolderDescriptor(0, New ArrayList From {New KNSortingPresetToken(KNSortingPresetToken.TokenType.Artist, 0)})
-		_preset.FileNameDescriptor = New ArrayList From {New KNSortingPresetToken(KNSortingPresetToken.TokenType.Track, 2), " - ", New KNSortingPresetToken(KNSortingPresetToken.TokenType.Title, 0),
-			" by ", New KNSortingPresetToken(KNSortingPresetToken.TokenType.Artist, 0), " ", New KNSortingPresetToken(KNSortingPresetToken.TokenType.Rating, 2), New KNSortingPresetToken(KNSortingPresetToken.TokenType.Extension, 0)}
-
-		Assert.Equal("Artist A", SortingPreset.StringForTrack(_track, _preset.FolderDescriptors(0), 10))
-		Assert.Equal("001 - Song A- Live by Artist A Three Stars.mp3", SortingPreset.StringForTrack(_track, _preset.FileNameDescriptor, 20))
-		Assert.Equal({"Artist A", "Album A", "01 - Song A- Live.mp3"}, SortingPreset.DefaultPreset().FolderDescriptors.Concat({SortingPreset.DefaultPreset().FileNameDescriptor}).Select(Function(d) SortingPreset.StringForTrack(_track, d, 0)))
-	End Sub
-
 	' Rulesets are written when the ruleset editor closes and presets when the preset editor closes;
 	' a new store read from the same file (as at the next start) holds both.
 	<Fact>

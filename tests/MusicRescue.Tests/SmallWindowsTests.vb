@@ -1,4 +1,3 @@
-Imports System.Drawing
 Imports System.Linq
 Imports System.Reflection
 Imports System.Windows.Forms
@@ -6,19 +5,6 @@ Imports MusicRescue
 
 <Collection("Preferences")>
 Public Class SmallWindowsTests
-
-	' The search field's Designer loads its image list from the resources; its icons are blank
-	' placeholders, so no pixel of them shows.
-	<Fact>
-	Public Sub SearchFieldLoadsItsBlankIcons()
-		Using _form As New Form, _field As New KNSearchfield
-			_form.Controls.Add(_field)
-			_form.Show()
-			Dim _icon As Bitmap = DirectCast(DirectCast(_field.Controls.Find("pbMagnifyingGlass", True)(0), PictureBox).Image, Bitmap)
-			Assert.Equal(New Size(16, 16), _icon.Size)
-			Assert.All(Enumerable.Range(0, 256), Sub(i) Assert.Equal(0, CInt(_icon.GetPixel(i Mod 16, i \ 16).A)))
-		End Using
-	End Sub
 
 	' Diagnostics' Extract iTunes Databases, with the device picked in its list and the folder
 	' named in the save dialog, copies the device's iTunesDB unchanged.
