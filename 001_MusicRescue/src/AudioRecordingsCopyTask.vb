@@ -175,6 +175,7 @@ Public Class AudioRecordingsCopyTask
     End Get
     Set(ByVal value As CopyDestination)
       _SelectedCopyDestination = value
+      isReadyChanged(_SelectedCopyDestination IsNot Nothing)
     End Set
   End Property
 

@@ -149,6 +149,7 @@ Public Class AudiobooksCopyTask
         End Get
         Set(ByVal value As CopyDestination)
             Me._SelectedCopyDestination = value
+            Me.isReadyChanged(Me._SelectedCopyDestination IsNot Nothing)
         End Set
     End Property
 

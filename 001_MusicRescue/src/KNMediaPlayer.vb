@@ -456,10 +456,14 @@ Public Class KNMediaPlayer
                 _videoWindow.OverlayRemaining = strRemaining
                 _videoWindow.OverlayProgress = progress
             End If
-            ' Reaching the end advances exactly as the Forward button would, following shuffle and
-            ' repeat-all.
+            ' Reaching the end starts the track again under repeat-one; otherwise it advances
+            ' exactly as the Forward button would, following shuffle and repeat-all.
             If _AXQTControl.Movie.Duration - _AXQTControl.Movie.Time <= 0 Then
-                KnPlayerButtonForward_Click(Nothing, Nothing)
+                If _repeatMode = RepeatMode.kRepeatOne Then
+                    _AXQTControl.Movie.Time = 0
+                Else
+                    KnPlayerButtonForward_Click(Nothing, Nothing)
+                End If
             End If
         End If
     End Sub

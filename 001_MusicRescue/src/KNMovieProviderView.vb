@@ -363,10 +363,10 @@ Public Class KNMovieProviderView
 		KnTableViewMovies.AddColumn(New KNControls.KNTableColumn("time", new KNControls.KNTextCell(), _timeHeader, Nothing) With {.Width=60, .MaximumSize = .Width, .MinimumSize = .Width, .UserResizable = false})
 		Dim _artistHeader As New KNLeopardStyleHeaderCell("Artist", true, true, System.Drawing.StringAlignment.Near)
 		_artistHeader.TextFont = Main._tableViewHeaderFont
-		KnTableViewMovies.AddColumn(New KNControls.KNTableColumn("Artist", new KNControls.KNTextCell(), _artistHeader, Nothing) With {.Width=75, .MinimumSize = .Width, .UserResizable = false})
+		KnTableViewMovies.AddColumn(New KNControls.KNTableColumn("artist", new KNControls.KNTextCell(), _artistHeader, Nothing) With {.Width=75, .MinimumSize = .Width, .UserResizable = false})
 		Dim _albumHeader As New KNLeopardStyleHeaderCell("Album", true, false, System.Drawing.StringAlignment.Near)
 		_albumHeader.TextFont = Main._tableViewHeaderFont
-		KnTableViewMovies.AddColumn(New KNControls.KNTableColumn("description", new KNControls.KNTextCell(), _albumHeader, Nothing) With {.Width=75, .MinimumSize=75})
+		KnTableViewMovies.AddColumn(New KNControls.KNTableColumn("album", new KNControls.KNTextCell(), _albumHeader, Nothing) With {.Width=75, .MinimumSize=75})
 		Dim _iTunesStatusColumn As New KNControls.KNTableColumn("iTunesStatus", new KNImageActionCell(), New KNControls.KNLeopardStyleiTunesHeaderCell(true, true), Nothing)
 		_iTunesStatusColumn.Width = 45
 		_iTunesStatusColumn.MaximumSize = _iTunesStatusColumn.Width
@@ -433,7 +433,7 @@ Public Class KNMovieProviderView
 			KnTableViewMovies.SelectedRows.Clear()
 			Dim _sorter As TrackComparer = Nothing
 			Select Case column.identifier
-				Case "name"
+				Case "title"
 					_sorter = New TrackComparer(TrackComparer.SortKey.Title, suggestedNewSortOrder)
 				Case "time"
 					_sorter = New TrackComparer(TrackComparer.SortKey.Length, suggestedNewSortOrder)

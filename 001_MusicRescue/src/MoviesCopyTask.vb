@@ -168,6 +168,7 @@ Public Class MoviesCopyTask
     Public Property SelectedCopyDestination() As CopyDestination Implements CopyTask.SelectedCopyDestination
         Set(value As CopyDestination)
             _SelectedCopyDestination = value
+            isReadyChanged(_SelectedCopyDestination IsNot Nothing)
         End Set
         Get
             Return Me._SelectedCopyDestination

@@ -195,6 +195,7 @@ Public Class MusicCopyTask : Implements CopyTask, CopyTaskWithiTunes, FileCopier
         End Get
         Set(ByVal value As CopyDestination)
             _SelectedCopyDestination = value
+            isReadyChanged(_SelectedCopyDestination IsNot Nothing)
         End Set
     End Property
 

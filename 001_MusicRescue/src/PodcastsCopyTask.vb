@@ -187,6 +187,7 @@ Public Class PodcastsCopyTask
         End Get
         Set(ByVal value As CopyDestination)
             _SelectedCopyDestination = value
+            isReadyChanged(_SelectedCopyDestination IsNot Nothing)
         End Set
     End Property
 

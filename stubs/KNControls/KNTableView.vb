@@ -51,6 +51,7 @@ Public Class KNTableView
 	Private _rowCount As Integer
 	Private _sortColumn As KNTableColumn
 	Private _sortOrder As SortOrder = SortOrder.None
+	Private _sortPending As Boolean
 	Private _anchorRow As Integer = -1
 	Private _leadRow As Integer = -1
 	Private WithEvents _vScroll As New TableVScrollBar()
@@ -288,11 +289,14 @@ Public Class KNTableView
 	End Function
 
 	''' <summary>
-	''' Marks the column's header with the sort arrow; does not sort.
+	''' Marks the column's header with the sort arrow and has the delegate sort the rows in that
+	''' order, as a header click does; while the data source has no rows, once it has some.
 	''' </summary>
 	Public Sub SetSortColumn(ByVal column As KNTableColumn, ByVal order As SortOrder)
 		_sortColumn = column
 		_sortOrder = If(column Is Nothing, SortOrder.None, order)
+		_sortPending = _sortOrder <> SortOrder.None
+		RefreshRowCount()
 		Invalidate()
 	End Sub
 
@@ -394,6 +398,12 @@ Public Class KNTableView
 			_layoutPending = True
 		End If
 		If _layoutPending Then UpdateScrollBars(Nothing)
+		' The sort SetSortColumn asked for, done through the delegate once there are rows to sort.
+		If _sortPending AndAlso _rowCount > 0 AndAlso TableDelegate IsNot Nothing Then
+			_sortPending = False
+			Dim asked As KNTableColumn = _sortColumn
+			TableDelegate.ColumnHeaderClicked(Me, asked, _sortOrder)
+		End If
 	End Sub
 
 	Private Function CanSelectRow(ByVal row As Integer) As Boolean

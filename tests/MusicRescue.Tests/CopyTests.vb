@@ -119,6 +119,30 @@ Public Class CopyTests
 		Assert.Equal({Path.Combine(_copies, "Artist B", "Album B", "01 - Song B.mp3")}, Directory.GetFiles(_copies, "*", SearchOption.AllDirectories))
 	End Sub
 
+	' File > Begin Copy: each ticked task's folder, chosen or taken away in its settings, enables or
+	' disables Begin Copy at once.
+	<Fact>
+	Public Sub BeginCopyFollowsTheFolderOfEachTickedTask()
+		Dim _iPod As iPod = LayOut(Song("Song A", "Artist A", "Album A", False))
+		Dim _files As CopyableFile() = {New CopyableTrack(_iPod.Tracks(0))}
+		Dim _tasks As CopyTask() = {New MusicCopyTask(_files), New MoviesCopyTask(_files), New PodcastsCopyTask(_files), New AudiobooksCopyTask(_files), New AudioRecordingsCopyTask(_files)}
+		Dim _processor As New CopyProcessor(_iPod, _tasks, New Form)
+		_processor.showCopyConfig()
+		Dim _window As CopyConfigWindow = Application.OpenForms.OfType(Of CopyConfigWindow)().Single()
+		Dim _copy As Control = _window.Controls.Find("btnCopy", True)(0)
+		For Each _task As CopyTask In _tasks
+			_task.ShouldCopy = True
+			_task.SelectedCopyDestination = New CopyDestination("Copies", _copies, True, True, True)
+		Next
+		For Each _task As CopyTask In _tasks
+			_task.SelectedCopyDestination = Nothing
+			Assert.False(_copy.Enabled, _task.Name())
+			_task.SelectedCopyDestination = New CopyDestination("Copies", _copies, True, True, True)
+			Assert.True(_copy.Enabled, _task.Name())
+		Next
+		_window.Close()
+	End Sub
+
 	Private Shared Function Song(ByVal title As String, ByVal artist As String, ByVal album As String, ByVal inPlaylist As Boolean) As iPodMaker.Item
 		Return New iPodMaker.Item With {.Title = title, .Artist = artist, .Album = album, .Genre = "Rock", .InPlaylist = inPlaylist}
 	End Function

@@ -64,6 +64,26 @@ Public Class MainWindowTests
 		Assert.Equal({"One"}, VisibleTitles(_music))
 	End Sub
 
+	' Tracks laid out in no sorted order: the music list opens in artist order and the video list in title
+	' order, each video with its artist and album.
+	<Fact>
+	Public Sub ListsOpenSortedWithEveryColumnFilled()
+		Dim _items As New List(Of iPodMaker.Item) From {
+			New iPodMaker.Item With {.Title = "Late", .Artist = "Zeta", .Album = "Last", .Genre = "Rock"},
+			New iPodMaker.Item With {.Title = "Clip B", .Artist = "Vid Maker", .Album = "Clips", .Genre = "Film", .MediaType = 2},
+			New iPodMaker.Item With {.Title = "Early", .Artist = "Eta", .Album = "Middle", .Genre = "Rock"},
+			New iPodMaker.Item With {.Title = "Clip A", .Artist = "Vid Maker", .Album = "Clips", .Genre = "Film", .MediaType = 2}}
+		_items.ForEach(Sub(i) i.File = _root & "in.mp3")
+		iPodMaker.Make(_root & "unsorted", _items)
+		Dim _unsorted As New iPod(New iPodReference(_root & "unsorted" & Path.DirectorySeparatorChar), Nothing)
+		Assert.Equal({"Early", "Late"}, VisibleTitles(New KNMusicProviderView(_unsorted)))
+		Dim _videos As New KNMovieProviderView(_unsorted.Tracks.Where(Function(t) t.MediaType = Track.MediaTypes.Video).ToArray())
+		Dim _table As KNControls.KNTableView = DirectCast(_videos.Controls.Find("KnTableViewMovies", True)(0), KNControls.KNTableView)
+		Assert.Equal({"Clip A", "Clip B"}, VisibleTitles(_videos))
+		Assert.Equal("Vid Maker", _videos.ObjectForRow(_table, _table.ColumnWithIdentifier("artist"), 0))
+		Assert.Equal("Clips", _videos.ObjectForRow(_table, _table.ColumnWithIdentifier("album"), 0))
+	End Sub
+
 	<Fact>
 	Public Sub SelectAllDeselectAndInvertActOnTheList()
 		Dim _music As New KNMusicProviderView(_iPod)

@@ -8,11 +8,7 @@ Public Class PlaybackTests
 	' goes on, stands while paused, and when the last track ends the player stops at "Nothing Playing".
 	<Fact>
 	Public Sub PostedTrackPlaysPausesAndStopsAtItsEnd()
-		Using _player As KNMediaPlayer = Play(Sub(w As BinaryWriter)
-												   w.Write("RIFF".ToCharArray()) : w.Write(36 + 16000) : w.Write("WAVEfmt ".ToCharArray()) : w.Write(16)
-												   w.Write(CShort(1)) : w.Write(CShort(1)) : w.Write(8000) : w.Write(8000) : w.Write(CShort(1)) : w.Write(CShort(8))
-												   w.Write("data".ToCharArray()) : w.Write(16000) : w.Write(New Byte(15999) {})
-											   End Sub)
+		Using _player As KNMediaPlayer = Play(AddressOf WriteTone)
 			Dim _movie As QTOControlLib.QTMovie = _player.Controls.OfType(Of AxQTOControlLib.AxQTControl)().Single().Movie
 			Dim _position As Control = _player.Controls.Find("lblDuration", True)(0)
 			Assert.Equal("Tone", _player.Controls.Find("lblTitle", True)(0).Text)
@@ -27,6 +23,19 @@ Public Class PlaybackTests
 			WaitFor(Function() _player.Controls.Find("lblNothingPlaying", True)(0).Visible)
 			Assert.Equal(0, _movie.Time)
 			Assert.Equal(0.0F, _movie.Rate)
+		End Using
+	End Sub
+
+	' Under Repeat One, the track played to its end starts again instead of going on.
+	<Fact>
+	Public Sub RepeatOneStartsTheTrackAgainAtItsEnd()
+		Using _player As KNMediaPlayer = Play(AddressOf WriteTone)
+			Dim _movie As QTOControlLib.QTMovie = _player.Controls.OfType(Of AxQTOControlLib.AxQTControl)().Single().Movie
+			_player.RepeatOneClicked()
+			WaitFor(Function() _movie.Time = _movie.Duration)
+			WaitFor(Function() _movie.Time < _movie.Duration)
+			Assert.Equal(1.0F, _movie.Rate)
+			Assert.False(_player.Controls.Find("lblNothingPlaying", True)(0).Visible)
 		End Using
 	End Sub
 
@@ -73,6 +82,13 @@ Public Class PlaybackTests
 		_centre.PostNotificationWithName("DataProvider_PlayMedia", _view, New Dictionary(Of String, Object) From {{"provider", _view}, {"media", New PlayableMediaTrack(_iPod.Tracks(0))}})
 		Return _player
 	End Function
+
+	' Two seconds of silence as an 8-bit, 8000 Hz WAV file.
+	Private Shared Sub WriteTone(ByVal w As BinaryWriter)
+		w.Write("RIFF".ToCharArray()) : w.Write(36 + 16000) : w.Write("WAVEfmt ".ToCharArray()) : w.Write(16)
+		w.Write(CShort(1)) : w.Write(CShort(1)) : w.Write(8000) : w.Write(8000) : w.Write(CShort(1)) : w.Write(CShort(8))
+		w.Write("data".ToCharArray()) : w.Write(16000) : w.Write(New Byte(15999) {})
+	End Sub
 
 	Private Shared Sub WaitFor(ByVal done As Func(Of Boolean), Optional ByVal milliseconds As Integer = 20000)
 		Dim _until As DateTime = DateTime.Now.AddMilliseconds(milliseconds)
