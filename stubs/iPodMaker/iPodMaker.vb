@@ -1,12 +1,14 @@
 ' Stand-in for a disk-mode iPod (the device itself is not here): lays out a folder as an iPod volume,
 ' with iPod_Control\Music\Fnn\ holding the given files, an iTunesDB listing them with their tags, a
 ' playlist, a smart playlist, the podcasts, an ArtworkDB with one thumbnail, and a SysInfo naming the
-' model. Under Mono the program finds it when /iPod_Control links to TARGET/iPod_Control.
+' model; items bought on the iPod and not yet synced go into Purchases\ instead, each file beside a
+' plist of its tags. Under Mono the program finds it when /iPod_Control links to TARGET/iPod_Control.
 
 ''' <summary>
 ''' Usage: iPodMaker TARGET [name=NAME] [model=xA446] [serial=SERIAL] [playlist=NAME] [smart=GENRE]
-''' "FILE|Title|Artist|Album|Genre[|playlist][|podcast][|video]" ...
-''' A podcast item's album is its show; a video item has the media type of a video (2). smart= adds a smart playlist "Genre contains GENRE".
+''' "FILE|Title|Artist|Album|Genre[|playlist][|podcast][|video][|audiobook][|purchase]" ...
+''' A podcast item's album is its show; a video item has the media type of a video (2), an audiobook item that of an audiobook (8).
+''' A purchase item goes into Purchases only. smart= adds a smart playlist "Genre contains GENRE".
 ''' </summary>
 Public Class iPodMaker
 
@@ -21,13 +23,15 @@ Public Class iPodMaker
 		Public Genre As String
 		Public InPlaylist As Boolean
 		Public IsPodcast As Boolean
+		''' <summary>Bought on the iPod: written into Purchases, not into the iTunesDB.</summary>
+		Public IsPurchase As Boolean
 		''' <summary>The iTunesDB media type; 0 gives audio, or podcast for a podcast item.</summary>
 		Public MediaType As Integer
 	End Class
 
 	Public Shared Function Main(ByVal args() As String) As Integer
 		If args.Length < 2 Then
-			Console.Error.WriteLine("usage: iPodMaker TARGET [name=NAME] [model=xA446] [serial=SERIAL] [playlist=NAME] [smart=GENRE] ""FILE|Title|Artist|Album|Genre[|playlist][|podcast][|video]"" ...")
+			Console.Error.WriteLine("usage: iPodMaker TARGET [name=NAME] [model=xA446] [serial=SERIAL] [playlist=NAME] [smart=GENRE] ""FILE|Title|Artist|Album|Genre[|playlist][|podcast][|video][|audiobook][|purchase]"" ...")
 			Return 2
 		End If
 		Dim _options As New Dictionary(Of String, String) From {{"name", "Stand-in iPod"}, {"model", "xA446"}, {"serial", "8K7000STAND"}, {"playlist", "Stand-in Playlist"}, {"smart", Nothing}}
@@ -36,7 +40,8 @@ Public Class iPodMaker
 			If _arg.Contains("|") Then
 				Dim _parts() As String = (_arg & "||||").Split("|"c)
 				_items.Add(New Item With {.File = _parts(0), .Title = _parts(1), .Artist = _parts(2), .Album = _parts(3), .Genre = _parts(4),
-					.InPlaylist = _parts.Skip(5).Contains("playlist"), .IsPodcast = _parts.Skip(5).Contains("podcast"), .MediaType = If(_parts.Skip(5).Contains("video"), 2, 0)})
+					.InPlaylist = _parts.Skip(5).Contains("playlist"), .IsPodcast = _parts.Skip(5).Contains("podcast"), .IsPurchase = _parts.Skip(5).Contains("purchase"),
+					.MediaType = If(_parts.Skip(5).Contains("video"), 2, If(_parts.Skip(5).Contains("audiobook"), 8, 0))})
 			ElseIf _arg.Contains("=") Then
 				_options(_arg.Substring(0, _arg.IndexOf("="c))) = _arg.Substring(_arg.IndexOf("="c) + 1)
 			End If
@@ -48,6 +53,7 @@ Public Class iPodMaker
 
 	''' <summary>
 	''' Lays out target as an iPod holding items. The first music item gets a red 56x56 thumbnail.
+	''' Purchase items go into Purchases only.
 	''' </summary>
 	Public Shared Sub Make(ByVal target As String, ByVal items As IList(Of Item), Optional ByVal name As String = "Stand-in iPod", Optional ByVal model As String = "xA446",
 			Optional ByVal serial As String = "8K7000STAND", Optional ByVal playlist As String = "Stand-in Playlist", Optional ByVal smartGenre As String = Nothing)
@@ -56,6 +62,8 @@ Public Class iPodMaker
 			Directory.CreateDirectory(Path.Combine(_control, _folder))
 		Next
 		File.WriteAllText(Path.Combine(_control, "Device", "SysInfo"), "ModelNumStr: " & model & vbLf & "pszSerialNumber: " & serial & vbLf & "FirewireGuid: 0x000A27001D2E3F40" & vbLf)
+		WritePurchases(target, items.Where(Function(i) i.IsPurchase).ToList())
+		items = items.Where(Function(i) Not i.IsPurchase).ToList()
 
 		Dim _now As UInteger = CUInt((Date.Now - New Date(1904, 1, 1)).TotalSeconds)
 		Dim _baseID As Long = &H4D520000000000L
@@ -103,6 +111,34 @@ Public Class iPodMaker
 			12, 1, 16, &H19, 20, 3, 24, _baseID)
 		File.WriteAllBytes(Path.Combine(_control, "iTunes", "iTunesDB"), _db)
 		WriteArtwork(_control, _baseID + _all.Find(Function(i) Not items(i).IsPodcast))
+	End Sub
+
+	''' <summary>
+	''' Each item bought on the iPod as Purchases\MRPnn with its file's extension, beside MRPnn.xml: a
+	''' plist of its tags under the keys the program reads, naming the file in its download info.
+	''' </summary>
+	Private Shared Sub WritePurchases(ByVal target As String, ByVal purchases As IList(Of Item))
+		If purchases.Count = 0 Then Return
+		Dim _folder As String = Directory.CreateDirectory(Path.Combine(target, "Purchases")).FullName
+		For _index As Integer = 0 To purchases.Count - 1
+			Dim _item As Item = purchases(_index)
+			Dim _file As String = "MRP" & _index.ToString("00") & Path.GetExtension(_item.File)
+			File.Copy(_item.File, Path.Combine(_folder, _file), True)
+			Dim _plist As XElement = <plist version="1.0">
+										 <dict>
+											 <key>itemName</key><string><%= _item.Title %></string>
+											 <key>artistName</key><string><%= _item.Artist %></string>
+											 <key>playlistName</key><string><%= _item.Album %></string>
+											 <key>genre</key><string><%= _item.Genre %></string>
+											 <key>duration</key><integer><%= Mp3Length(_item.File) %></integer>
+											 <key>com.apple.iTunesStore.downloadInfo</key>
+											 <dict>
+												 <key>mediaAssetFilename</key><string><%= _file %></string>
+											 </dict>
+										 </dict>
+									 </plist>
+			_plist.Save(Path.Combine(_folder, "MRP" & _index.ToString("00") & ".xml"))
+		Next
 	End Sub
 
 	Private Shared Function PlaylistRecord(ByVal name As String, ByVal id As Long, ByVal isMaster As Boolean, ByVal isPodcasts As Boolean, ByVal members As List(Of Integer), ByVal smart As Byte()) As Byte()

@@ -119,6 +119,24 @@ Public Class CopyTests
 		Assert.Equal({Path.Combine(_copies, "Artist B", "Album B", "01 - Song B.mp3")}, Directory.GetFiles(_copies, "*", SearchOption.AllDirectories))
 	End Sub
 
+	' A track bought on the iPod is read from its plist in Purchases into the "Purchased on iPod"
+	' playlist with its tags; queued there, the music task copies its file.
+	<Fact>
+	Public Sub PurchasedTrackIsListedWithItsTagsAndCopied()
+		Dim _iPod As iPod = LayOut(Song("Song A", "Artist A", "Album A", False),
+			New iPodMaker.Item With {.Title = "Bought", .Artist = "Seller", .Album = "Shop", .Genre = "Pop", .IsPurchase = True})
+		Dim _music As DataProvider = New KNMusicProviderView(_iPod)
+		Dim _purchases As DataProvider = _music.SubProviders().Providers.Single(Function(p) p.ProviderName() = "Purchased on iPod")
+		Dim _bought As Track = DirectCast(_purchases, KNPlaylistProviderView).Playlist.Tracks.Single()
+		Assert.Equal({"Bought", "Seller", "Shop", "Pop"}, {_bought.Title, _bought.Artist, _bought.Album, _bought.Genre})
+		_purchases.QueueAll()
+		RunCopy(_iPod, {DirectCast(_music, DataCopier).createTask()})
+
+		Dim _copy As String = Path.Combine(_copies, "Seller", "Shop", "00 - Bought.mp3")
+		Assert.Equal({_copy}, Directory.GetFiles(_copies, "*", SearchOption.AllDirectories))
+		Assert.Equal(File.ReadAllBytes(_bought.Path), File.ReadAllBytes(_copy))
+	End Sub
+
 	Private Shared Function Song(ByVal title As String, ByVal artist As String, ByVal album As String, ByVal inPlaylist As Boolean) As iPodMaker.Item
 		Return New iPodMaker.Item With {.Title = title, .Artist = artist, .Album = album, .Genre = "Rock", .InPlaylist = inPlaylist}
 	End Function
