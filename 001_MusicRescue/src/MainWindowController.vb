@@ -39,6 +39,10 @@ Public Class MainWindowController
                 _provider.QueueAll()
             Next
         End If
+        For Each _ruleset As RuleSet In RulesetsController.SharedInstance().Rulesets
+            If _ruleset.ApplyOnLaunch Then _ruleset.ApplyRulesetToTracks(_iPod.Tracks)
+        Next
+        iTunesController.SharedInstance().scanLibraryIfPreferencesAllow()
     End Sub
 
     Private Sub SetUpProvider(ByVal _provider As DataProvider)
@@ -263,7 +267,13 @@ Public Class MainWindowController
                     _lines.AddRange(System.IO.File.ReadAllLines(_partFile))
                 Next
                 System.IO.File.Delete(_partFile)
-                System.IO.File.WriteAllLines(_saveDialog.FileName, _lines.ToArray())
+                Try
+                    System.IO.File.WriteAllLines(_saveDialog.FileName, _lines.ToArray())
+                Catch ex As Exception
+                    Dim _alert As New TaskDialog
+                    _alert.ShowDialog("Could not export track list", "An error occured exporting track list" & vbNewLine & vbNewLine & "More Information: " & ex.Message, TaskDialog.Buttons.OneButton, TaskDialog.MessageType.Exclamation, True, "OK", "&OK", "&OK", "&OK", False, "&Remember choice", False, "Music Rescue")
+                    _alert.Dispose()
+                End Try
             Else
                 sender.ExportTrackList(_saveDialog.FileName, _exportWindow.rbVisible.Checked)
             End If

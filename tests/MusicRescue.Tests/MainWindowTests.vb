@@ -94,6 +94,20 @@ Public Class MainWindowTests
 		Assert.Equal(3, _queued().Length)
 	End Sub
 
+	' A ruleset marked "Apply on launch" sets the queue when the iPod's main window opens.
+	<Fact>
+	Public Sub RulesetMarkedApplyOnLaunchSetsTheQueueOnOpening()
+		Dim _ruleset As New RuleSet("Beta only") With {.Action = RuleSet.RulesetAction.kSetQueueTo, .ApplyOnLaunch = True}
+		_ruleset.Rules(0) = New Rule(Rule.RuleKey.kArtist, Rule.RuleStringModifier.kIs, {"Beta", ""})
+		RulesetsController.SharedInstance().AddRuleset(_ruleset)
+		Try
+			Dim _controller As New MainWindowController(_iPod, New DataProvider() {New KNMusicProviderView(_iPod)})
+			Assert.Equal({"Two"}, _iPod.Tracks.Where(Function(t) CBool(t.CustomProperty("shouldCopy"))).Select(Function(t) t.Title))
+		Finally
+			RulesetsController.SharedInstance().RemoveRuleset(_ruleset)
+		End Try
+	End Sub
+
 	<Fact>
 	Public Sub ExportWritesTheHeaderAndAQuotedRowPerTrack()
 		Dim _file As String = _root & "list.txt"
