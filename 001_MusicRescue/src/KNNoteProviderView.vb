@@ -293,8 +293,12 @@ Public Class KNNoteProviderView
                     ' One folder icon, taken from the notes root folder, is cached under the key
                     ' "folder" for every folder node.
                     If Not ImageListIcons.Images.Keys.Contains("folder") Then
-                        Dim _icon As Bitmap = IconExtractor.GetSmallIcon(New DirectoryInfo(_notesPath)).ToBitmap
-                        ImageListIcons.Images.Add("folder", _icon)
+                        Try
+                            Dim _icon As Bitmap = IconExtractor.GetSmallIcon(New DirectoryInfo(_notesPath)).ToBitmap
+                            ImageListIcons.Images.Add("folder", _icon)
+                        Catch ex As Exception
+                            ' Don't add an icon
+                        End Try
                     End If
                     _treeFolderNode.ImageIndex = ImageListIcons.Images.IndexOfKey("folder")
                     _treeFolderNode.SelectedImageIndex = _treeFolderNode.ImageIndex

@@ -289,6 +289,7 @@ Public Class PUCore
                 DevicesDidChange = True
                 Dim newRef As iPodReference = New iPodReference(driveLetter)
                 iPodRefs.Add(newRef)
+                RaiseEvent newiPodDetected(newRef)
             End If
         Next
         Dim removals As ArrayList = New ArrayList

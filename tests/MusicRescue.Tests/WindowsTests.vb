@@ -83,6 +83,57 @@ Public Class WindowsTests
 		Directory.Delete(_root, True)
 	End Sub
 
+	' The disconnected window closes by itself when PUCore's device scan finds the same iPod at a
+	' drive. The only drive here is "/", whose iPod_Control links to /mnt/ipodns (RUNNING.md), so the
+	' window runs on a thread of its own that sees the stand-in there through a private mount
+	' namespace (needs root), and the scan that PUCore's polling timer runs is called on that thread.
+	<Fact>
+	Public Sub DisconnectedWindowClosesWhenTheSameiPodComesBack()
+		Dim _root As String = LayOutiPod("xA446", "8K7000BACK", "One")
+		Dim _result As DialogResult = DialogResult.None
+		Dim _failure As Exception = Nothing
+		Dim _thread As New Threading.Thread(
+			Sub()
+				Try
+					Assert.Equal(0, unshare(&H20000)) ' CLONE_NEWNS
+					Assert.Equal(0, mount("none", "/", Nothing, &H44000UL, IntPtr.Zero)) ' MS_REC Or MS_PRIVATE
+					Assert.Equal(0, mount(_root, "/mnt/ipodns", Nothing, &H1000UL, IntPtr.Zero)) ' MS_BIND
+					Dim _scan As Reflection.MethodInfo = GetType(PUCore.PUCore).GetMethod("UpdateDeviceList", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+					Using _window As New DisconnectedWindow, _back As New Timer With {.Interval = 200}
+						AddHandler _back.Tick, Sub()
+												   _back.Stop()
+												   Try
+													   _scan.Invoke(PUCore.PUCore.Core(), Nothing)
+												   Catch ex As Exception When _window.DialogResult = DialogResult.OK
+													   ' Main windows that earlier tests disposed still hear iPodsChanged, which
+													   ' comes after the window has its answer.
+												   End Try
+												   ' Left waiting, the window is closed so that the test ends.
+												   If _window.DialogResult = DialogResult.None Then _window.Close()
+											   End Sub
+						_back.Start()
+						_result = _window.ShowDialog(New PUCore.iPod(New PUCore.iPodReference(_root), Nothing), Nothing)
+					End Using
+				Catch ex As Exception
+					_failure = ex
+				End Try
+			End Sub)
+		_thread.Start()
+		_thread.Join()
+
+		If _failure IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(_failure).Throw()
+		Assert.Equal(DialogResult.OK, _result)
+		Directory.Delete(_root, True)
+	End Sub
+
+	<Runtime.InteropServices.DllImport("libc")>
+	Private Shared Function unshare(ByVal flags As Integer) As Integer
+	End Function
+
+	<Runtime.InteropServices.DllImport("libc")>
+	Private Shared Function mount(ByVal source As String, ByVal target As String, ByVal type As String, ByVal flags As ULong, ByVal data As IntPtr) As Integer
+	End Function
+
 	''' <summary>
 	''' Lays out a stand-in iPod with one track per title in a new temporary folder, whose Defaults
 	''' subfolder then holds the preferences and profiles, and returns its root.
