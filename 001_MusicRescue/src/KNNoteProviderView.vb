@@ -244,16 +244,15 @@ Public Class KNNoteProviderView
 
     Private Function ScanPathForSubFoldersAndNotes(ByVal _path As String, ByVal _notesDict As Dictionary(Of String, Object)) As Dictionary(Of String, Object)
         For Each subFolderPath As String In Directory.GetDirectories(_path)
-            ' Takes the text after the last backslash, e.g. "C:\N\Work" has length 9 and its last
-            ' "\" at index 4, so Right(…, 4) gives "Work".
-            Dim subFolderName = Strings.Right(subFolderPath, Len(subFolderPath) - (subFolderPath.LastIndexOf("\") + 1))
+            ' The folder's own name, e.g. "C:\N\Work" gives "Work".
+            Dim subFolderName = IO.Path.GetFileName(subFolderPath)
             ' Folders and notes share one dictionary per level, so Add throws if a subfolder and a
             ' note, or two notes, have the same key.
             _notesDict.Add(subFolderName, ScanPathForSubFoldersAndNotes(subFolderPath, New Dictionary(Of String, Object)))
         Next
 
         For Each filePath As String In Directory.GetFiles(_path)
-            Dim fileName = Strings.Right(filePath, Len(filePath) - (filePath.LastIndexOf("\") + 1))
+            Dim fileName = IO.Path.GetFileName(filePath)
             ' Files whose names start with "." are not listed as notes.
             If Strings.Left(fileName, 1) <> "." Then
                 Dim _note As New Note(filePath)

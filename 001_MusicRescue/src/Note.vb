@@ -82,9 +82,8 @@ Public Class Note
         If _valuesRead = False Then
             ReadValues()
         End If
-        ' Returns the text after the last backslash: "C:\Notes\a.txt" gives "a.txt". A path with
-        ' no backslash is returned whole, since LastIndexOf gives -1 and -1 + 1 = 0.
-        Return Right(_path, Len(_path) - (_path.LastIndexOf("\") + 1))
+        ' Returns the file's own name: "C:\Notes\a.txt" gives "a.txt".
+        Return IO.Path.GetFileName(_path)
     End Function
 
     Public Function Path() As String Implements CopyableFile.Path

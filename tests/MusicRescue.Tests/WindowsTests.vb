@@ -83,55 +83,42 @@ Public Class WindowsTests
 		Directory.Delete(_root, True)
 	End Sub
 
-	' The disconnected window closes by itself when PUCore's device scan finds the same iPod at a
-	' drive. The only drive here is "/", whose iPod_Control links to /mnt/ipodns (RUNNING.md), so the
-	' window runs on a thread of its own that sees the stand-in there through a private mount
-	' namespace (needs root), and the scan that PUCore's polling timer runs is called on that thread.
+	' The disconnected window closes by itself when PUCore's device scan finds the same iPod back at a
+	' drive root. Under Mono the only drive is "/", so the iPod comes back as /iPod_Control (needs root).
 	<Fact>
 	Public Sub DisconnectedWindowClosesWhenTheSameiPodComesBack()
 		Dim _root As String = LayOutiPod("xA446", "8K7000BACK", "One")
-		Dim _result As DialogResult = DialogResult.None
-		Dim _failure As Exception = Nothing
-		Dim _thread As New Threading.Thread(
-			Sub()
-				Try
-					Assert.Equal(0, unshare(&H20000)) ' CLONE_NEWNS
-					Assert.Equal(0, mount("none", "/", Nothing, &H44000UL, IntPtr.Zero)) ' MS_REC Or MS_PRIVATE
-					Assert.Equal(0, mount(_root, "/mnt/ipodns", Nothing, &H1000UL, IntPtr.Zero)) ' MS_BIND
-					Dim _scan As Reflection.MethodInfo = GetType(PUCore.PUCore).GetMethod("UpdateDeviceList", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-					Using _window As New DisconnectedWindow, _back As New Timer With {.Interval = 200}
-						AddHandler _back.Tick, Sub()
-												   _back.Stop()
-												   Try
-													   _scan.Invoke(PUCore.PUCore.Core(), Nothing)
-												   Catch ex As Exception When _window.DialogResult = DialogResult.OK
-													   ' Main windows that earlier tests disposed still hear iPodsChanged, which
-													   ' comes after the window has its answer.
-												   End Try
-												   ' Left waiting, the window is closed so that the test ends.
-												   If _window.DialogResult = DialogResult.None Then _window.Close()
-											   End Sub
-						_back.Start()
-						_result = _window.ShowDialog(New PUCore.iPod(New PUCore.iPodReference(_root), Nothing), Nothing)
-					End Using
-				Catch ex As Exception
-					_failure = ex
-				End Try
-			End Sub)
-		_thread.Start()
-		_thread.Join()
-
-		If _failure IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(_failure).Throw()
-		Assert.Equal(DialogResult.OK, _result)
+		Dim _core As PUCore.PUCore = PUCore.PUCore.Core()
+		Dim _back As New Timer With {.Interval = 500}
+		Dim _giveUp As New Timer With {.Interval = 15000}
+		AddHandler _back.Tick, Sub()
+								   _back.Stop()
+								   symlink(_root & "iPod_Control", "/iPod_Control")
+							   End Sub
+		Try
+			Using _window As New DisconnectedWindow
+				AddHandler _giveUp.Tick, Sub() _window.Close()
+				_back.Start()
+				_giveUp.Start()
+				Assert.Equal(DialogResult.OK, _window.ShowDialog(New PUCore.iPod(New PUCore.iPodReference(_root), Nothing), Nothing))
+			End Using
+		Finally
+			_giveUp.Stop()
+			File.Delete("/iPod_Control")
+			' PUCore forgets the iPod at its next scan.
+			Dim _gone As New Threading.ManualResetEvent(False)
+			Dim _changed As PUCore.PUCore.iPodsChangedEventHandler = Sub() _gone.Set()
+			AddHandler _core.iPodsChanged, _changed
+			_core.BeginCheckingForNewiPods()
+			_gone.WaitOne(10000)
+			_core.EndCheckingForNewiPods()
+			RemoveHandler _core.iPodsChanged, _changed
+		End Try
 		Directory.Delete(_root, True)
 	End Sub
 
 	<Runtime.InteropServices.DllImport("libc")>
-	Private Shared Function unshare(ByVal flags As Integer) As Integer
-	End Function
-
-	<Runtime.InteropServices.DllImport("libc")>
-	Private Shared Function mount(ByVal source As String, ByVal target As String, ByVal type As String, ByVal flags As ULong, ByVal data As IntPtr) As Integer
+	Private Shared Function symlink(ByVal target As String, ByVal linkPath As String) As Integer
 	End Function
 
 	''' <summary>
