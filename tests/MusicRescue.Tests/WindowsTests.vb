@@ -83,6 +83,44 @@ Public Class WindowsTests
 		Directory.Delete(_root, True)
 	End Sub
 
+	' The disconnected window closes by itself when PUCore's device scan finds the same iPod back at a
+	' drive root. Under Mono the only drive is "/", so the iPod comes back as /iPod_Control (needs root).
+	<Fact>
+	Public Sub DisconnectedWindowClosesWhenTheSameiPodComesBack()
+		Dim _root As String = LayOutiPod("xA446", "8K7000BACK", "One")
+		Dim _core As PUCore.PUCore = PUCore.PUCore.Core()
+		Dim _back As New Timer With {.Interval = 500}
+		Dim _giveUp As New Timer With {.Interval = 15000}
+		AddHandler _back.Tick, Sub()
+								   _back.Stop()
+								   symlink(_root & "iPod_Control", "/iPod_Control")
+							   End Sub
+		Try
+			Using _window As New DisconnectedWindow
+				AddHandler _giveUp.Tick, Sub() _window.Close()
+				_back.Start()
+				_giveUp.Start()
+				Assert.Equal(DialogResult.OK, _window.ShowDialog(New PUCore.iPod(New PUCore.iPodReference(_root), Nothing), Nothing))
+			End Using
+		Finally
+			_giveUp.Stop()
+			File.Delete("/iPod_Control")
+			' PUCore forgets the iPod at its next scan.
+			Dim _gone As New Threading.ManualResetEvent(False)
+			Dim _changed As PUCore.PUCore.iPodsChangedEventHandler = Sub() _gone.Set()
+			AddHandler _core.iPodsChanged, _changed
+			_core.BeginCheckingForNewiPods()
+			_gone.WaitOne(10000)
+			_core.EndCheckingForNewiPods()
+			RemoveHandler _core.iPodsChanged, _changed
+		End Try
+		Directory.Delete(_root, True)
+	End Sub
+
+	<Runtime.InteropServices.DllImport("libc")>
+	Private Shared Function symlink(ByVal target As String, ByVal linkPath As String) As Integer
+	End Function
+
 	''' <summary>
 	''' Lays out a stand-in iPod with one track per title in a new temporary folder, whose Defaults
 	''' subfolder then holds the preferences and profiles, and returns its root.
