@@ -401,8 +401,7 @@ Public Class KNTableView
 		' The sort SetSortColumn asked for, done through the delegate once there are rows to sort.
 		If _sortPending AndAlso _rowCount > 0 AndAlso TableDelegate IsNot Nothing Then
 			_sortPending = False
-			Dim asked As KNTableColumn = _sortColumn
-			TableDelegate.ColumnHeaderClicked(Me, asked, _sortOrder)
+			TableDelegate.ColumnHeaderClicked(Me, _sortColumn, _sortOrder)
 		End If
 	End Sub
 
