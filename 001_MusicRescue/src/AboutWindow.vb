@@ -44,19 +44,32 @@ Public Class AboutWindow
         Dim titleTextPath As New Drawing2D.GraphicsPath
         ' Style 1 is bold. The x value is shifted 3 pixels left.
         titleTextPath.AddString(Me._ProductName, fontFamily, 1, 22.0F, New Point(startPosition - 3, startOffset), StringFormat.GenericDefault)
-        g.FillPath(New SolidBrush(Color.FromArgb(64, 64, 64)), titleTextPath)
+        Using titleBrush As New SolidBrush(Color.FromArgb(64, 64, 64))
+            g.FillPath(titleBrush, titleTextPath)
+        End Using
+        titleTextPath.Dispose()
 
         Dim versionTextPath As New Drawing2D.GraphicsPath
         versionTextPath.AddString(Me._version, fontFamily, 0, 12.0F, New Point(startPosition, startOffset + 28), StringFormat.GenericDefault)
-        g.FillPath(New SolidBrush(Color.DimGray), versionTextPath)
+        Using versionBrush As New SolidBrush(Color.DimGray)
+            g.FillPath(versionBrush, versionTextPath)
+        End Using
+        versionTextPath.Dispose()
 
         Dim textPath As New Drawing2D.GraphicsPath
         textPath.AddString(Me._copyright, fontFamily, 0, 10.0F, New Rectangle(startPosition, startOffset + 60, 275, 90), StringFormat.GenericDefault)
-        g.FillPath(New SolidBrush(Color.Gray), textPath)
+        Using textBrush As New SolidBrush(Color.Gray)
+            g.FillPath(textBrush, textPath)
+        End Using
+        textPath.Dispose()
 
         Dim deviceTextPath As New Drawing2D.GraphicsPath
         deviceTextPath.AddString(Me._environment, fontFamily, 0, 10.0F, New Point(startPosition, startOffset + 155), StringFormat.GenericDefault)
-        g.FillPath(New SolidBrush(Color.Gray), deviceTextPath)
+        Using deviceBrush As New SolidBrush(Color.Gray)
+            g.FillPath(deviceBrush, deviceTextPath)
+        End Using
+        deviceTextPath.Dispose()
+        fontFamily.Dispose()
     End Sub
 
     Private Sub btnSupport_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSupport.Click
