@@ -66,7 +66,7 @@ Public Class AudioRecording
         If _afcDevice Is Nothing Then
             ' FileMode.Open throws if the file no longer exists; the caller owns the returned
             ' stream and must close it.
-            Return New IO.FileStream(_path, IO.FileMode.Open)
+            Return New IO.FileStream(_path, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite)
         Else
             Return PUCore.iPhoneFile.OpenRead(_afcDevice, _path)
         End If
