@@ -352,11 +352,12 @@ Public Class AudioRecordingsCopyTask
 
     Dim result As TaskDialog.CustomDialogResult
     Dim _td As New TaskDialog
-    _td.ShowDialog("Copying of Recordings aborted", _
+    result = _td.ShowDialog("Copying of Recordings aborted", _
                          "Failed to copy the recording " & _file.Name & " (" & _file.Path & ")." & vbNewLine & vbNewLine & _
                          "Check the Copy Log (Advanced -> Show Copy Log) for more information. Please unqueue this track and start copying again to continue." & _
                           vbNewLine & vbNewLine & _
                           "You can change how Music Rescue handles copy errors on the Copying pane of the Edit -> Preferences... window.", TaskDialog.Buttons.OneButton, TaskDialog.MessageType.Critical, False)
+    _td.Dispose()
     Return result
   End Function
 
