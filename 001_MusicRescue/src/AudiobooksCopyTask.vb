@@ -456,7 +456,7 @@ Public Class AudiobooksCopyTask
 
         Dim _response As TaskDialog.CustomDialogResult
         Dim d As New TaskDialog
-        d.ShowDialog( _
+        _response = d.ShowDialog( _
         "Copying of Audiobooks aborted", _
         "Failed to copy the track ", _
         TaskDialog.Buttons.OneButton, _
@@ -465,6 +465,8 @@ Public Class AudiobooksCopyTask
         "&OK", "&OK", "&OK", "&OK", _
         False, _
         "&Remember choice", False, "Music Rescue")
+
+        d.Dispose()
 
         'Return their response
         Return _response
