@@ -259,8 +259,8 @@ Partial Public Class CopyConfigWindow
                     Me.KnTableViewSource.Enabled = False
                     Me.pnlButtons.Enabled = False
                     Exit Select
-                Catch
-
+                Catch ex As Exception
+                    MessageBox.Show(Me, ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End Try
         End Select
 
