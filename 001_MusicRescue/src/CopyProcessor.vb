@@ -188,8 +188,15 @@ Partial Public Class CopyProcessor
     Private Sub RunAllTasksFinishedOnMainThread()
         ' The finish step has to run on the progress window's UI thread. If its handle is not
         ' created yet, this waits 500 ms and tries again, blocking the calling thread until it is.
+        ' If the window has been closed, the owner's UI thread is used instead.
         If _CopyProgressWindow.IsHandleCreated Then
             _CopyProgressWindow.BeginInvoke(New MethodInvoker(AddressOf AllTasksFinished))
+        ElseIf _CopyProgressWindow.IsDisposed Then
+            If _OwnerForm IsNot Nothing AndAlso _OwnerForm.IsHandleCreated Then
+                _OwnerForm.BeginInvoke(New MethodInvoker(AddressOf AllTasksFinished))
+            Else
+                AllTasksFinished()
+            End If
         Else
             Threading.Thread.Sleep(500)
             RunAllTasksFinishedOnMainThread()
@@ -262,6 +269,11 @@ Partial Public Class CopyProcessor
         ' Exceptions are swallowed so that a failed dialog or profile lookup does not stop the
         ' copy that reported progress.
         Try
+            If _OwnerForm IsNot Nothing AndAlso _OwnerForm.InvokeRequired Then
+                _OwnerForm.Invoke(New Action(Of Integer)(AddressOf CopyIsProgressing), _curTrackNum)
+                Exit Sub
+            End If
+
             If _iPod.isConnected = False Then
                 Dim Opt As New TaskDialog
 
