@@ -44,8 +44,9 @@ Public Class CopyProgressWindow
     End Sub
 
     Private Sub CopyProgressWindow_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.VisibleChanged
-        ' This restores the text a click changed, and runs on both show and hide.
+        ' This restores the text and state a click changed, and runs on both show and hide.
         Me.btnCancel.Text = "Cancel"
+        Me.btnCancel.Enabled = True
     End Sub
 
 End Class
