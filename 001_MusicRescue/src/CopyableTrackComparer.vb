@@ -64,7 +64,9 @@ Public Class CopyableTrackComparer
 
             ' A missing value sorts after present ones when ascending and before them when
             ' descending.
-            If comp1 Is Nothing Then
+            If comp1 Is Nothing AndAlso comp2 Is Nothing Then
+                Return 0
+            ElseIf comp1 Is Nothing Then
                 If Me._sortOrder = SortOrder.Ascending Then
                     Return 1
                 Else
