@@ -108,7 +108,9 @@ Public Class CopyableFileComparer
 
             ' A Nothing value sorts after the other item in ascending order and before it in
             ' descending order.
-            If valueX Is Nothing Then
+            If valueX Is Nothing AndAlso valueY Is Nothing Then
+                result = 0
+            ElseIf valueX Is Nothing Then
                 If _sortOrder = SortOrder.Ascending Then
                     result = 1
                 Else
