@@ -216,7 +216,7 @@ Public Class DiagnosticsWindow
                     Else
                         'Use file IO
                         If System.IO.File.Exists(_selectediPodReference.Location & _iTunesDBLocation) Then _
-                            WriteFile(DestinationFolder & "\iTunesDB", New System.IO.FileStream(_selectediPodReference.Location & _iTunesDBLocation, System.IO.FileMode.Open))
+                            WriteFile(DestinationFolder & "\iTunesDB", New System.IO.FileStream(_selectediPodReference.Location & _iTunesDBLocation, System.IO.FileMode.Open, System.IO.FileAccess.Read))
                     End If
                 End If
             Catch ex As Exception
@@ -251,7 +251,7 @@ Public Class DiagnosticsWindow
             'Use file IO
             If System.IO.File.Exists(_selectediPodReference.Location & _ArtworkDBLocation) AndAlso _
                 ArtworkDBSaveDialog.ShowDialog() = Windows.Forms.DialogResult.OK Then _
-                    WriteFile(ArtworkDBSaveDialog.FileName, New System.IO.FileStream(_selectediPodReference.Location & _ArtworkDBLocation, System.IO.FileMode.Open))
+                    WriteFile(ArtworkDBSaveDialog.FileName, New System.IO.FileStream(_selectediPodReference.Location & _ArtworkDBLocation, System.IO.FileMode.Open, System.IO.FileAccess.Read))
         End If
 
         ArtworkDBSaveDialog.Dispose()
@@ -274,7 +274,7 @@ Public Class DiagnosticsWindow
         ElseIf Not _selectediPodReference Is Nothing Then
             If System.IO.File.Exists(_selectediPodReference.Location & _SysInfoExtendedLocation) Then
                 If SysExtendedSaveDialog.ShowDialog() = Windows.Forms.DialogResult.OK Then
-                    WriteFile(SysExtendedSaveDialog.FileName, New System.IO.FileStream(_selectediPodReference.Location & _SysInfoExtendedLocation, System.IO.FileMode.Open))
+                    WriteFile(SysExtendedSaveDialog.FileName, New System.IO.FileStream(_selectediPodReference.Location & _SysInfoExtendedLocation, System.IO.FileMode.Open, System.IO.FileAccess.Read))
                 End If
             End If
         End If
@@ -361,6 +361,7 @@ Public Class DiagnosticsWindow
             Try
                 ' Removes the partial output so a failed copy leaves no truncated file. Any error
                 ' during the delete is ignored.
+                If Not _outFs Is Nothing Then _outFs.Close()
                 If System.IO.File.Exists(_destPath) Then System.IO.File.Delete(_destPath)
             Catch _ex As Exception
 
