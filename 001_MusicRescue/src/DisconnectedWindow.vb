@@ -6,6 +6,7 @@ Public Class DisconnectedWindow
     Private _iPod As PUCore.iPod
 
     Public Overloads Function ShowDialog(ByVal _iPod As PUCore.iPod, ByVal owner As Form) As System.Windows.Forms.DialogResult
+        _core = PUCore.PUCore.Core
         _core.BeginCheckingForNewiPods()
         Me._iPod = _iPod
 
@@ -13,7 +14,12 @@ Public Class DisconnectedWindow
         lbliPodDisconnected.Text = "iPod """ & _iPod.Name & """ Disconnected"
         lblInstructions.Text = "To continue working with Music Rescue, reconnect your iPod or click 'Close'." & vbCrLf & vbCrLf & "If your iPod is still connected, make sure ""Enable Disc Use"" is checked in iTunes. "
 
-        Return MyBase.ShowDialog(owner)
+        Dim result As System.Windows.Forms.DialogResult = MyBase.ShowDialog(owner)
+        If result <> System.Windows.Forms.DialogResult.OK Then
+            _core.EndCheckingForNewiPods()
+        End If
+        _core = Nothing
+        Return result
     End Function
 
     Private Sub iPodConnected(ByRef iPodRef As iPodReference) Handles _core.newiPodDetected
@@ -29,10 +35,10 @@ Public Class DisconnectedWindow
 
     Private Sub pbiPod_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles pbiPod.Paint
         ' Alpha 50 keeps the cross faint so the device picture shows through.
-        Dim _pen_ As New Pen(Color.FromArgb(50, 255, 50, 75), 5)
-
-        e.Graphics.DrawLine(_pen_, 0, 0, pbiPod.Width, pbiPod.Height)
-        e.Graphics.DrawLine(_pen_, pbiPod.Width, 0, 0, pbiPod.Height)
+        Using _pen_ As New Pen(Color.FromArgb(50, 255, 50, 75), 5)
+            e.Graphics.DrawLine(_pen_, 0, 0, pbiPod.Width, pbiPod.Height)
+            e.Graphics.DrawLine(_pen_, pbiPod.Width, 0, 0, pbiPod.Height)
+        End Using
     End Sub
 
     Private Sub DisconnectedWindow_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
