@@ -57,6 +57,6 @@ Public Class ErrorForm
     End Sub
 
     Private Sub PanelButtons_Paint(sender As System.Object, e As System.Windows.Forms.PaintEventArgs) Handles PanelButtons.Paint
-        e.Graphics.DrawLine(Pens.Gainsboro, 0, e.ClipRectangle.X, e.ClipRectangle.X + e.ClipRectangle.Width, 0)
+        e.Graphics.DrawLine(Pens.Gainsboro, e.ClipRectangle.X, 0, e.ClipRectangle.X + e.ClipRectangle.Width, 0)
     End Sub
 End Class
