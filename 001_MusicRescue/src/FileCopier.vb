@@ -162,10 +162,10 @@ Public Class FileCopier
             'Calculate the delay every 5 files
 
             If Array.IndexOf(_filesToCopy, _file) > 0 And Array.IndexOf(_filesToCopy, _file) Mod 5 = 0 Then
-                Dim seconds As Long = (DateTime.Now.Ticks - currentCopyStartTime) / 10000000
+                Dim seconds As Double = (DateTime.Now.Ticks - currentCopyStartTime) / 10000000
                 Dim rate As Double = (totalBytesMoved - lastByteMove) / seconds
 
-                If _fileCopierDelegate IsNot Nothing Then
+                If _fileCopierDelegate IsNot Nothing AndAlso seconds > 0 AndAlso rate > 0 Then
                     _fileCopierDelegate.copyTimeRemainingUpdated(totalBytesLeft / rate)
                 End If
 
@@ -266,11 +266,12 @@ Public Class FileCopier
                     Do Until Not IO.File.Exists(dstRoot & dstBase)
                         If baseFilename.LastIndexOf(".") > 0 Then
                             dstBase = Left(baseFilename, baseFilename.LastIndexOf("."))
+                            dstBase &= " (" & index & ")"
+                            dstBase &= Right(baseFilename, baseFilename.Length - baseFilename.LastIndexOf("."))
                         Else
                             dstBase = baseFilename
+                            dstBase &= " (" & index & ")"
                         End If
-                        dstBase &= " (" & index & ")"
-                        dstBase &= Right(baseFilename, baseFilename.Length - baseFilename.LastIndexOf("."))
                         index += 1
                     Loop
 
@@ -310,6 +311,7 @@ Public Class FileCopier
                             outStream.Write(byteBuffer, 0, readLength)
                             readLength = inStream.Read(byteBuffer, i, 262144)
                         Loop
+                        outStream.Close()
 
                         ' A file is marked copied and recorded only after the whole stream is
                         ' written.
@@ -321,6 +323,11 @@ Public Class FileCopier
                     Catch ex As Exception
 
                         'Try and cleanup nicely
+
+                        Try
+                            If Not outStream Is Nothing Then outStream.Close()
+                        Catch exx As Exception
+                        End Try
 
                         Try
                             ' Removes a partly written output so no truncated file is left under
