@@ -25,9 +25,11 @@ Public Class IconExtractor
     ''' </summary>
     Private Const SHGFI_USEFILEATTRIBUTES As UInt32 = &H10
 
-    Private Declare Function LoadLibrary Lib "kernel32.dll" Alias "LoadLibraryA" (<MarshalAs(UnmanagedType.VBByRefStr)> ByRef lpLibFileName As String) As Integer
+    Private Declare Function LoadLibrary Lib "kernel32.dll" Alias "LoadLibraryA" (<MarshalAs(UnmanagedType.VBByRefStr)> ByRef lpLibFileName As String) As IntPtr
 
-    Private Declare Function GetProcAddress Lib "kernel32.dll" (ByVal hModule As Integer, <MarshalAs(UnmanagedType.VBByRefStr)> ByRef lpProcName As String) As Integer
+    Private Declare Function GetProcAddress Lib "kernel32.dll" (ByVal hModule As IntPtr, <MarshalAs(UnmanagedType.VBByRefStr)> ByRef lpProcName As String) As IntPtr
+
+    Private Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As IntPtr) As Boolean
 
     Private Delegate Function SHGetFileInfoFunction(ByVal pszPath As String, ByVal dwFileAttributes As Integer, ByRef psfi As SHFILEINFO, ByVal cbFileInfo As Integer, ByVal uFlags As Integer) As Integer
 
@@ -35,8 +37,8 @@ Public Class IconExtractor
         Public hIcon As IntPtr ' : icon 
         Public iIcon As Integer ' : icon index in system image list 
         Public dwAttributes As Integer ' :  shgfiAttributes flag specifies which attributes are to be retrieved
-        <MarshalAs(UnmanagedType.LPStr, SizeConst:=255)> Public szDisplayName As String ' : display name (or path name if not parseable) 
-        <MarshalAs(UnmanagedType.LPStr, SizeConst:=80)> Public szTypeName As String ' : type name
+        <MarshalAs(UnmanagedType.ByValTStr, SizeConst:=260)> Public szDisplayName As String ' : display name (or path name if not parseable) 
+        <MarshalAs(UnmanagedType.ByValTStr, SizeConst:=80)> Public szTypeName As String ' : type name
     End Structure
 
     Private Shared sharedInstance As IconExtractor
@@ -83,7 +85,9 @@ Public Class IconExtractor
 
             If sharedInstance.SHGetFileInfo IsNot Nothing Then
                 sharedInstance.SHGetFileInfo(fsi.FullName, fsi.Attributes, _fi, _sInfoSize, _flags)
-                Return System.Drawing.Icon.FromHandle(_fi.hIcon)
+                Dim _icon As System.Drawing.Icon = CType(System.Drawing.Icon.FromHandle(_fi.hIcon).Clone(), System.Drawing.Icon)
+                DestroyIcon(_fi.hIcon)
+                Return _icon
             Else
                 Return Nothing
             End If
