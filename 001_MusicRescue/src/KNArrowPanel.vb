@@ -25,6 +25,7 @@ Public Class KNArrowPanel
         Set(ByVal value As Color)
             _borderColor = value
             ' A Pen keeps the colour it was created with, so a new pen is needed.
+            _borderPen.Dispose()
             _borderPen = New Pen(_borderColor, 1)
             buildRegion()
         End Set
@@ -105,6 +106,12 @@ Public Class KNArrowPanel
         e.Graphics.DrawLine(_borderPen, _arrowWidth, (_arrowPosition + _arrowHeight \ 2), (0), _arrowPosition)
         e.Graphics.DrawLine(_borderPen, 0, _arrowPosition, _arrowWidth, (_arrowPosition - _arrowHeight \ 2))
         e.Graphics.DrawLine(_borderPen, _arrowWidth, (_arrowPosition - _arrowHeight \ 2), _arrowWidth, 0)
+
+    End Sub
+
+    Private Sub KNArrowPanel_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
+
+        buildRegion()
 
     End Sub
 
