@@ -61,8 +61,10 @@ Public Class KNArtworkView
 
                 ' Set before the request is queued, so ImageStillRequired matches only this
                 ' artwork and any reply for an earlier selection no longer matches.
-                _theArtwokImWaitingFor = _track.AlbumArtwork
-                If _track.AlbumArtwork IsNot Nothing Then
+                _theArtwokImWaitingFor = If(_track Is Nothing, Nothing, _track.AlbumArtwork)
+                If _track Is Nothing Then
+                    '' no track, so the "No selection Image" stays shown
+                ElseIf _track.AlbumArtwork IsNot Nothing Then
                     ' A non-Nothing result is shown at once; otherwise the wheel stays visible
                     ' until ImageDelivery is called.
                     Dim _artworkImage As Image = iPodImageRetriever.SharedInstance.AddQueuedRequest(_theArtwokImWaitingFor, Me)
