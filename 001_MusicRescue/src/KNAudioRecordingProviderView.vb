@@ -140,10 +140,11 @@ Public Class KNAudioRecordingProviderView
     End Sub
 
     Public Sub ExportTrackList(ByVal _filename As String, ByVal _visibleTracksOnly As Boolean) Implements DataProvider.ExportTrackList
+        Dim aWriter As IO.StreamWriter = Nothing
         Try
             ' Creates or overwrites the file. Any failure during export is reported in a dialog
             ' and not rethrown.
-            Dim aWriter As New IO.StreamWriter(_filename)
+            aWriter = New IO.StreamWriter(_filename)
             aWriter.WriteLine("Name, Path, Size")
 
             Dim _workRecordings As AudioRecording()
@@ -164,6 +165,7 @@ Public Class KNAudioRecordingProviderView
             aWriter.Close()
             aWriter.Dispose()
         Catch theException As Exception
+            If aWriter IsNot Nothing Then aWriter.Dispose()
             Dim theDialog As New TaskDialog()
             theDialog.ShowDialog("Could not export Recordings list", _
                                  "An error occured exporting list" & vbCrLf & vbCrLf & "More Information: " & theException.Message(), _
@@ -445,7 +447,6 @@ Public Class KNAudioRecordingProviderView
             For Each i As Integer In KnTableViewRecordings.SelectedRows
                 selectedRecordings.Add(_filteredRecordings(i))
             Next
-            KnTableViewRecordings.SelectedRows.Clear()
 
             Select Case column.Identifier
                 Case "filename"
@@ -458,6 +459,8 @@ Public Class KNAudioRecordingProviderView
                     ' Columns without a comparer are not sortable.
                     Return SortOrder.None
             End Select
+
+            KnTableViewRecordings.SelectedRows.Clear()
 
             ' Sorting reorders _filteredRecordings in place, so row indices change. Only the shown
             ' list is sorted; _allRecordings keeps scan order.
@@ -622,10 +625,10 @@ Public Class KNAudioRecordingProviderView
 
         If _allTracks.Count > 0 Then
             Randomize()
-            ' Rnd returns a value in [0, 1) and CInt rounds to the nearest integer, so the index
-            ' spans 0 to Count - 1. With 3 candidates, Rnd * 2 lies in [0, 2) and rounds to 0, 1
-            ' or 2.
-            Dim _newTrackIndex As Integer = CInt(Rnd() * (_allTracks.Count - 1))
+            ' Rnd returns a value in [0, 1) and Int truncates, so the index spans 0 to Count - 1.
+            ' With 3 candidates, Rnd * 3 lies in [0, 3) and truncates to 0, 1 or 2, each equally
+            ' likely.
+            Dim _newTrackIndex As Integer = CInt(Int(Rnd() * _allTracks.Count))
             Return New PlayableMediaRecording(DirectCast(_allTracks(_newTrackIndex), AudioRecording))
         End If
 
