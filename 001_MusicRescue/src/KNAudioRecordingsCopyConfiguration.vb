@@ -268,9 +268,11 @@ Public Class KNAudioRecordingsCopyConfiguration
                 ' assignment below finds it.
                 PopulateComboCopyTo()
                 KnCopyToCombo1.SelectedItem = newFolder
-                ' IndexOf gives 7 when the list was full, or the new last index otherwise. For
+                ' Every recent folder is stored under the key matching its array position. For
                 ' example, with three recent folders the new one is stored under "CopyRecent3".
-                Preferences.SharedInstance().SetValue("CopyRecent" & System.Array.IndexOf(_recentFolders, newFolder), newFolder.Path)
+                For i As Integer = 0 To UBound(_recentFolders)
+                    Preferences.SharedInstance().SetValue("CopyRecent" & i, _recentFolders(i).Path)
+                Next
 
             Else
                 ' Dialog not OK, don't add it to the recent folders
