@@ -272,8 +272,14 @@ Public Class KNAudiobookCopyConfiguration
                 ' select the added item
                 KnCopyToCombo1.SelectedItem = _newDirectory
 
-                ' update preferences
-                Preferences.SharedInstance.SetValue("CopyRecent" & Array.IndexOf(_recentFolders, _newDirectory), _newDirectory.Path)
+                ' update preferences, writing every slot in array order so slot numbers match indexes
+                For i As Integer = 0 To 7
+                    If i <= UBound(_recentFolders) Then
+                        Preferences.SharedInstance.SetValue("CopyRecent" & CStr(i), _recentFolders(i).Path)
+                    Else
+                        Preferences.SharedInstance.SetValue("CopyRecent" & CStr(i), "")
+                    End If
+                Next
             Else
                 ' On cancel the placeholder is still selected. Selection falls back to the first
                 ' item, or is cleared.
