@@ -181,7 +181,6 @@ Public Class KNAudiobookProviderView
 			For Each _selectedRow As Integer In KnTableViewAudiobooks.SelectedRows
 				selectedWavs.Add(Me._filteredAudiobookTracks(_selectedRow))
 			Next
-			KnTableViewAudiobooks.SelectedRows.Clear()
 
 			Dim _comparer As TrackComparer = Nothing
 			Select Case column.Identifier
@@ -201,6 +200,7 @@ Public Class KNAudiobookProviderView
 			End Select
 			' The sort works in place and changes every row index. The selection was saved above
 			' as tracks and is mapped back to the new indices below.
+			KnTableViewAudiobooks.SelectedRows.Clear()
 			Array.Sort(_filteredAudiobookTracks, _comparer)
 
 			For Each itm As PUCore.Track In selectedWavs
@@ -321,7 +321,7 @@ Public Class KNAudiobookProviderView
 
 	Public Sub ExportTrackList(ByVal _filename As String, ByVal _visibleTracksOnly As Boolean) Implements DataProvider.ExportTrackList
 		Try
-			Dim fs As New StreamWriter(_filename)
+			Using fs As New StreamWriter(_filename)
 
 			fs.WriteLine("Name, Artist, Length, Size, Type")
 
@@ -335,11 +335,12 @@ Public Class KNAudiobookProviderView
 			For Each _track As PUCore.Track In _tracks
                 ' Each row quotes every field, in the same order as the header: title, artist,
                 ' time, size, type.
-                fs.WriteLine("""" & _track.Title & """, " & """" & _track.Artist & """, """ & iPodUtils.TimeString(_track.Length, iPodUtils.TimeStringType.kSimple) & """, """ & iPodUtils.StorageString(_track.Size) & """, """ & _track.Type & """")
+                fs.WriteLine("""" & Replace(_track.Title, """", """""") & """, " & """" & Replace(_track.Artist, """", """""") & """, """ & iPodUtils.TimeString(_track.Length, iPodUtils.TimeStringType.kSimple) & """, """ & iPodUtils.StorageString(_track.Size) & """, """ & _track.Type & """")
             Next
 
 			fs.Close()
 			fs.Dispose()
+			End Using
 
 		Catch ex As Exception
 			' Any failure while writing, such as a bad path or a denied folder, is reported in a
@@ -418,8 +419,9 @@ Public Class KNAudiobookProviderView
 	End Sub
 
 	Public Sub SearchStringChanged(_searchString As String) Implements DataProvider.SearchStringChanged
-		If Not _searchString Is Nothing And Not _searchString.Equals(String.Empty) And Not _searchString = "" Then
+		If Not _searchString Is Nothing AndAlso Not _searchString.Equals(String.Empty) AndAlso Not _searchString = "" Then
 			_filteredAudiobookTracks = TrackSearcher.SearchTracks(Me._allAudiobookTracks, _searchString)
+			_searchLabel = _filteredAudiobookTracks.Length & " of " & _allAudiobookTracks.Length
 		Else
 			' From here the filtered field and the full list share one array, so sorting the table
 			' also reorders the full list.
@@ -560,10 +562,9 @@ Public Class KNAudiobookProviderView
         Next
         If _tmpTracks.Count > 0 Then
             Randomize()
-            ' Rnd is in [0, 1) and CInt rounds to nearest. With 3 tracks, Rnd()*2 gives index 0
-            ' below 0.5, index 1 up to 1.5 and index 2 above that, so the first and last tracks
-            ' are half as likely as the middle one. With 1 track the index is always 0.
-            _choice = CInt(Rnd() * (_tmpTracks.Count - 1))
+            ' Rnd is in [0, 1) and Int truncates. With 3 tracks, Rnd()*3 gives index 0, 1 or 2
+            ' with equal chance. With 1 track the index is always 0.
+            _choice = CInt(Int(Rnd() * _tmpTracks.Count))
             Return New PlayableMediaTrack(CType(_tmpTracks(_choice), PUCore.Track))
         Else
             Return Nothing
