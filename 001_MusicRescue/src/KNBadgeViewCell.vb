@@ -86,8 +86,10 @@ Public Class KNBadgeViewCell
         newGraphics.DrawImage(badge, imgFrame.Width - badge.Width, CInt(imgFrame.Height - (badge.Height * 1.65)))
       End If
 
+      newGraphics.Dispose()
       imageCell.ObjectValue = newImage
       imageCell.DrawInFrame(g, imgFrame)
+      newImage.Dispose()
     End If
     ' Each text line is (Height - 5) / 2 high. A height of 40 gives 17.5, stored as 18, so the
     ' bottom line starts 22 below the frame top.
@@ -97,13 +99,17 @@ Public Class KNBadgeViewCell
       ' Highlighted rows draw both lines white, whatever colours were configured.
       topTextColor = CType(IIf(Me.Highlighted, Color.White, _topTextColor), Color)
 
-      g.DrawString(_dictValue("top").ToString, _topTextFont, New SolidBrush(topTextColor), topTextFrame)
+      Using topBrush As New SolidBrush(topTextColor)
+        g.DrawString(_dictValue("top").ToString, _topTextFont, topBrush, topTextFrame)
+      End Using
     End If
     Dim bottomTextFrame As New Rectangle(frame.Left + imgFrame.Width + 5, frame.Top + topTextFrame.Height + 4, frame.Width - imgFrame.Width, (frame.Height - 5) / 2)
     Dim bottomTextColor As Color
     If _dictValue.ContainsKey("bottom") Then
       bottomTextColor = IIf(Me.Highlighted, Color.White, _bottomTextColor)
-      g.DrawString(_dictValue("bottom").ToString, _bottomTextFont, New SolidBrush(bottomTextColor), bottomTextFrame)
+      Using bottomBrush As New SolidBrush(bottomTextColor)
+        g.DrawString(_dictValue("bottom").ToString, _bottomTextFont, bottomBrush, bottomTextFrame)
+      End Using
     End If
   End Sub
 
