@@ -108,6 +108,7 @@ Public Class KNBrowseButton
 
         Dim _brush As Drawing.Brush = New Drawing2D.LinearGradientBrush(New Point(0, -Top), New Point(0, _toolTipHeight), Color.FromArgb(235, 235, 235), Color.FromArgb(195, 195, 195))
         e.Graphics.FillRectangle(_brush, ClientRectangle)
+        _brush.Dispose()
 
         Dim _borderColor As Color
         Dim _img As Bitmap
@@ -133,8 +134,11 @@ Public Class KNBrowseButton
 
         ' Semi-transparent white copy drawn 1px right and 1px lower than the main text to give an
         ' embossed look; both are aligned to the bottom edge.
-        e.Graphics.DrawString(_text, _font, New SolidBrush(Color.FromArgb(100, 255, 255, 255)), 1 + CInt(Width / 2 - e.Graphics.MeasureString(_text, _font).Width / 2), Height - e.Graphics.MeasureString(_text, _font).Height)
-        e.Graphics.DrawString(_text, _font, New SolidBrush(_borderColor), CInt(Width / 2 - e.Graphics.MeasureString(_text, _font).Width / 2), Height - e.Graphics.MeasureString(_text, _font).Height - 1)
+        Using _shadowBrush As New SolidBrush(Color.FromArgb(100, 255, 255, 255)), _textBrush As New SolidBrush(_borderColor)
+            e.Graphics.DrawString(_text, _font, _shadowBrush, 1 + CInt(Width / 2 - e.Graphics.MeasureString(_text, _font).Width / 2), Height - e.Graphics.MeasureString(_text, _font).Height)
+            e.Graphics.DrawString(_text, _font, _textBrush, CInt(Width / 2 - e.Graphics.MeasureString(_text, _font).Width / 2), Height - e.Graphics.MeasureString(_text, _font).Height - 1)
+        End Using
+        _font.Dispose()
     End Sub
 
     Private Sub KNBrowseButton_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
