@@ -47,7 +47,9 @@ Public Class KNButtonActionCell
       End If
     End If
 
-    ButtonRenderer.DrawButton(g, GlyphRectangleForFrame(frame, g), label, New Font(New FontFamily("Tahoma"), 8, FontStyle.Regular, GraphicsUnit.Point), False, bstate)
+    Using labelFamily As New FontFamily("Tahoma"), labelFont As New Font(labelFamily, 8, FontStyle.Regular, GraphicsUnit.Point)
+      ButtonRenderer.DrawButton(g, GlyphRectangleForFrame(frame, g), label, labelFont, False, bstate)
+    End Using
 
   End Sub
 
