@@ -46,6 +46,7 @@ Public Class KNCopyToCombo
         End If
 
         e.Graphics.DrawString(Me.Items(e.Index).ToString(), Me.Font, Brush, 20, ((e.Bounds.Height - Me.Font.Height) \ 2) + e.Bounds.Top)
+        Brush.Dispose()
 
         ' The divider is left off the focused item and the closed box's edit area, so it only
         ' shows between entries in the open list.
