@@ -161,7 +161,7 @@ Public Class KNMediaPlayer
                 Else
                     prevMedia = _playedMedia(UBound(_playedMedia) - 1)
                 End If
-                ReDim Preserve _playedMedia(UBound(_playedMedia) - 1)
+                If UBound(_playedMedia) >= 0 Then ReDim Preserve _playedMedia(UBound(_playedMedia) - 1)
             Else
                 prevMedia = _currentMediaProvider.ItemBefore(_currentlyPlayingMedia)
                 If prevMedia Is Nothing And _repeatMode = RepeatMode.kRepeatAll Then
@@ -236,6 +236,7 @@ Public Class KNMediaPlayer
         If _isAFCDevice Then
             Dim _td As New TaskDialog
             _td.ShowDialog("Media Player Limitations", "The media player in Music Rescue 4 cannot preview media from the iPod Touch or iPhone.", TaskDialog.Buttons.OneButton, TaskDialog.MessageType.Information, False, "&OK", "&OK", "&OK", "&OK", False, "&Remember choice", False, "Music Rescue")
+            Me.Timer1.Enabled = _isPlaying
             Return
         End If
         'Stop Current Track
@@ -306,10 +307,10 @@ Public Class KNMediaPlayer
                     End If
                 End If
             Catch ex As Exception
-                ' The error is only reported and playback state reset when a movie object exists.
-                ' Otherwise the exception ends here with no message.
-                If Not _AXQTControl Is Nothing AndAlso Not _AXQTControl.Movie Is Nothing Then
-                    If Not _AXQTControl Is Nothing Then
+                ' The movie is stopped only when a movie object exists. The error is always
+                ' reported and the playback state reset.
+                If Not _AXQTControl Is Nothing Then
+                    If Not _AXQTControl.Movie Is Nothing Then
                         _AXQTControl.Movie.Stop()
                     End If
                     _isPlaying = False
