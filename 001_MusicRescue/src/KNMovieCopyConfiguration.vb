@@ -16,6 +16,7 @@ Public Class KNMovieCopyConfiguration
 	''' those values back to the copy task.
 	''' </summary>
 	Private _beingSet As Boolean = False
+	Private Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As IntPtr) As Boolean
 	''' <summary>
 	''' Fixed entry that is always placed first in the preset combo, and the selection used when the
 	''' task's preset matches no listed item.
@@ -279,6 +280,7 @@ Public Class KNMovieCopyConfiguration
 						For i As Integer = 0 To UBound(_recentFolders)
 							If _recentFolders(i).Path.Equals(newDestination.Path) Then
 								KnCopyToCombo1.SelectedItem = _recentFolders(i)
+								_copyTask.SelectedCopyDestination = KnCopyToCombo1.SelectedItem
 								Exit Sub
 							End If
 						Next
@@ -298,9 +300,11 @@ Public Class KNMovieCopyConfiguration
 						End If
 						PopulateComboCopyTo()
 						KnCopyToCombo1.SelectedItem = newDestination
-						' Saves the new path under the key for its array slot, which is 7 when the
-						' list was full and otherwise the new last index.
-						Preferences.SharedInstance.SetValue("CopyRecent" & Array.IndexOf(_recentFolders, newDestination), newDestination.Path)
+						' Saves every recent path under the key for its array slot, so the keys
+						' match the list even when blank or missing entries were skipped on loading.
+						For i As Integer = 0 To UBound(_recentFolders)
+							Preferences.SharedInstance.SetValue("CopyRecent" & i, _recentFolders(i).Path)
+						Next
 					Else
 						' When the dialog is cancelled, the selection falls back to the first
 						' entry, which is iTunes or Documents.
@@ -347,7 +351,14 @@ Public Class KNMovieCopyConfiguration
 		End If
 		
 		' Loads an embedded resource named Write_16x16.png from this type's namespace.
-		Dim editIcon As Icon = System.Drawing.Icon.FromHandle(New Bitmap(Me.GetType, "Write_16x16.png").GetHicon())
+		Dim editIcon As Icon
+		Using editBitmap As New Bitmap(Me.GetType, "Write_16x16.png")
+			Dim hIcon As IntPtr = editBitmap.GetHicon()
+			Using tempIcon As Icon = System.Drawing.Icon.FromHandle(hIcon)
+				editIcon = CType(tempIcon.Clone(), Icon)
+			End Using
+			If Environment.OSVersion.Platform = PlatformID.Win32NT Then DestroyIcon(hIcon)
+		End Using
 		
 		KnSortingPresetCombo1.Items.Add(New SortingPresetItem("Edit Sorting Presets...", Nothing, False, editIcon))
 	End Sub
