@@ -541,7 +541,7 @@ Public Class KNMusicProviderView
         KnTableViewAlbum.AddColumn(_albumTableColumn)
 
         ' Set first row selected the first time
-        KnTableViewArtist.SetSelectedRow(0)
+        KnTableViewAlbum.SetSelectedRow(0)
 
     End Sub
 
@@ -620,7 +620,7 @@ Public Class KNMusicProviderView
         Dim iTunesStatusColumn As New KNControls.KNTableColumn("iTunesStatus", New KNImageActionCell, New KNControls.KNLeopardStyleiTunesHeaderCell(True, True), Nothing)
         ' 45 px wide and not user-resizable.
         iTunesStatusColumn.Width = 45
-        iTunesStatusColumn.MaximumSize = iTunesStatusColumn.Width
+        iTunesStatusColumn.MinimumSize = iTunesStatusColumn.Width
         iTunesStatusColumn.MaximumSize = iTunesStatusColumn.Width
         iTunesStatusColumn.UserResizable = False
         KnTableViewTracks.AddColumn(iTunesStatusColumn)
@@ -681,7 +681,11 @@ Public Class KNMusicProviderView
                 Case "rating" : _trackComparer = New TrackComparer(TrackComparer.SortKey.Rating, suggestedNewSortOrder)
                 Case "iTunesStatus" : _trackComparer = New TrackComparer(TrackComparer.SortKey.iTunesStatus, suggestedNewSortOrder)
                 Case "time" : _trackComparer = New TrackComparer(TrackComparer.SortKey.Length, suggestedNewSortOrder)
-                Case Else : Return System.Windows.Forms.SortOrder.None
+                Case Else
+                    For Each _selectedTrack As PUCore.Track In _selectedItems
+                        KnTableViewTracks.SelectedRows.Add(Array.IndexOf(_tracksToDisplay, _selectedTrack))
+                    Next
+                    Return System.Windows.Forms.SortOrder.None
             End Select
 
             ' 5. Perform the sort
@@ -983,7 +987,7 @@ Public Class KNMusicProviderView
 
                 ' Check if track is missing the genre
                 If _currentTrack.Genre Is Nothing _
-                OrElse _currentTrack.Genre.Trim Is Nothing _
+                OrElse _currentTrack.Genre.Trim = "" _
                 Or _currentTrack.Genre = _genres(CInt(KnTableViewGenre.SelectedRows(0))) Then
                     _addTrack = True
                 End If
@@ -1062,7 +1066,7 @@ Public Class KNMusicProviderView
 
                 ' Check if track is missing the genre
                 If _currentTrack.Genre Is Nothing _
-                OrElse _currentTrack.Genre.Trim Is Nothing _
+                OrElse _currentTrack.Genre.Trim = "" _
                 Or _currentTrack.Genre = _genres(CInt(KnTableViewGenre.SelectedRows(0))) Then
                     _genreMatch = True
                 End If
@@ -1168,7 +1172,7 @@ Public Class KNMusicProviderView
 
                 ' Check if track is missing the genre
                 If _currentTrack.Genre Is Nothing _
-                OrElse _currentTrack.Genre.Trim Is Nothing _
+                OrElse _currentTrack.Genre.Trim = "" _
                 Or _currentTrack.Genre = _genres(CInt(KnTableViewGenre.SelectedRows(0))) Then
                     _genreMatch = True
                 End If
@@ -1263,8 +1267,9 @@ Public Class KNMusicProviderView
 
         ' A non-empty string filters through TrackSearcher. An empty one restores the full list
         ' and resets the label.
-        If (_searchString IsNot Nothing) And (Not _searchString.Equals(String.Empty)) And (_searchString <> "") Then
+        If (_searchString IsNot Nothing) AndAlso (Not _searchString.Equals(String.Empty)) AndAlso (_searchString <> "") Then
             Me._filteredTracks = TrackSearcher.SearchTracks(Me._allMusicTracks, _searchString)
+            _searchLabel = Me._filteredTracks.Length & " of " & Me._allMusicTracks.Length
         Else
             Me._filteredTracks = Me._allMusicTracks
             _searchLabel = "Search"
@@ -1389,10 +1394,11 @@ Public Class KNMusicProviderView
     End Sub
 
     Public Sub ExportTrackList(ByVal _filename As String, ByVal _visibleTracksOnly As Boolean) Implements DataProvider.ExportTrackList
+        Dim _outputFile As System.IO.StreamWriter = Nothing
         Try
             ' The target file is overwritten if it exists. Any failure is shown in a dialog
             ' instead of being thrown.
-            Dim _outputFile As System.IO.StreamWriter = New System.IO.StreamWriter(_filename)
+            _outputFile = New System.IO.StreamWriter(_filename)
             _outputFile.WriteLine("Title, Artist, Album, Length, Size, Type")
             Dim _outputLists(-1) As PUCore.Track
             If _visibleTracksOnly Then
@@ -1405,7 +1411,7 @@ Public Class KNMusicProviderView
             For Each _currentTrack As PUCore.Track In _outputLists
                 ' Every field is wrapped in double quotes, and fields are separated by a comma and
                 ' a space.
-                _outputFile.WriteLine("""" & _currentTrack.Title & """, " & """" & _currentTrack.Artist & """, " & """" & _currentTrack.Album & """, " & """" & iPodUtils.TimeString(_currentTrack.Length, iPodUtils.TimeStringType.kSimple) & """, " & """" & iPodUtils.StorageString(_currentTrack.Size) & """, " & """" & _currentTrack.Type & """")
+                _outputFile.WriteLine("""" & Strings.Replace(_currentTrack.Title, """", """""") & """, " & """" & Strings.Replace(_currentTrack.Artist, """", """""") & """, " & """" & Strings.Replace(_currentTrack.Album, """", """""") & """, " & """" & iPodUtils.TimeString(_currentTrack.Length, iPodUtils.TimeStringType.kSimple) & """, " & """" & iPodUtils.StorageString(_currentTrack.Size) & """, " & """" & _currentTrack.Type & """")
             Next
             _outputFile.Close()
             _outputFile.Dispose()
@@ -1413,6 +1419,8 @@ Public Class KNMusicProviderView
             Dim TaskDialog1 As Global.MusicRescue.TaskDialog = New Global.MusicRescue.TaskDialog()
             TaskDialog1.ShowDialog("Could not export track list", "An error occured exporting track list" & vbCrLf & vbCrLf & "More Information: " & e.Message, TaskDialog.Buttons.OneButton, TaskDialog.MessageType.Exclamation, True, "OK", "&OK", "&OK", "&OK", False, "&Remember choice", False, "Music Rescue")
             TaskDialog1.Dispose()
+        Finally
+            If _outputFile IsNot Nothing Then _outputFile.Dispose()
         End Try
     End Sub
 
@@ -1503,6 +1511,9 @@ Public Class KNMusicProviderView
 
         ' Draw the gradient canvas to the form
         e.Graphics.DrawImageUnscaled(_gradientPic, 0, SplitContainer.SplitterDistance)
+        _linearGradientBrush1.Dispose()
+        _gradientImg.Dispose()
+        _gradientPic.Dispose()
 
     End Sub
 
@@ -1606,9 +1617,9 @@ Public Class KNMusicProviderView
         If _unplayedTracks.Count > 0 Then
             Dim _randomNumber As Integer
             Randomize()
-            ' Rnd lies in [0, 1) and CInt rounds, so the index stays within 0..Count-1. With 3
-            ' tracks, Rnd * 2 lies in [0, 2), giving 0, 1 or 2.
-            _randomNumber = CInt(Rnd() * (_unplayedTracks.Count - 1))
+            ' Rnd lies in [0, 1) and Int truncates, so the index stays within 0..Count-1. With 3
+            ' tracks, Rnd * 3 lies in [0, 3), giving 0, 1 or 2.
+            _randomNumber = CInt(Int(Rnd() * _unplayedTracks.Count))
             Return New PlayableMediaTrack(CType(_unplayedTracks(_randomNumber), PUCore.Track))
         End If
         Return Nothing
@@ -1641,7 +1652,7 @@ Public Class KNMusicProviderView
                             End If
                             If Array.IndexOf(Me._tracksToDisplay, _track) = -1 Then
                                 Me.KnTableViewArtist.SetSelectedRow(0)
-                                Me.KnTableViewArtist.SetSelectedRow(0)
+                                Me.KnTableViewArtist.ScrollToRow(0)
                             End If
                             If Array.IndexOf(Me._tracksToDisplay, _track) = -1 Then
                                 Me.KnTableViewGenre.SetSelectedRow(0)
