@@ -54,7 +54,7 @@ Public Class KNNoteProviderView
 
     Public Sub ExportTrackList(ByVal _filename As String, ByVal _visibleTracksOnly As Boolean) Implements DataProvider.ExportTrackList
         Try
-            Dim _streamWriter As New StreamWriter(_filename)
+            Using _streamWriter As New StreamWriter(_filename)
             _streamWriter.WriteLine("Name, Path, Size")
             Dim _items As Note()
             If _visibleTracksOnly Then
@@ -69,6 +69,7 @@ Public Class KNNoteProviderView
             Next
             _streamWriter.Close()
             _streamWriter.Dispose()
+            End Using
         Catch ex As Exception
             Dim _alert As New TaskDialog
             _alert.ShowDialog("Could not export track list", "An error occured exporting track list" & vbNewLine & vbNewLine & "More Information: " & ex.Message, TaskDialog.Buttons.OneButton, TaskDialog.MessageType.Exclamation, True, "OK", "&OK", "&OK", "&OK", False, "&Remember choice", False, "Music Rescue")
@@ -395,6 +396,9 @@ Public Class KNNoteProviderView
         _graphicsObj.FillEllipse(Brushes.LightGray, CInt(NoteSplitContainer.SplitterWidth / 2 - (NoteSplitContainer.SplitterWidth - 5) / 2), CInt(NoteSplitContainer.Height / 2 - (NoteSplitContainer.SplitterWidth - 5) / 2), NoteSplitContainer.SplitterWidth - 5, NoteSplitContainer.SplitterWidth - 5)
         _graphicsObj.DrawEllipse(Pens.DarkGray, CInt(NoteSplitContainer.SplitterWidth / 2 - (NoteSplitContainer.SplitterWidth - 5) / 2), CInt(NoteSplitContainer.Height / 2 - (NoteSplitContainer.SplitterWidth - 5) / 2), NoteSplitContainer.SplitterWidth - 5, NoteSplitContainer.SplitterWidth - 5)
         e.Graphics.DrawImageUnscaled(_splitterImage, NoteSplitContainer.SplitterDistance, 0)
+        _myBrush.Dispose()
+        _graphicsObj.Dispose()
+        _splitterImage.Dispose()
     End Sub
 
     Private Sub NoteSplitContainer_SplitterMoved(ByVal sender As System.Object, ByVal e As System.Windows.Forms.SplitterEventArgs) Handles NoteSplitContainer.SplitterMoved
@@ -437,7 +441,13 @@ Public Class KNNoteProviderView
             lblSize.Text = iPodUtils.StorageString(selectedNote.Size)
             ' If the icon cannot be read, the previous icon stays.
             Try
-                pbFileIcon.Image = IconExtractor.GetLargeIcon(New FileInfo(selectedNote.Path)).ToBitmap
+                Dim _largeIcon = IconExtractor.GetLargeIcon(New FileInfo(selectedNote.Path))
+                Dim _oldImage As Image = pbFileIcon.Image
+                pbFileIcon.Image = _largeIcon.ToBitmap
+                _largeIcon.Dispose()
+                If Not _oldImage Is Nothing Then
+                    _oldImage.Dispose()
+                End If
             Catch ex As Exception
 
             End Try
