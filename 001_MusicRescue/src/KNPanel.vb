@@ -20,8 +20,16 @@ Public Class KNPanel
         If _drawGradient Then
             ' The brush is rebuilt on every paint so the gradient spans the panel's current
             ' height, not the height it had when constructed.
+            If _gradientBrush IsNot Nothing Then _gradientBrush.Dispose()
             _gradientBrush = New Drawing2D.LinearGradientBrush(New Point(0, 0), New Point(0, Me.Height), Color.FromArgb(235, 235, 235), Color.FromArgb(195, 195, 195))
             e.Graphics.FillRectangle(_gradientBrush, Me.ClientRectangle)
+        End If
+    End Sub
+
+    Private Sub KNPanel_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        If _gradientBrush IsNot Nothing Then
+            _gradientBrush.Dispose()
+            _gradientBrush = Nothing
         End If
     End Sub
 
