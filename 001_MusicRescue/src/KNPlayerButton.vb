@@ -111,11 +111,16 @@ Public Class KNPlayerButton
         Dim upRight As New Bitmap(Me.GetType, "up_right.png")
 
         'Create mouse-up bg image for entire button
+        If _mouseUpBgImg IsNot Nothing Then _mouseUpBgImg.Dispose()
         _mouseUpBgImg = New Bitmap(Me.Width, Me.Height)
         Dim g As Graphics = Graphics.FromImage(_mouseUpBgImg)
         g.DrawImage(upLeft, 0, 0, upLeft.Width, Me.Height)
         g.DrawImage(upCenter, upLeft.Width, 0, Me.Width - (upLeft.Width + upRight.Width), Me.Height)
         g.DrawImage(upRight, Me.Width - (upRight.Width + 1), 0, upRight.Width, Me.Height)
+        g.Dispose()
+        upLeft.Dispose()
+        upCenter.Dispose()
+        upRight.Dispose()
         _backgroundImg = _mouseUpBgImg
         ' Rebuilding resets to the released look, including during a press, and picks up the
         ' current Image.
@@ -127,11 +132,16 @@ Public Class KNPlayerButton
         Dim downRight As New Bitmap(Me.GetType, "down_right.png")
 
         'Draw down image for entire button
+        If _mouseDownBgImg IsNot Nothing Then _mouseDownBgImg.Dispose()
         _mouseDownBgImg = New Bitmap(Me.Width, Me.Height)
         Dim g2 As Graphics = Graphics.FromImage(_mouseDownBgImg)
         g2.DrawImage(downLeft, 0, 0, downLeft.Width, Me.Height)
         g2.DrawImage(downCenter, downLeft.Width, 0, Me.Width - (downLeft.Width + downRight.Width), Me.Height)
         g2.DrawImage(downRight, Me.Width - (downRight.Width + 1), 0, downRight.Width, Me.Height)
+        g2.Dispose()
+        downLeft.Dispose()
+        downCenter.Dispose()
+        downRight.Dispose()
     End Sub
 
     Public Property Image() As Image
