@@ -429,7 +429,7 @@ Public Class KNPlaylistProviderView
 
         Dim iTunesColumn As New KNTableColumn("iTunesStatus", New KNImageActionCell, New KNLeopardStyleiTunesHeaderCell(True, True), Nothing)
         iTunesColumn.Width = 45
-        iTunesColumn.MaximumSize = iTunesColumn.Width
+        iTunesColumn.MinimumSize = iTunesColumn.Width
         iTunesColumn.MaximumSize = iTunesColumn.Width
         iTunesColumn.UserResizable = False
         KnTableViewTracks.AddColumn(iTunesColumn)
@@ -498,7 +498,6 @@ Public Class KNPlaylistProviderView
             For Each row As Integer In KnTableViewTracks.SelectedRows
                 selectedTracks.Add(_filteredTracks(row))
             Next
-            KnTableViewTracks.SelectedRows.Clear()
 
             Select Case column.Identifier
                 Case "#"
@@ -522,6 +521,7 @@ Public Class KNPlaylistProviderView
                     Return SortOrder.None
             End Select
 
+            KnTableViewTracks.SelectedRows.Clear()
             Array.Sort(_filteredTracks, comparer)
 
             'Select stored tracks
@@ -748,9 +748,10 @@ Public Class KNPlaylistProviderView
     '
     Public Sub SearchStringChanged(ByVal _searchString As String) Implements DataProvider.SearchStringChanged
         'Search Allsongs to filter
-        If (Not _searchString Is Nothing) And (Not _searchString.Equals(String.Empty)) And (_searchString <> "") Then
+        If (Not _searchString Is Nothing) AndAlso (Not _searchString.Equals(String.Empty)) AndAlso (_searchString <> "") Then
             ' filter tracks
             _filteredTracks = TrackSearcher.SearchTracks(_allPlaylistTracks, _searchString)
+            _searchLabel = _filteredTracks.Length & " of " & _allPlaylistTracks.Length
         Else
             _filteredTracks = _allPlaylistTracks.Clone
             _searchLabel = "Search"
@@ -790,7 +791,9 @@ Public Class KNPlaylistProviderView
         QueueChanged()
 
         'redraw track / searchstring area
-        myDelegate.searchLabelChanged(Me, _searchLabel)
+        If Not myDelegate Is Nothing Then
+            myDelegate.searchLabelChanged(Me, _searchLabel)
+        End If
 
         'Update selection
         TracksList_SelectionChanged(KnTableViewTracks.SelectedRows)
@@ -884,8 +887,9 @@ Public Class KNPlaylistProviderView
 
     Public Sub ExportTrackList(ByVal _filename As String, ByVal _visibleTracksOnly As Boolean) Implements DataProvider.ExportTrackList
         Dim exportTracks As PUCore.Track()
+        Dim swOutFile As System.IO.StreamWriter = Nothing
         Try
-            Dim swOutFile As New System.IO.StreamWriter(_filename)
+            swOutFile = New System.IO.StreamWriter(_filename)
             swOutFile.WriteLine("Title, Artist, Album, Length, Size, Type")
 
             ' The visible-only export writes the tracks in the current filter and sort order.
@@ -900,7 +904,7 @@ Public Class KNPlaylistProviderView
                 ' Each field is wrapped in double quotes and separated by ", ", giving rows like
                 ' "Song", "Artist", "Album", "3:45", "5 MB", "MP3". The header line above is not
                 ' quoted.
-                swOutFile.WriteLine("""" & _track.Title & """, """ & _track.Artist & """, """ & _track.Album & """, """ & iPodUtils.TimeString(_track.Length, iPodUtils.TimeStringType.kSimple) & """, """ & iPodUtils.StorageString(_track.Size) & """, """ & _track.Type & """")
+                swOutFile.WriteLine("""" & Replace(_track.Title, """", """""") & """, """ & Replace(_track.Artist, """", """""") & """, """ & Replace(_track.Album, """", """""") & """, """ & iPodUtils.TimeString(_track.Length, iPodUtils.TimeStringType.kSimple) & """, """ & iPodUtils.StorageString(_track.Size) & """, """ & _track.Type & """")
             Next
             swOutFile.Close()
             swOutFile.Dispose()
@@ -911,6 +915,10 @@ Public Class KNPlaylistProviderView
                                 TaskDialog.Buttons.OneButton, TaskDialog.MessageType.Exclamation, _
                                 True, "&OK", "&OK", "&OK", "&OK", False, "&Remember choice", False, "Music Rescue")
             iDialog.Dispose()
+        Finally
+            If swOutFile IsNot Nothing Then
+                swOutFile.Dispose()
+            End If
         End Try
     End Sub
 
@@ -1030,10 +1038,10 @@ Public Class KNPlaylistProviderView
         If _tempList.Count > 0 Then
             ' Randomize reseeds from the system timer on every call.
             Randomize()
-            ' Assigning the Single to an Integer rounds it, so the index stays within 0 to Count -
-            ' 1. With a Count of 3, Rnd() * 2 gives 0 below 0.5, 1 from 0.5 to 1.5, and 2 above
-            ' that.
-            Dim index As Integer = Rnd() * (_tempList.Count - 1)
+            ' Int truncates the scaled value, so the index stays within 0 to Count - 1 with each
+            ' index equally likely. With a Count of 3, Rnd() * 3 gives 0 below 1, 1 from 1 to 2,
+            ' and 2 above that.
+            Dim index As Integer = CInt(Int(Rnd() * _tempList.Count))
             Return New PlayableMediaTrack(DirectCast(_tempList(index), Track))
         Else
             Return Nothing
