@@ -150,6 +150,7 @@ Partial Public Class KNPodcastProviderView
         If _searchString IsNot Nothing AndAlso Not _searchString.Equals(String.Empty) AndAlso _searchString <> "" Then
             If _selectedPodcast IsNot Nothing Then
                 _filteredTracks = TrackSearcher.SearchTracks(_selectedPodcast.getTracks, _searchString)
+                _searchLabel = _filteredTracks.Length & " of " & _selectedPodcast.getTracks().Length
             Else
                 ' With no podcast selected there is nothing to search, so the term is dropped and
                 ' the label reads "0 of 0".
@@ -159,7 +160,7 @@ Partial Public Class KNPodcastProviderView
         Else
             'got no search terms - 
             If _selectedPodcast IsNot Nothing Then
-                _filteredTracks = _selectedPodcast.getTracks
+                _filteredTracks = _selectedPodcast.getTracks.Clone
             End If
             _searchLabel = "Search"
             _searchString = Nothing
@@ -271,8 +272,9 @@ Partial Public Class KNPodcastProviderView
     End Sub
 
     Public Sub ExportTrackList(ByVal _fileName As String, ByVal _visibleTracksOnly As Boolean) Implements DataProvider.ExportTrackList
+        Dim _fileWriter As System.IO.StreamWriter = Nothing
         Try
-            Dim _fileWriter As New System.IO.StreamWriter(_fileName)
+            _fileWriter = New System.IO.StreamWriter(_fileName)
 
             _fileWriter.WriteLine("Podcast, Length, Release Date, Size, Type")
             Dim _tracks() As Track = {}
@@ -292,11 +294,12 @@ Partial Public Class KNPodcastProviderView
             For Each _track As Track In _tracks
                 ' Each field is wrapped in double quotes and separated by ", ", in the header's
                 ' order. The "Podcast" column holds the episode title.
-                _fileWriter.WriteLine("""" & _track.Title & """, """ & iPodUtils.TimeString(_track.Length, iPodUtils.TimeStringType.kSimple) & """, """ & _track.DateReleased & """, """ & iPodUtils.StorageString(_track.Size) & """, """ & _track.Type & """")
+                _fileWriter.WriteLine("""" & Replace(_track.Title, """", """""") & """, """ & iPodUtils.TimeString(_track.Length, iPodUtils.TimeStringType.kSimple) & """, """ & _track.DateReleased & """, """ & iPodUtils.StorageString(_track.Size) & """, """ & _track.Type & """")
             Next
             _fileWriter.Close()
             _fileWriter.Dispose()
         Catch ex As Exception
+            If _fileWriter IsNot Nothing Then _fileWriter.Dispose()
             Dim _taskDialog As New TaskDialog
             _taskDialog.ShowDialog("Could not export track list", "An error occured exporting track list" & vbNewLine & vbNewLine & "More Information: " & ex.Message, TaskDialog.Buttons.OneButton, TaskDialog.MessageType.Exclamation, True, "&OK", "&OK", "&OK", "&OK", False, "&Remember choice", False, "Music Rescue")
             _taskDialog.Dispose()
@@ -473,7 +476,6 @@ Partial Public Class KNPodcastProviderView
             For Each row As Integer In KnTableViewPodcasts.SelectedRows
                 selectionClone.Add(_filteredTracks(row))
             Next
-            KnTableViewPodcasts.SelectedRows.Clear()
             Dim trackComparer As System.Collections.IComparer
 
             Select Case (column.Identifier)
@@ -506,6 +508,7 @@ Partial Public Class KNPodcastProviderView
                     Return SortOrder.None
             End Select
 
+            KnTableViewPodcasts.SelectedRows.Clear()
             System.Array.Sort(_filteredTracks, trackComparer)
             For Each track As Track In selectionClone
                 KnTableViewPodcasts.SelectedRows.Add(Array.IndexOf(_filteredTracks, track))
@@ -697,9 +700,9 @@ Partial Public Class KNPodcastProviderView
             Next
             If trackCollection.Count > 0 Then
                 Randomize()
-                ' Rnd is in [0, 1) and the assignment to Integer rounds, so the index stays within
-                ' 0 to Count - 1. With 5 tracks left, Rnd 0.9 gives 3.6, which rounds to 4.
-                Dim index As Integer = Rnd() * (trackCollection.Count - 1)
+                ' Rnd is in [0, 1) and Int truncates, so the index stays within
+                ' 0 to Count - 1. With 5 tracks left, Rnd 0.9 gives 4.5, which truncates to 4.
+                Dim index As Integer = CInt(Int(Rnd() * trackCollection.Count))
                 Return New PlayableMediaTrack(trackCollection(index))
             Else
                 Return Nothing
@@ -758,7 +761,7 @@ Partial Public Class KNPodcastProviderView
         ' ComboBoxPodcasts items were added in _podcasts order, so SelectedIndex indexes _podcasts
         ' directly. The reload only runs when the podcast actually changes. A call with the same
         ' podcast, such as from UpdateInterface, only refreshes the artwork below.
-        If _selectedPodcast IsNot _podcasts(ComboBoxPodcasts.SelectedIndex) Then
+        If ComboBoxPodcasts.SelectedIndex <> -1 AndAlso _selectedPodcast IsNot _podcasts(ComboBoxPodcasts.SelectedIndex) Then
             _selectedPodcast = _podcasts(ComboBoxPodcasts.SelectedIndex)
             ' Sorting works in place with Array.Sort on _filteredTracks, so this takes a copy. The
             ' "#" column and the index comparer read positions from getTracks, which must keep the
