@@ -221,7 +221,7 @@ Public Class KNPrefiPodProfiles
     End Sub
 
     Private Sub pnlProfileList_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles pnlProfileList.Paint
-        e.Graphics.DrawLine(Pens.DarkGray, pnlProfileList.Width - 1, 0, pnlProfileList.Width - 1, pnlProfile.Height)
+        e.Graphics.DrawLine(Pens.DarkGray, pnlProfileList.Width - 1, 0, pnlProfileList.Width - 1, pnlProfileList.Height)
     End Sub
 
     Private Sub pnlNoProfiles_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles pnlNoProfiles.Paint
