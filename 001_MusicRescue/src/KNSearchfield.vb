@@ -24,7 +24,7 @@ Public Class KNSearchfield
         txtSearch.Focus()
     End Sub
 
-    Private Sub pbMagnifyingGlass_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub pbMagnifyingGlass_Click(sender As System.Object, e As System.EventArgs) Handles pbMagnifyingGlass.Click
         txtSearch.Focus()
     End Sub
 
@@ -52,9 +52,13 @@ Public Class KNSearchfield
         path2.AddLine(Me.Height + 1, 1, Me.Width - Me.Height, 1)
         path2.AddArc(Me.Width - Me.Height, 1, Me.Height, Me.Height, 270, 90)
 
-        e.Graphics.DrawPath(New Pen(Color.LightGray, 2), path)
-        e.Graphics.DrawPath(New Pen(Color.DarkGray, 2), path2)
-        e.Graphics.DrawPath(New Pen(Color.Gray, 1), path2)
+        Using lightPen As New Pen(Color.LightGray, 2), darkPen As New Pen(Color.DarkGray, 2), grayPen As New Pen(Color.Gray, 1)
+            e.Graphics.DrawPath(lightPen, path)
+            e.Graphics.DrawPath(darkPen, path2)
+            e.Graphics.DrawPath(grayPen, path2)
+        End Using
+        path.Dispose()
+        path2.Dispose()
 
     End Sub
 
