@@ -161,12 +161,17 @@ Partial Public Class KNStartupChooseiPod
 
             gp.CloseFigure()
 
-            e.Graphics.FillPath(New SolidBrush(Color.FromArgb(230, 230, 230)), gp)
-            e.Graphics.DrawPath(New Pen(Color.FromArgb(167, 167, 167), 2), gp)
+            Using fillBrush As New SolidBrush(Color.FromArgb(230, 230, 230)), outlinePen As New Pen(Color.FromArgb(167, 167, 167), 2)
+                e.Graphics.FillPath(fillBrush, gp)
+                e.Graphics.DrawPath(outlinePen, gp)
+            End Using
+            gp.Dispose()
         End If
 
         e.Graphics.DrawImage(Me.LargeiPodImageList.Images(e.Item.ImageIndex), imageRect)
-        e.Graphics.DrawString(s2, Me.iPodListView.Font, New SolidBrush(Me.iPodListView.ForeColor), stringRect)
+        Using textBrush As New SolidBrush(Me.iPodListView.ForeColor)
+            e.Graphics.DrawString(s2, Me.iPodListView.Font, textBrush, stringRect)
+        End Using
         Me.ResumeLayout()
     End Sub
 
