@@ -104,7 +104,8 @@ Public Class KNTrackbar
         gp.CloseAllFigures()
 
         'Draw play marker
-        Dim pmBrush As Brush = New SolidBrush(_penColor)
+        Dim pmSolidBrush As New SolidBrush(_penColor)
+        Dim pmBrush As Brush = pmSolidBrush
 
         ' Without gradients the filled part is not drawn and the marker is solid PenColor.
         If _drawGradients Then
@@ -112,9 +113,14 @@ Public Class KNTrackbar
             pmBrush = _pmGradBrush
         End If
 
-        e.Graphics.DrawPath(New Pen(_penColor, _penWidth), trackbarPath)
+        Dim outlinePen As New Pen(_penColor, _penWidth)
+        e.Graphics.DrawPath(outlinePen, trackbarPath)
         e.Graphics.FillEllipse(pmBrush, _playmarkerPosition, CSng(Me.Height / 2 - _playMarkerHeight / 2), _playMarkerHeight, _playMarkerHeight)
-        e.Graphics.DrawEllipse(New Pen(_penColor, _penWidth), _playmarkerPosition, CSng(Me.Height / 2 - _playMarkerHeight / 2), _playMarkerHeight, _playMarkerHeight)
+        e.Graphics.DrawEllipse(outlinePen, _playmarkerPosition, CSng(Me.Height / 2 - _playMarkerHeight / 2), _playMarkerHeight, _playMarkerHeight)
+        outlinePen.Dispose()
+        pmSolidBrush.Dispose()
+        trackbarPath.Dispose()
+        gp.Dispose()
     End Sub
 
     Public Property Value() As Double
@@ -194,6 +200,9 @@ Public Class KNTrackbar
     ''' </summary>
     Private Sub BuildGradientBrushes()
         'Build brushes
+        If _tbGradBrush IsNot Nothing Then _tbGradBrush.Dispose()
+        If _pmGradBrushUp IsNot Nothing Then _pmGradBrushUp.Dispose()
+        If _pmGradBrushDown IsNot Nothing Then _pmGradBrushDown.Dispose()
         _tbGradBrush = New LinearGradientBrush(New Point(0, Me.Height / 2 - _trackbarHeight / 2 - 1), New Point(0, Me.Height / 2 + _trackbarHeight / 2 + 1), Color.Gray, Color.LightGray)
         _pmGradBrushUp = New LinearGradientBrush(New Point(0, CInt(Me.Height / 2 - _playMarkerHeight) - 1), New Point(0, CInt(Me.Height / 2 + _playMarkerHeight) + 1), Color.LightGray, Color.Gray)
         _pmGradBrushDown = New LinearGradientBrush(New Point(0, CInt(Me.Height / 2 - _playMarkerHeight) - 1), New Point(0, CInt(Me.Height / 2 + _playMarkerHeight) + 1), Color.Gray, Color.LightGray)
