@@ -32,6 +32,7 @@ Public Class KNVideoButton
         If _foregroundImg IsNot Nothing Then
             ' Darkening a copy leaves the caller's bitmap unchanged. This runs on every
             ' ForegroundImage assignment.
+            If _mouseDownImg IsNot Nothing Then _mouseDownImg.Dispose()
             _mouseDownImg = _foregroundImg.Clone
 
             With _mouseDownImg
