@@ -400,7 +400,7 @@ Public Class LastResortCopySource
                     If _isAFCDevice Then
                         _readFileStream = iPhoneFile.OpenRead(_AFCiPodProvider, _file.FullPath)
                     Else
-                        _readFileStream = New FileStream(_file.FullPath, FileMode.Open)
+                        _readFileStream = New FileStream(_file.FullPath, FileMode.Open, FileAccess.Read)
                     End If
                     
                     'Write file data
@@ -428,6 +428,11 @@ Public Class LastResortCopySource
                     
                     'Not good :(
                     _file.CopyStatus = LastResortCopyFile.LastResortCopyStatus.kFileFailed
+                    Try
+                        If _readFileStream IsNot Nothing Then _readFileStream.Close()
+                        If _copyFileStream IsNot Nothing Then _copyFileStream.Close()
+                    Catch
+                    End Try
                     Dim tDialog As New TaskDialog
                     tDialog.Prepare("Could not copy file", "An error occurred copying " & _file.Filename & "." & vbCrLf & vbCrLf & ex.Message() & vbCrLf & vbCrLf & "What would you like to do?", _
                                         TaskDialog.Buttons.TwoButtons, _
