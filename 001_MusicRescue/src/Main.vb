@@ -12,8 +12,8 @@ Module Main
 	Private Delegate Function SetForegroundWindowFunction(hwnd As IntPtr) As Long
     Private SetForegroundWindow As SetForegroundWindowFunction = Nothing
 	
-	Private Declare Function LoadLibrary Lib "kernel32.dll" Alias "LoadLibraryA" (ByVal lpLibFileName As String) As Integer 
-	Private Declare Function GetProcAddress Lib "kernel32.dll" (ByVal hModule As Integer, ByVal lpProcName As String) As Integer
+	Private Declare Function LoadLibrary Lib "kernel32.dll" Alias "LoadLibraryA" (ByVal lpLibFileName As String) As IntPtr 
+	Private Declare Function GetProcAddress Lib "kernel32.dll" (ByVal hModule As IntPtr, ByVal lpProcName As String) As IntPtr
 	
 	Public _tableViewHeaderFont As Font = New Font(New FontFamily("Tahoma"), 8.0F, FontStyle.Bold, GraphicsUnit.Point)
 	
@@ -121,9 +121,9 @@ Module Main
 			If Process.GetProcessesByName(_procName).Length > 1 Then
 				For Each _proc As Process In Process.GetProcessesByName(_procName)
 					If _proc.Id <> Process.GetCurrentProcess.Id And _proc.Responding And SetForegroundWindow IsNot Nothing Then
-						SetForegroundWindow(_proc.Handle)
-						SetForegroundWindow(_proc.MainWindowHandle)
-						Return True
+						If _proc.MainWindowHandle <> IntPtr.Zero AndAlso (SetForegroundWindow(_proc.MainWindowHandle) And &HFFFFFFFFL) <> 0 Then
+							Return True
+						End If
 					End If
 				Next
 			End If
