@@ -251,7 +251,8 @@ Partial Class MainWindow
         'QuickRuleToolStripMenuItem
         '
         Me.QuickRuleToolStripMenuItem.Name = "QuickRuleToolStripMenuItem"
-        Me.QuickRuleToolStripMenuItem.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.Q), System.Windows.Forms.Keys)
+        Me.QuickRuleToolStripMenuItem.ShortcutKeys = CType(((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.Shift) _
+                    Or System.Windows.Forms.Keys.R), System.Windows.Forms.Keys)
         Me.QuickRuleToolStripMenuItem.Size = New System.Drawing.Size(270, 22)
         Me.QuickRuleToolStripMenuItem.Text = "Quick &Rule..."
         '
