@@ -110,6 +110,7 @@ Public Class MainWindow
                                 CType(_selectedProviderView, DataProvider).UpdateInterface()
                                 KnBrowseButton1.Enabled = CType(_selectedProviderView, DataProvider).AllowsBrowse()
                             End If
+                            Exit For
                         Else
                             i += Provider.Providers.Length + 1
                         End If
@@ -275,6 +276,7 @@ Public Class MainWindow
     Private Sub LastResortCopyToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LastResortCopyToolStripMenuItem.Click
         Dim lastResortDialog As LastResortWindow = New LastResortWindow
         lastResortDialog.ShowDialog()
+        lastResortDialog.Dispose()
     End Sub
 
     Private Sub BeginCopyToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BeginCopyToolStripMenuItem.Click
@@ -554,6 +556,7 @@ Public Class MainWindow
     Private Sub AboutToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AboutToolStripMenuItem.Click
         Dim aboutDialog As New AboutWindow
         aboutDialog.ShowDialog()
+        aboutDialog.Dispose()
     End Sub
 
     Private Sub KnBrowseButton1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles KnBrowseButton1.Click
@@ -599,6 +602,7 @@ Public Class MainWindow
         Dim textBrush As SolidBrush = New SolidBrush(Color.Black)
 
         If Not Enabled Then
+            textBrush.Dispose()
             textBrush = New SolidBrush(Color.Gray)
         End If
 
@@ -619,6 +623,11 @@ Public Class MainWindow
             ' Draw the text
             e.Graphics.DrawString(_strSearch, detailFont, textBrush, CInt((Me.KnSearchfield1.Left + Me.KnSearchfield1.Width / 2) - (e.Graphics.MeasureString(_strSearch, detailFont).Width / 2)), Me.KnSearchfield1.Top + Me.KnSearchfield1.Height + 6)
         End If
+
+        headerFont.Dispose()
+        detailFont.Dispose()
+        shadowBrush.Dispose()
+        textBrush.Dispose()
     End Sub
 
     Private Sub KnPanelBottom_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles KnPanelBottom.MouseDown
@@ -649,6 +658,7 @@ Public Class MainWindow
         End If
 
         If Not Enabled Then
+            textBrush.Dispose()
             textBrush = New SolidBrush(Color.Gray)
         End If
 
@@ -657,6 +667,10 @@ Public Class MainWindow
 
         ' Draw the text
         e.Graphics.DrawString(_strBottomStatus, detailFont, textBrush, CInt((KnPanelBottom.Width / 2) - (e.Graphics.MeasureString(_strBottomStatus, detailFont).Width / 2)), CInt((KnPanelBottom.Height / 2) - (e.Graphics.MeasureString(_strBottomStatus, detailFont).Height / 2)))
+
+        detailFont.Dispose()
+        shadowBrush.Dispose()
+        textBrush.Dispose()
     End Sub
 
     Private Sub KnPanelBottom_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles KnPanelBottom.Resize
@@ -737,7 +751,7 @@ Public Class MainWindow
             Return _disconnectionClose
         End Get
         Set(ByVal Value As Boolean)
-            _disconnectionClose = True
+            _disconnectionClose = Value
         End Set
     End Property
 
