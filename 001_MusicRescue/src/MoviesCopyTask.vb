@@ -367,7 +367,8 @@ Public Class MoviesCopyTask
         End If
         Dim myResult As TaskDialog.CustomDialogResult
         Dim myDialog As TaskDialog = New TaskDialog
-        myDialog.ShowDialog("Copying of Movies aborted", "Failed to copy the movie ", TaskDialog.Buttons.OneButton, TaskDialog.MessageType.Critical, False, "&OK", "&OK", "&OK", "&OK", False, "&Remember choice", False, "Music Rescue")
+        myResult = myDialog.ShowDialog("Copying of Movies aborted", "Failed to copy the movie ", TaskDialog.Buttons.OneButton, TaskDialog.MessageType.Critical, False, "&OK", "&OK", "&OK", "&OK", False, "&Remember choice", False, "Music Rescue")
+        myDialog.Dispose()
         Return myResult
     End Function
 
