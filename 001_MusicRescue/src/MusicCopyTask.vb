@@ -398,7 +398,9 @@ Public Class MusicCopyTask : Implements CopyTask, CopyTaskWithiTunes, FileCopier
         End If
 
         Dim _dialog As TaskDialog = New TaskDialog
-        _dialog.ShowDialog("Copying of Music aborted", "Failed to copy the file " & _file.Name & " (" & _file.Path & ")." & vbCrLf & vbCrLf & "Check the Copy Log (Advanced -> Show Copy Log) for more information. Please unqueue this track and start copying again to continue." & vbCrLf & vbCrLf & "You can change how Music Rescue handles copy errors on the Copying pane of the Edit -> Preferences... window.", TaskDialog.Buttons.OneButton, TaskDialog.MessageType.Critical, False, "&OK", "&OK", "&OK", "&OK", False, "&Remember choice", False, "Music Rescue")
+        Dim theReply As TaskDialog.CustomDialogResult = _dialog.ShowDialog("Copying of Music aborted", "Failed to copy the file " & _file.Name & " (" & _file.Path & ")." & vbCrLf & vbCrLf & "Check the Copy Log (Advanced -> Show Copy Log) for more information. Please unqueue this track and start copying again to continue." & vbCrLf & vbCrLf & "You can change how Music Rescue handles copy errors on the Copying pane of the Edit -> Preferences... window.", TaskDialog.Buttons.OneButton, TaskDialog.MessageType.Critical, False, "&OK", "&OK", "&OK", "&OK", False, "&Remember choice", False, "Music Rescue")
+        _dialog.Dispose()
+        Return theReply
     End Function
 
     Public Delegate Function OnFileExistsActionDelegate(ByVal _file As CopyableFile, ByVal _conflictingFile As String) As FileCopier.OnFileExistsAction
