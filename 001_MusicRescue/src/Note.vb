@@ -34,21 +34,30 @@ Public Class Note
     Private Sub ReadValues()
         Try
             Dim FI As FileInfo = New FileInfo(_path)
-            ' Reads in chunks of 1024 * 256 = 262,144 bytes and decodes each chunk as UTF-8,
-            ' appending to the contents.
+            ' Reads in chunks of 1024 * 256 = 262,144 bytes and decodes them as UTF-8, carrying
+            ' characters split across chunks over to the next one, appending to the contents.
             Dim data = New Byte(1024 * 256 - 1) {}
             Dim n As Integer
-            _lastmodifiedDate = FI.CreationTime
+            _lastmodifiedDate = FI.LastWriteTime
             _bytes = FI.Length
 
-            Dim reader As Stream = New FileStream(_path, FileMode.Open)
-            n = reader.Read(data, 0, 1024 * 256)
-            While n > 0
-                _contents += System.Text.Encoding.UTF8.GetString(data, 0, n)
+            Using reader As Stream = New FileStream(_path, FileMode.Open, FileAccess.Read)
+                Dim utf8Decoder As Decoder = System.Text.Encoding.UTF8.GetDecoder()
+                Dim chars = New Char(System.Text.Encoding.UTF8.GetMaxCharCount(1024 * 256) - 1) {}
+                Dim c As Integer
                 n = reader.Read(data, 0, 1024 * 256)
-            End While
-            reader.Close()
-            reader.Dispose()
+                While n > 0
+                    c = utf8Decoder.GetChars(data, 0, n, chars, 0)
+                    _contents += New String(chars, 0, c)
+                    n = reader.Read(data, 0, 1024 * 256)
+                End While
+                c = utf8Decoder.GetChars(data, 0, 0, chars, 0, True)
+                If c > 0 Then
+                    _contents += New String(chars, 0, c)
+                End If
+                reader.Close()
+                reader.Dispose()
+            End Using
         Catch ex As Exception
             ' Any failure, including a missing file, replaces the contents with this text. Size
             ' and date keep whatever was set before the failure.
@@ -95,7 +104,7 @@ Public Class Note
     ''' </summary>
     Public Function ReadStreamToFile() As Stream Implements CopyableFile.ReadStreamToFile
 
-        Return New FileStream(_path, FileMode.Open)
+        Return New FileStream(_path, FileMode.Open, FileAccess.Read)
 
     End Function
 
