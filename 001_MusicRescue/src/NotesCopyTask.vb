@@ -319,10 +319,12 @@ Public Class NotesCopyTask
         End If
 
         Dim notCopiedDialog As New TaskDialog
-        notCopiedDialog.ShowDialog("Copying of Notes aborted", "Failed to copy the note " & _file.Name() & " (" & _file.Path & ")." & vbCrLf & vbCrLf & _
+        Dim result As TaskDialog.CustomDialogResult = notCopiedDialog.ShowDialog("Copying of Notes aborted", "Failed to copy the note " & _file.Name() & " (" & _file.Path & ")." & vbCrLf & vbCrLf & _
                                    "Check the Copy Log (Advanced -> Show Copy Log) for more information. Please unqueue this track and start copying again to continue." & vbCrLf & vbCrLf & _
                                    "You can change how Music Rescue handles copy errors on the Copying pane of the Edit -> Preferences... window.", _
                                    TaskDialog.Buttons.OneButton, TaskDialog.MessageType.Critical, False, "&OK", "&OK", "&OK", "&OK", False, "&Remember choice", False, "Music Rescue")
+        notCopiedDialog.Dispose()
+        Return result
     End Function
 
     Delegate Function OnFileExistsActionDelegate(ByVal _file As CopyableFile, ByVal _conflictingFile As String) As FileCopier.OnFileExistsAction
