@@ -57,7 +57,7 @@ End Class
                 Dim yName As IComparable = yPlaylist.Name
 
                 If xName Is Nothing Then
-                    Return 1
+                    Return If(yName Is Nothing, 0, 1)
                 ElseIf yName Is Nothing Then
                     Return -1
                 ElseIf TypeOf xPlaylist Is PurchasedPlaylist And Not TypeOf yPlaylist Is PurchasedPlaylist Then
