@@ -391,7 +391,9 @@ Public Class PodcastsCopyTask
         End If
 
         Dim td As New TaskDialog()
-        td.ShowDialog("Copying of Podcasts aborted", "Failed to copy the podcast " & _file.Name, TaskDialog.Buttons.OneButton, TaskDialog.MessageType.Critical, False, "&OK", "&OK", "&OK", "&OK", False, "&Remember choice", False, "Music Rescue")
+        Dim result As TaskDialog.CustomDialogResult = td.ShowDialog("Copying of Podcasts aborted", "Failed to copy the podcast " & _file.Name, TaskDialog.Buttons.OneButton, TaskDialog.MessageType.Critical, False, "&OK", "&OK", "&OK", "&OK", False, "&Remember choice", False, "Music Rescue")
+        td.Dispose()
+        Return result
     End Function
 
     ''' <summary>
