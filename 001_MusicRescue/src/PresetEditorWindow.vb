@@ -165,6 +165,7 @@ Public Class PresetEditorWindow
         Dim gfx As System.Drawing.Graphics = Me.CreateGraphics
         ' The actual vertical DPI replaces the 96 default before any height is worked out from it.
         _dpi = gfx.DpiY
+        gfx.Dispose()
     End Sub
 
     Private Sub PresetEditorWindow_FormClosed(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
@@ -241,7 +242,7 @@ Public Class PresetEditorWindow
         spacer2.MinimumSize = spacer1.Width
         spacer2.MaximumSize = spacer1.Width
         spacer2.UserResizable = False
-        KnTableViewTokenPalette.AddColumn(spacer1)
+        KnTableViewTokenPalette.AddColumn(spacer2)
 
         Dim column3 As New KNControls.KNTableColumn("col3", token1, Nothing, Nothing)
         column3.Width = column1.Width
