@@ -232,7 +232,7 @@ Public Class Profile
 #End Region
 
 #Region "Methods"
-    Public Function toString() As String
+    Public Overrides Function toString() As String
         Return _LastKnownName
     End Function
 
@@ -335,8 +335,8 @@ Public Class Profile
         If Not _iPod Is Nothing AndAlso iPodIsConnected Then
             ' No roaming file means nothing is changed. It is created on the next save.
             If _iPod.FileExists(_iPodRoamingProfileLocation) Then
+                Dim _reader As IO.BinaryReader = Nothing
                 Try
-                    Dim _reader As IO.BinaryReader
                     If TypeOf _iPod Is AFCiPod Then
                         Dim _stream As iPhoneFile = iPhoneFile.OpenRead(CType(_iPod, AFCiPod).AFCProvider, _iPodRoamingProfileLocation)
                         _reader = New IO.BinaryReader(_stream)
@@ -381,6 +381,14 @@ Public Class Profile
                     Dim _taskDialog As New TaskDialog
                     _taskDialog.ShowDialog("Failed to Read iPod Roaming Profile", "An error error occured reading the iPod's roaming profile file, and some data may have been lost.", TaskDialog.Buttons.OneButton, TaskDialog.MessageType.Critical)
                     _taskDialog.Dispose()
+                Finally
+                    Try
+                        If Not _reader Is Nothing Then
+                            _reader.Close()
+                        End If
+                    Catch ex As Exception
+
+                    End Try
                 End Try
             End If
         End If
