@@ -73,7 +73,9 @@ Public Class QuickRecoverController
 
         ' Everything except pnlLeft is removed so the base view can fill the rest of the
         ' window.
-        For Each _control As Control In _window.Controls
+        Dim _controls(_window.Controls.Count - 1) As Control
+        _window.Controls.CopyTo(_controls, 0)
+        For Each _control As Control In _controls
             If _control IsNot _window.pnlLeft Then
                 _window.Controls.Remove(_control)
             End If
@@ -390,6 +392,11 @@ Public Class QuickRecoverController
     ''' </summary>
     Public Sub CopyIsProgressing(ByVal _curTrackNum As Integer) Implements CopyTaskDelegate.CopyIsProgressing
         Try
+            If _window.InvokeRequired Then
+                _window.Invoke(New Action(Of Integer)(AddressOf CopyIsProgressing), _curTrackNum)
+                Exit Sub
+            End If
+
             If Not _iPod.isConnected Then
                 If New TaskDialog().ShowDialog("iPod was disconnected", "One of more files have been skipped.  Check the copy log for more information.", TaskDialog.Buttons.TwoButtons, TaskDialog.MessageType.Critical, False, "C&ontinue", "&Cancel Copy", "&OK", "&OK", False, "&Remember choice", False, "Music Rescue") = Windows.Forms.DialogResult.Cancel Then
                     _runningTask.Cancel()
