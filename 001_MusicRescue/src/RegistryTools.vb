@@ -39,6 +39,9 @@ Public Class RegistryTools
         Catch e As Exception
             ErrInfo = e.Message
         Finally
+            If Not RegK Is Nothing Then
+                RegK.Close()
+            End If
             ' In VB, Nothing equals "", so a missing value also gets the default message, but
             ' only when no exception message was set first.
             If ErrInfo = "" And RV = "" Then
