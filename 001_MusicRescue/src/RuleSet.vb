@@ -121,7 +121,7 @@ Public Class RuleSet
         End Get
         Set(ByVal value As String)
             ' The change notification is posted only when the name actually differs.
-            If Not Me._name.Equals(value) Then
+            If Not String.Equals(Me._name, value) Then
                 Me._name = value
                 KNNotificationCentre.DefaultNotificationCentre.PostNotificationWithName("RuleSetController_RuleSetsDidChange", Me)
             End If
