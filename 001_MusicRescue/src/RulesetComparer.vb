@@ -15,7 +15,9 @@ Public Class RulesetComparer
             Dim yName As IComparable = yRuleset.Name
 
             ' A ruleset without a name sorts after the named ones.
-            If yName Is Nothing Then
+            If xName Is Nothing AndAlso yName Is Nothing Then
+                Return 0
+            ElseIf yName Is Nothing Then
                 Return -1
             ElseIf xName Is Nothing Then
                 Return 1
