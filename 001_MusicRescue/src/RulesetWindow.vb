@@ -37,6 +37,7 @@ Public Class RulesetWindow
         ' drawRuleControls.
         g = Me.CreateGraphics
         _dpi = g.DpiY
+        g.Dispose()
         
     End Sub
     
@@ -208,8 +209,13 @@ Public Class RulesetWindow
     
     Private Sub KnButtonAdd_Click(ByVal sender As Object, ByVal e As EventArgs) Handles KnButtonAdd.click
         
-        ' Numbered from the current count, so with 2 rulesets the new one is "New Ruleset 3".
-        Dim newRuleSet As String = "New Ruleset " & (RulesetsController.SharedInstance.Rulesets.Length + 1)
+        ' Numbered from the current count, moving past any number already in use.
+        Dim newNumber As Integer = RulesetsController.SharedInstance.Rulesets.Length + 1
+        Dim newRuleSet As String = "New Ruleset " & newNumber
+        Do While RulesetNameExists(newRuleSet)
+            newNumber += 1
+            newRuleSet = "New Ruleset " & newNumber
+        Loop
         RulesetsController.SharedInstance.AddRuleset(New RuleSet(newRuleSet))
         
         RulesetList.ReloadData()
@@ -220,6 +226,13 @@ Public Class RulesetWindow
         KnButtonRemove.Enabled = True
         
     End Sub
+    
+    Private Function RulesetNameExists(ByVal name As String) As Boolean
+        For Each rs As RuleSet In RulesetsController.SharedInstance.Rulesets
+            If rs.Name = name Then Return True
+        Next
+        Return False
+    End Function
     
     Private Sub KnButtonRemove_Click(ByVal sender As Object, ByVal e As EventArgs) Handles KnButtonRemove.click
         If (RulesetList.SelectedRows.Count = 1) Then
@@ -292,7 +305,7 @@ Public Class RulesetWindow
         ' Before switching sets, the edits in the fields are copied back into the previous set.
         ' Field i maps to rule i.
         If Not _selectedRuleSet Is Nothing Then
-            For i As Integer = 0 To UBound(_ruleFields)
+            For i As Integer = 0 To Math.Min(UBound(_ruleFields), _selectedRuleSet.Rules.Length - 1)
                 _selectedRuleSet.Rules(i) = _ruleFields(i).Rule
             Next
         End If
@@ -320,7 +333,8 @@ Public Class RulesetWindow
     
     Public Sub DescriptorChanged(ByVal RuleField As KNRuleField, ByVal _Rule As Rule) Implements KNRuleDelegate.DescriptorChanged
         ' A field's position in _ruleFields is its rule's index in the set.
-        _selectedRuleSet.Rules(Array.IndexOf(_ruleFields, RuleField)) = _Rule
+        Dim index As Integer = Array.IndexOf(_ruleFields, RuleField)
+        If index < _selectedRuleSet.Rules.Length Then _selectedRuleSet.Rules(index) = _Rule
     End Sub
     
     ''' <summary>
@@ -328,7 +342,7 @@ Public Class RulesetWindow
     ''' redraw.
     ''' </summary>
     Public Sub AddClicked(ByVal RuleField As KNRuleField) Implements KNRuleDelegate.AddClicked
-        For i As Integer = 0 To UBound(_ruleFields)
+        For i As Integer = 0 To Math.Min(UBound(_ruleFields), _selectedRuleSet.Rules.Length - 1)
             _selectedRuleSet.Rules(i) = _ruleFields(i).Rule
         Next
         ' The new rule goes after the clicked field's index.
