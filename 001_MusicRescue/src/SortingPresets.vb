@@ -101,7 +101,7 @@ Public Class SortingPreset
         ReDim Preserve _folderDescriptors(UBound(_folderDescriptors) + 1)
         ' Copies from the top down so each slot is moved before it is overwritten. Example: A,B,C
         ' with level 0 becomes A,new,B,C. Level -1 inserts at the front.
-        For i As Integer = UBound(_folderDescriptors) To level + 1 Step -1
+        For i As Integer = UBound(_folderDescriptors) To level + 2 Step -1
             _folderDescriptors(i) = _folderDescriptors(i - 1)
         Next
         _folderDescriptors(level + 1) = descriptor
