@@ -99,7 +99,9 @@ Public Class TrackComparer
                     xCI = trX.Description : yCI = [trY].Description
             End Select
             ' A Nothing key sorts after a value when ascending and before it when descending.
-            If xCI Is Nothing Then
+            If xCI Is Nothing AndAlso yCI Is Nothing Then
+                Return 0
+            ElseIf xCI Is Nothing Then
                 If _sortOrder = SortOrder.Ascending Then
                     Return 1
                 Else
