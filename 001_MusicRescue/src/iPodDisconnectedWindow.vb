@@ -98,7 +98,7 @@ Public Class iPodDisconnectedWindow
         screen2.AddArc(srect2.Left + srect2.Width - 5, srect2.Top, 5, 5, -90, 90)
         screen2.AddLine(srect2.Left + srect2.Width, srect2.Top + 5, srect2.Left + srect2.Width, srect2.Height - 10)
         screen2.AddArc(srect2.Left + srect2.Width - 5, srect2.Top + srect2.Height - 5, 5, 5, 0, 90)
-        screen2.AddLine(srect.Left + srect.Width - 5, srect.Top + srect.Height, srect.Left + 5, srect.Top + srect.Height)
+        screen2.AddLine(srect2.Left + srect2.Width - 5, srect2.Top + srect2.Height, srect2.Left + 5, srect2.Top + srect2.Height)
         screen2.AddArc(srect2.Left, srect2.Top + srect2.Height - 5, 5, 5, 90, 90)
         screen2.AddLine(srect2.Left, srect2.Top + srect2.Height - 5, srect2.Left, srect2.Top + 5)
         screen2.CloseFigure()
@@ -130,6 +130,9 @@ Public Class iPodDisconnectedWindow
         e.Graphics.DrawEllipse(outlinePen, container)
         e.Graphics.DrawEllipse(ol2pen, containersircler2)
         e.Graphics.DrawEllipse(outlinePen, containsircler)
+        outlinePen.Dispose()
+        ol2pen.Dispose()
+        ring.Dispose()
     End Sub
 
 End Class
