@@ -9,6 +9,7 @@ Public Class iPodImageRetriever
     Private Shared _classInstance As iPodImageRetriever
     Private _queue() As Dictionary(Of String, Object) = {}
     Private _thread As New Thread(AddressOf ThreadedQueueProcessor)
+    Private _workerActive As Boolean = False
 
     Public Shared Function SharedInstance() As iPodImageRetriever
         If _classInstance Is Nothing Then
@@ -26,13 +27,18 @@ Public Class iPodImageRetriever
             Dim _request As New Dictionary(Of String, Object)
             _request.Add("image", _albumArtwork)
             _request.Add("delegate", _iPodImageDelegate)
+            Dim _startWorker As Boolean = False
             SyncLock GetType(iPodImageRetriever)
                 ReDim Preserve _queue(UBound(_queue) + 1)
                 _queue(UBound(_queue)) = _request
+                If Not _workerActive Then
+                    _workerActive = True
+                    _startWorker = True
+                End If
             End SyncLock
-            ' A finished thread cannot be started again, so a new one is created whenever the
-            ' current worker is not running.
-            If _thread.ThreadState <> ThreadState.Running Then
+            ' A finished thread cannot be started again, so a new one is created whenever no
+            ' worker is active.
+            If _startWorker Then
                 _thread = New Thread(AddressOf ThreadedQueueProcessor)
                 _thread.Start()
             End If
@@ -79,7 +85,13 @@ Public Class iPodImageRetriever
     End Sub
 
     Private Sub ThreadedQueueProcessor()
-        Do While _queue.Length > 0
+        Do
+            SyncLock GetType(iPodImageRetriever)
+                If _queue.Length = 0 Then
+                    _workerActive = False
+                    Exit Do
+                End If
+            End SyncLock
             Me.ProcessQueue()
         Loop
     End Sub
