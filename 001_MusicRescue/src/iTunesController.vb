@@ -159,7 +159,7 @@ Public Class iTunesController
 			Return _fullLocalMusicFolderPath
 		Else
 			Dim _parentFolderPath As String = Environment.GetFolderPath(Environment.SpecialFolder.MyMusic)
-			_fullLocalMusicFolderPath = _fullLocalMusicFolderPath & IIf(Right(_fullLocalMusicFolderPath,1) = "\","","\").ToString() & "iTunes\iTunes Media\"
+			_parentFolderPath = _parentFolderPath & IIf(Right(_parentFolderPath,1) = "\","","\").ToString() & "iTunes\iTunes Media\"
 			If (System.IO.Directory.Exists(_parentFolderPath)) Then
 				Return _parentFolderPath
 			Else
