@@ -274,13 +274,16 @@ Public Class AFCiPod
         Dim fileBuffer(262143) As Byte
         Dim bytesRead As Int32
         Dim iPhFile As iPhoneFile = iPhoneFile.OpenRead(provider, DBPath)
-        bytesRead = iPhFile.Read(fileBuffer, 0, 262144)
-        While bytesRead > 0
-            dbFileStream.Write(fileBuffer, 0, bytesRead)
+        Try
             bytesRead = iPhFile.Read(fileBuffer, 0, 262144)
-        End While
-        iPhFile.Close()
-        iPhFile.Dispose()
+            While bytesRead > 0
+                dbFileStream.Write(fileBuffer, 0, bytesRead)
+                bytesRead = iPhFile.Read(fileBuffer, 0, 262144)
+            End While
+        Finally
+            iPhFile.Close()
+            iPhFile.Dispose()
+        End Try
 
         ' Rewinds to the start, otherwise the parser would begin at the end of the copied
         ' data.
@@ -298,13 +301,16 @@ Public Class AFCiPod
         Dim fileBuffer(262143) As Byte
         Dim bytesRead As Int32
         Dim iPhFile As iPhoneFile = iPhoneFile.OpenRead(provider, artworkDBPath)
-        bytesRead = iPhFile.Read(fileBuffer, 0, 262144)
-        While bytesRead > 0
-            dbFileStream.Write(fileBuffer, 0, bytesRead)
+        Try
             bytesRead = iPhFile.Read(fileBuffer, 0, 262144)
-        End While
-        iPhFile.Close()
-        iPhFile.Dispose()
+            While bytesRead > 0
+                dbFileStream.Write(fileBuffer, 0, bytesRead)
+                bytesRead = iPhFile.Read(fileBuffer, 0, 262144)
+            End While
+        Finally
+            iPhFile.Close()
+            iPhFile.Dispose()
+        End Try
 
         dbFileStream.Seek(0, IO.SeekOrigin.Begin)
         Me.parseArtworkDBWithStream(New IO.BinaryReader(dbFileStream))
@@ -329,7 +335,7 @@ Public Class AFCiPod
             'this is managed on-device instead of by us, after all
             Dim attributes As Dictionary(Of String, String) = Me.AFCProvider.DeviceAttributes()
             ' A missing key or a value CLng cannot convert gives 0 instead of an exception.
-            If attributes.ContainsKey("FSFreeBytes") Then
+            If attributes IsNot Nothing AndAlso attributes.ContainsKey("FSFreeBytes") Then
                 Try
                     Return CLng(attributes("FSFreeBytes"))
                 Catch ex As Exception
@@ -368,7 +374,7 @@ Public Class AFCiPod
             'this is managed on-device instead of by us, after all
             Dim attributes As Dictionary(Of String, String) = provider.DeviceAttributes
             ' As with FreeSpace, a missing or unconvertible value gives 0.
-            If attributes.ContainsKey("FSTotalBytes") Then
+            If attributes IsNot Nothing AndAlso attributes.ContainsKey("FSTotalBytes") Then
                 Try
                     Return CLng(attributes("FSTotalBytes"))
                 Catch ex As Exception
