@@ -127,6 +127,7 @@ Public Class AlbumArt
     ''' CInt(23.5) = 24.
     ''' </summary>
     Private Function SetArtwork(ByVal Picture As System.Drawing.Bitmap) As Boolean
+        Dim oldReps() As ArtworkRep = ArtReps
         ReDim ArtReps(-1)
         Dim formats() As ImageFormat = parentiPod.ArtworkImageFormats()
         For Each format As ImageFormat In formats
@@ -149,13 +150,14 @@ Public Class AlbumArt
                 drawX = CInt(((format.Width / 2) - (drawWidth / 2)))
             End If
 
-            ' The new rep lives only in memory. Its offset is set when it is saved.
+            ' The new rep lives only in memory. It keeps the stored offset of the rep it replaces.
             Dim fullSizeImage As New Bitmap(format.Width, format.Height)
 
             Dim myGraphics As Graphics = Graphics.FromImage(fullSizeImage)
 
             myGraphics.FillRectangle(Brushes.White, 0, 0, format.Width, format.Height)
             myGraphics.DrawImage(Picture, drawX, drawY, drawWidth, drawHeight)
+            myGraphics.Dispose()
 
             Dim rep As New ArtworkRep(parentiPod)
             rep.InMemory = True
@@ -163,6 +165,9 @@ Public Class AlbumArt
             rep.Height = format.Height
             rep.Picture = fullSizeImage
             rep.Correlation = format.Correlation
+            For Each oldRep As ArtworkRep In oldReps
+                If oldRep.Correlation = format.Correlation Then rep.Offset = oldRep.Offset
+            Next
             AddArtworkRep(rep)
         Next
         'set the world spinning
@@ -240,10 +245,11 @@ Friend Class ArtworkRep
             If Not IO.File.Exists(ArtworkBasePath) Then
                 Exit Sub
             End If
-            dbFileStream = New BinaryReader(New FileStream(ArtworkBasePath, FileMode.Open))
+            dbFileStream = New BinaryReader(New FileStream(ArtworkBasePath, FileMode.Open, FileAccess.Read))
             dbFileStream.BaseStream.Position = Offset
         End If
 
+        Try
         'brain tumor like code to follow
 
         If Width > Height Then
@@ -267,7 +273,7 @@ Friend Class ArtworkRep
             ' square.
             bitMap = New Bitmap(Me.Width, Me.Height, PixelFormat.Format32bppRgb)
             For x As Int32 = 0 To Length - 2 Step 2 'this could be length-1 due to the increment at the end of the loop
-                If dbFileStream.BaseStream.Length > 0 AndAlso dbFileStream.BaseStream.Position <= dbFileStream.BaseStream.Length Then
+                If dbFileStream.BaseStream.Length > 0 AndAlso dbFileStream.BaseStream.Position + 2 <= dbFileStream.BaseStream.Length Then
                     val = dbFileStream.ReadInt16()
 
                     ' RGB555 uses bits 0-4 for blue, 5-9 for green and 10-14 for red.
@@ -291,12 +297,12 @@ Friend Class ArtworkRep
         Else
             bitMap = New Bitmap(Me.Width, Me.Height, PixelFormat.Format32bppRgb)
             For x As Int32 = 0 To Length - 2 Step 2 'this could be length-1 due to the increment at the end of the loop
-                ' RGB565 uses bits 0-4 for blue, 5-10 for green (six bits, scaled by 3.98) and
+                ' RGB565 uses bits 0-4 for blue, 5-10 for green (six bits, scaled by 4.04762) and
                 ' 11-15 for red.
                 val = dbFileStream.ReadInt16()
 
                 b = CInt((val And 31) * 8.226)
-                g = CInt(((val And 2016) >> 5) * 3.98)
+                g = CInt(((val And 2016) >> 5) * 4.04762)
                 r = CInt(((val And 63488) >> 11) * 8.226)
 
                 If touchedPoint = (Width - 1) Then
@@ -311,7 +317,9 @@ Friend Class ArtworkRep
 
         Me._picture = bitMap
         Me.InMemory = True
-        dbFileStream.Close()
+        Finally
+            dbFileStream.Close()
+        End Try
     End Sub
 
     ''' <summary>
