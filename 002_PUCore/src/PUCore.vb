@@ -224,6 +224,7 @@ Public Class PUCore
         Me.CreateHandle(New CreateParams With {.Caption = ""})
         Dim iHandle As IntPtr
         iHandle = RegisterDeviceNotificationW(Me.Handle, buffer, DEVICE_NOTIFY_WINDOW_HANDLE)
+        Marshal.FreeHGlobal(buffer)
         If iHandle = IntPtr.Zero Then
             Me.RaiseNonFatalExeptionWithException(New System.Exception("RegisterDeviceNotificationW() failed"))
             Me.BeginCheckingForNewiPods()
@@ -266,8 +267,9 @@ Public Class PUCore
     ''' </summary>
     Private Sub UpdateDeviceList()
         Dim validDrives() As String = Me.getValidiPodDrives
-        Dim tmpRefs As ArrayList = New ArrayList(iPodRefs)
         Dim DevicesDidChange As Boolean = False
+        SyncLock Me.iPodRefs
+        Dim tmpRefs As ArrayList = New ArrayList(iPodRefs)
         For Each ref As iPodReference In Me.iPodRefs
             If TypeOf ref Is AFCiPodReference Then
                 'Don't remove it, it's a physically attached device.(I hope)
@@ -306,6 +308,7 @@ Public Class PUCore
                 Me.iPodRefs.Remove(ref)
             Next
         End If
+        End SyncLock
         ' Observers and iPodsChanged are notified only when a reference was added or removed.
         If DevicesDidChange Then
             'Raise events
@@ -357,7 +360,9 @@ Public Class PUCore
         KNFoundation.KNKVC.KNKVOObservable.WillChangeValueForKey(Me, "connectediPods")
         Dim tmpDevice As New AFCDevice(args.Device())
         Dim tmpRef As iPodReference = New AFCiPodReference(tmpDevice)
-        Me.iPodRefs.Add(tmpRef)
+        SyncLock Me.iPodRefs
+            Me.iPodRefs.Add(tmpRef)
+        End SyncLock
         RaiseEvent newiPodDetected(tmpRef)
         RaiseEvent iPodsChanged()
         KNFoundation.KNKVC.KNKVOObservable.DidChangeValueForKey(Me, "connectediPods")
