@@ -388,12 +388,12 @@ Public Module PUCoreConstants
     Public Const kiOS5SortingAlbumArtistNameColumn As Integer = 1
     Public Const kiOS5ItemAlbumNameQuery As String = "SELECT album, sort_album FROM album WHERE album_pid=?"
     Public Const kiOS5AlbumNameColumn As Integer = 0
-    Public Const kiOS5SortingAlbumNameColumn As Integer = 0
+    Public Const kiOS5SortingAlbumNameColumn As Integer = 1
     Public Const kiOS5GenreNameQuery As String = "SELECT genre FROM genre WHERE genre_id=?"
     Public Const kiOS5GenreNameColumn As Integer = 0
     Public Const kiOS5ItemComposerNameQuery As String = "SELECT composer, sort_composer FROM composer WHERE composer_pid=?"
     Public Const kiOS5ComposerNameColumn As Integer = 0
-    Public Const kiOS5SortingComposerNameColumn As Integer = 0
+    Public Const kiOS5SortingComposerNameColumn As Integer = 1
     Public Const kiOS5KindNameQuery As String = "SELECT kind FROM location_kind WHERE location_kind_id=?"
     Public Const kiOS5KindNameColumn As Integer = 0
     Public Const kiOS5ItemStatsQuery As String = "SELECT date_played, play_count_user, play_count_recent, user_rating FROM item_stats WHERE item_pid=?"
