@@ -126,8 +126,9 @@ Public Class KNMovieProviderView
 	
 	Public Sub SearchStringChanged(_searchString As String) Implements DataProvider.SearchStringChanged
 		' update the search
-		If _searchString IsNot Nothing And Not(_searchString.Equals(String.Empty)) And Not(_searchString = "") Then
+		If _searchString IsNot Nothing AndAlso Not(_searchString.Equals(String.Empty)) AndAlso Not(_searchString = "") Then
 			_filteredMovieTracks = TrackSearcher.SearchTracks(Me._allMovieTracks, _searchString)
+			_searchLabel = _filteredMovieTracks.Length & " of " & _allMovieTracks.Length
 		Else
 			_filteredMovieTracks = Me._allMovieTracks
 			_searchLabel = "Search"		' empty search string. Return search label to default value
@@ -244,7 +245,7 @@ Public Class KNMovieProviderView
 	Public Sub ExportTrackList(_filename As String, _visibleTracksOnly As Boolean) Implements DataProvider.ExportTrackList
 		Try
 			Dim _exportTracks() As Track
-			Dim streamWriter As System.IO.StreamWriter = New System.IO.StreamWriter(_filename)
+			Using streamWriter As System.IO.StreamWriter = New System.IO.StreamWriter(_filename)
 			streamWriter.WriteLine("Name, Length, Size, Type")
 			If _visibleTracksOnly Then
 				_exportTracks = Me._filteredMovieTracks
@@ -252,11 +253,12 @@ Public Class KNMovieProviderView
 				_exportTracks = Me._allMovieTracks
 			End If
 			For Each _track As Track In _exportTracks
-				streamWriter.WriteLine("""" & _track.Title & """, """ & iPodUtils.TimeString(_track.Length, iPodUtils.TimeStringType.kSimple) & """, """ & iPodUtils.StorageString(_track.Size) & """, """ & _track.Type & """")
+				streamWriter.WriteLine("""" & Replace(_track.Title, """", """""") & """, """ & iPodUtils.TimeString(_track.Length, iPodUtils.TimeStringType.kSimple) & """, """ & iPodUtils.StorageString(_track.Size) & """, """ & _track.Type & """")
 			Next
 
 			streamWriter.Close()
 			streamWriter.Dispose()
+			End Using
 		Catch exception As Exception
 			' exception occured
 			Dim errorDialog As New TaskDialog
@@ -430,7 +432,6 @@ Public Class KNMovieProviderView
 			For Each index As Integer In KnTableViewMovies.SelectedRows
 				_selectedIndexes.Add(_filteredMovieTracks(index))
 			Next
-			KnTableViewMovies.SelectedRows.Clear()
 			Dim _sorter As TrackComparer = Nothing
 			Select Case column.identifier
 				Case "title"
@@ -445,6 +446,7 @@ Public Class KNMovieProviderView
 					Return SortOrder.None
 			End Select
 			' Sorts _filteredMovieTracks in place; every later row index refers to the new order.
+			KnTableViewMovies.SelectedRows.Clear()
 			Array.Sort(_filteredMovieTracks, _sorter)
 			For Each _track As Track In _selectedIndexes
 				KnTableViewMovies.SelectedRows.Add(Array.IndexOf(_filteredMovieTracks, _track))
@@ -597,9 +599,9 @@ Public Class KNMovieProviderView
 		Next
 		If remaining.Count > 0 Then
 			Randomize()
-			' Rnd is in [0, 1), so with 3 remaining tracks the value lies in [0, 2) and CInt
-			' rounds it to 0, 1 or 2.
-			Dim randomIndex As Integer = CInt(Rnd() * (remaining.Count-1))
+			' Rnd is in [0, 1), so with 3 remaining tracks the value lies in [0, 3) and Int
+			' truncates it to 0, 1 or 2, each equally likely.
+			Dim randomIndex As Integer = CInt(Int(Rnd() * remaining.Count))
 			Return New PlayableMediaTrack(DirectCast(remaining(randomIndex), Track))
 		End If
 		Return Nothing
