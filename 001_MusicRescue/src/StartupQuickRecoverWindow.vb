@@ -17,6 +17,7 @@ Public Class StartupQuickRecoverWindow
         ' Add any initialization after the InitializeComponent() call.
         Dim g As Graphics = Me.CreateGraphics
         _dpi = g.DpiY
+        g.Dispose()
 
         _PUCore.BeginCheckingForNewiPods()
     End Sub
