@@ -7,6 +7,8 @@ Imports PUCore
 Public Class KNSelectionSummaryView
 
     Dim ratingCell As New KNRatingCell(False)
+    Private Shared _labelFont As New Font("Tahoma", 7, FontStyle.Bold)
+    Private Shared _valueFont As New Font("Tahoma", 7, FontStyle.Regular)
 
 #Region "Properties"
 
@@ -50,14 +52,14 @@ Public Class KNSelectionSummaryView
         ' Each row is 14 pixels below the previous one. With five rows, the rating line starts at
         ' y = 70.
         For Each key As String In _summaryDict.Keys
-            g.DrawString(key, New Font(New FontFamily("Tahoma"), 7, FontStyle.Bold, GraphicsUnit.Point), Brushes.Black, labelRect, New StringFormat(StringFormatFlags.DirectionRightToLeft))
-            g.DrawString(_summaryDict(key), New Font(New FontFamily("Tahoma"), 7, FontStyle.Regular, GraphicsUnit.Point), Brushes.Black, valueRect)
+            g.DrawString(key, _labelFont, Brushes.Black, labelRect, New StringFormat(StringFormatFlags.DirectionRightToLeft))
+            g.DrawString(_summaryDict(key), _valueFont, Brushes.Black, valueRect)
             labelRect = New Rectangle(labelRect.Left, labelRect.Top + labelRect.Height, labelRect.Width, labelRect.Height)
             valueRect = New Rectangle(valueRect.Left, valueRect.Top + valueRect.Height, valueRect.Width, valueRect.Height)
         Next
 
         If _showRating Then
-            g.DrawString("Rating", New Font(New FontFamily("Tahoma"), 7, FontStyle.Bold, GraphicsUnit.Point), Brushes.Black, labelRect, New StringFormat(StringFormatFlags.DirectionRightToLeft))
+            g.DrawString("Rating", _labelFont, Brushes.Black, labelRect, New StringFormat(StringFormatFlags.DirectionRightToLeft))
             ' Moved 3 pixels left and 2 up so the stars line up with the label text.
             Dim r As New Rectangle(valueRect.Left - 3, valueRect.Top - 2, valueRect.Width, valueRect.Height)
             ratingCell.DrawInFrame(g, r)
@@ -65,6 +67,8 @@ Public Class KNSelectionSummaryView
 
 
         e.Graphics.DrawImage(drawingBuffer, 0, 0)
+        g.Dispose()
+        drawingBuffer.Dispose()
     End Sub
 
     ''' <summary>
