@@ -20,13 +20,17 @@ Public Class KNSourceListCell
         _format.FormatFlags = StringFormatFlags.NoWrap
 
         If TypeOf ObjectValue Is String Then
-            g.DrawString(CStr(ObjectValue), _headingFont, New SolidBrush(Color.FromArgb(112, 126, 140)), New RectangleF(frame.Left, frame.Top, frame.Width, frame.Height), _format)
+            Using _headingBrush As New SolidBrush(Color.FromArgb(112, 126, 140))
+                g.DrawString(CStr(ObjectValue), _headingFont, _headingBrush, New RectangleF(frame.Left, frame.Top, frame.Width, frame.Height), _format)
+            End Using
         ElseIf TypeOf ObjectValue Is DataProvider Then
             Dim _provider As DataProvider = CType(ObjectValue, DataProvider)
             Dim _icon As Image = _provider.Icon(GetType(KNSourceListCell))
             If _icon IsNot Nothing Then g.DrawImage(_icon, frame.Left, frame.Top + (frame.Height - 16) \ 2, 16, 16)
             Dim _textColor As Color = CType(IIf(Highlighted, Color.White, Color.Black), Color)
-            g.DrawString(_provider.ProviderName(), _sourceFont, New SolidBrush(_textColor), New RectangleF(frame.Left + 20, frame.Top, frame.Width - 20, frame.Height), _format)
+            Using _textBrush As New SolidBrush(_textColor)
+                g.DrawString(_provider.ProviderName(), _sourceFont, _textBrush, New RectangleF(frame.Left + 20, frame.Top, frame.Width - 20, frame.Height), _format)
+            End Using
         End If
     End Sub
 
