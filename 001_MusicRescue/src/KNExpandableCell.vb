@@ -23,7 +23,9 @@ Public Class KNExpandableCell
             _points = New Point() {New Point(cx - 2, cy - 4), New Point(cx + 3, cy), New Point(cx - 2, cy + 4)}
         End If
         g.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
-        g.FillPolygon(New SolidBrush(CType(IIf(Highlighted, Color.White, Color.FromArgb(112, 126, 140)), Color)), _points)
+        Using _brush As New SolidBrush(CType(IIf(Highlighted, Color.White, Color.FromArgb(112, 126, 140)), Color))
+            g.FillPolygon(_brush, _points)
+        End Using
     End Sub
 
 End Class
