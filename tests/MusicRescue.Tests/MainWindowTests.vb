@@ -72,7 +72,9 @@ Public Class MainWindowTests
 			New iPodMaker.Item With {.Title = "Late", .Artist = "Zeta", .Album = "Last", .Genre = "Rock"},
 			New iPodMaker.Item With {.Title = "Clip B", .Artist = "Vid Maker", .Album = "Clips", .Genre = "Film", .MediaType = 2},
 			New iPodMaker.Item With {.Title = "Early", .Artist = "Eta", .Album = "Middle", .Genre = "Rock"},
-			New iPodMaker.Item With {.Title = "Clip A", .Artist = "Vid Maker", .Album = "Clips", .Genre = "Film", .MediaType = 2}}
+			New iPodMaker.Item With {.Title = "Clip A", .Artist = "Vid Maker", .Album = "Clips", .Genre = "Film", .MediaType = 2},
+			New iPodMaker.Item With {.Title = "Ep B", .Artist = "Host", .Album = "Show", .Genre = "Podcast", .IsPodcast = True},
+			New iPodMaker.Item With {.Title = "Ep A", .Artist = "Host", .Album = "Show", .Genre = "Podcast", .IsPodcast = True}}
 		_items.ForEach(Sub(i) i.File = _root & "in.mp3")
 		iPodMaker.Make(_root & "unsorted", _items)
 		Dim _unsorted As New iPod(New iPodReference(_root & "unsorted" & Path.DirectorySeparatorChar), Nothing)
@@ -82,6 +84,13 @@ Public Class MainWindowTests
 		Assert.Equal({"Clip A", "Clip B"}, VisibleTitles(_videos))
 		Assert.Equal("Vid Maker", _videos.ObjectForRow(_table, _table.ColumnWithIdentifier("artist"), 0))
 		Assert.Equal("Clips", _videos.ObjectForRow(_table, _table.ColumnWithIdentifier("album"), 0))
+		' Sorting the episodes by title, also after a search is cleared, leaves the podcast's own
+		' order, which the "#" column numbers.
+		Dim _podcasts As New KNPodcastProviderView(_unsorted.Podcasts)
+		Dim _episodes As KNControls.KNTableView = DirectCast(_podcasts.Controls.Find("KnTableViewPodcasts", True)(0), KNControls.KNTableView)
+		_podcasts.SearchStringChanged("")
+		_podcasts.ColumnHeaderClicked(_episodes, _episodes.ColumnWithIdentifier("title"), SortOrder.Ascending)
+		Assert.Equal({"Ep B", "Ep A"}, _unsorted.Podcasts(0).getTracks().Select(Function(t) t.Title))
 	End Sub
 
 	<Fact>
@@ -135,6 +144,10 @@ Public Class MainWindowTests
 		_roadTrip.ExportTrackList(_file, False)
 		Assert.Equal({"Title, Artist, Album, Length, Size, Type", """One"", ""Alpha"", ""First"", ""0:04"", ""62.5 KB"", ""MPEG audio file""",
 			"""Three"", ""Gamma"", ""Third"", ""0:04"", ""62.5 KB"", ""MPEG audio file"""}, File.ReadAllLines(_file))
+		' A quote in a title is doubled, so the row keeps its six fields.
+		_iPod.Tracks.First(Function(t) t.Title = "Three").Title = "12"" Mix"
+		_roadTrip.ExportTrackList(_file, False)
+		Assert.Equal("""12"""" Mix"", ""Gamma"", ""Third"", ""0:04"", ""62.5 KB"", ""MPEG audio file""", File.ReadAllLines(_file)(2))
 	End Sub
 
 	<Fact>
