@@ -251,6 +251,7 @@ Public Class KNAudiobookCopyConfiguration
                     ' different case counts as a new entry.
                     If _recentFolders(i).Path.Equals(_newDirectory.Path) Then
                         KnCopyToCombo1.SelectedItem = _recentFolders(i)
+                        _copyTask.SelectedCopyDestination = _recentFolders(i)
                         Exit Sub
                     End If
                 Next
