@@ -252,12 +252,10 @@ Public Class KNAudioRecordingsCopyConfiguration
                 Next
 
                 ' There are at most eight recent folders (indexes 0 to 7). When the list is full,
-                ' the oldest at 0 is dropped, and both the array and the CopyRecent keys shift
-                ' down by one.
+                ' the oldest at 0 is dropped and the rest shift down by one.
                 If UBound(_recentFolders) = 7 Then
                     For i As Integer = 0 To UBound(_recentFolders) - 1
                         _recentFolders(i) = _recentFolders(i + 1)
-                        Preferences.SharedInstance().SetValue("CopyRecent" & i, Preferences.SharedInstance().GetString("CopyRecent" & (i + 1)))
                     Next
                     _recentFolders(UBound(_recentFolders)) = newFolder
                 Else

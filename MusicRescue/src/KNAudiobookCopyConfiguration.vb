@@ -256,11 +256,10 @@ Public Class KNAudiobookCopyConfiguration
                     End If
                 Next
 
-                ' if item is not in list, shift all objects up one and add it at the end, deleting index 0, also updating preferences
+                ' if item is not in list, shift all objects up one and add it at the end, deleting index 0
                 If UBound(_recentFolders) = 7 Then
                     For i As Integer = 0 To UBound(_recentFolders) - 1
                         _recentFolders(i) = _recentFolders(i + 1)
-                        Preferences.SharedInstance.SetValue("CopyRecent" & CStr(i), Preferences.SharedInstance.GetString("CopyRecent" & CStr(i + 1)))
                     Next
                     _recentFolders(UBound(_recentFolders)) = _newDirectory
                 Else

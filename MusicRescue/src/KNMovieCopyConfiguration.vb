@@ -285,13 +285,11 @@ Public Class KNMovieCopyConfiguration
 							End If
 						Next
 						
-						' With eight recents the oldest drops out. Entries and preference keys
-						' shift down one (keys 1 to 7 move to 0 to 6), and the new folder takes
-						' slot 7.
+						' With eight recents the oldest drops out. Entries shift down one (1 to 7
+						' move to 0 to 6), and the new folder takes slot 7.
 						If UBound(_recentFolders) = 7 Then
 							For i As Integer = 0 To UBound(_recentFolders) - 1
 								_recentFolders(i) = _recentFolders(i + 1)
-								Preferences.SharedInstance.SetValue("CopyRecent" & i, Preferences.SharedInstance.GetString("CopyRecent" & i + 1))
 							Next
 							_recentFolders(UBound(_recentFolders)) = newDestination
 						Else
