@@ -170,19 +170,19 @@ Public Class Rule
                 End If
             Case 1 'Doesn't contain
                 If Me._caseSensitiveCompare = True Then
-                    result = Not TrackString.Contains(Me._value(0))
+                    result = Me._value(0) Is Nothing OrElse Not TrackString.Contains(Me._value(0))
                 Else
                     result = Not UCase(TrackString).Contains(UCase(Me._value(0)))
                 End If
             Case 2 'Is
                 If Me._caseSensitiveCompare = True Then
-                    result = CStr(Me._value(0)).Equals(TrackString)
+                    result = String.Equals(CStr(Me._value(0)), TrackString)
                 Else
                     result = UCase(Me._value(0)).Equals(UCase(TrackString))
                 End If
             Case 3 'Isn't
                 If Me._caseSensitiveCompare = True Then
-                    result = Not CStr(Me._value(0)).Equals(TrackString)
+                    result = Not String.Equals(CStr(Me._value(0)), TrackString)
                 Else
                     result = Not UCase(Me._value(0)).Equals(UCase(TrackString))
                 End If
@@ -192,13 +192,13 @@ Public Class Rule
                     ' string shorter than the value is compared whole, so it never matches.
                     result = UCase(Me._value(0)).Equals(UCase(Left(TrackString, Len(Me._value(0)))))
                 Else
-                    result = CStr(Me._value(0)).Equals(Left(TrackString, Len(Me._value(0))))
+                    result = String.Equals(CStr(Me._value(0)), Left(TrackString, Len(Me._value(0))))
                 End If
             Case 5 'Ends with
                 If Me._caseSensitiveCompare = False Then
                     result = UCase(Me._value(0)).Equals(UCase(Right(TrackString, Len(Me._value(0)))))
                 Else
-                    result = CStr(Me._value(0)).Equals(Right(TrackString, Len(Me._value(0))))
+                    result = String.Equals(CStr(Me._value(0)), Right(TrackString, Len(Me._value(0))))
                 End If
         End Select
         Return result

@@ -91,6 +91,12 @@ Public Class RulesTests
 		Assert.Equal(4, Matching(_tracks, _rule, True).Length)
 		_rule.Modifier = Rule.RuleStringModifier.kIs
 		Assert.Empty(Matching(_tracks, _rule))
+
+		' A new rule's value is unset: case-sensitive, it is contained in and equal to no title.
+		Dim _unset As New Rule With {.Key = Rule.RuleKey.kTitle, .Modifier = Rule.RuleStringModifier.kDoesntContain}
+		Assert.Equal(4, Matching(_tracks, _unset, True).Length)
+		_unset.Modifier = Rule.RuleStringModifier.kIs
+		Assert.Empty(Matching(_tracks, _unset, True))
 	End Sub
 
 	' Number rules take the value as the rule field stores it (text, or the rating field's 0-100),
