@@ -46,6 +46,9 @@ Public Class AFCFactory
         'Notifications for recovery mode
         status = MobileDevice.AMRestoreRegisterForDeviceNotifications(drn1, drn2, drn3, drn4, 0, IntPtr.Zero)
         If (status <> 0) Then
+            ' This instance is dropped, so the device subscription made above is ended first: it
+            ' would keep calling dnc after the delegate is collected, and a retry subscribes again.
+            MobileDevice.AMDeviceNotificationUnsubscribe(notificationPointer)
             Throw New Exception("AMRestoreRegisterForDeviceNotifications failed with error " & status)
         End If
 

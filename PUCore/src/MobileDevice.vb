@@ -34,6 +34,10 @@ Public Class MobileDevice
     Friend Shared Function AMDeviceNotificationSubscribe(ByVal callback As DeviceNotificationCallback, ByVal unused0 As UInteger, ByVal unused1 As UInteger, ByVal unused2 As UInteger, ByRef notification As IntPtr) As Integer
     End Function
 
+    <DllImport(MobileDeviceLibrary, CallingConvention:=CallingConvention.Cdecl)> _
+    Friend Shared Function AMDeviceNotificationUnsubscribe(ByVal notification As IntPtr) As Integer
+    End Function
+
     ''' <summary>
     ''' The callbacks are, in order: DFU connect, recovery enter, DFU leave, recovery leave.
     ''' </summary>

@@ -75,7 +75,7 @@ static void *notify(void *info) {
 	pthread_mutex_lock(&lock);
 	int count = subscriber_count;
 	pthread_mutex_unlock(&lock);
-	for (int i = 0; i < count; i++) subscribers[i](info, NULL);
+	for (int i = 0; i < count; i++) if (subscribers[i]) subscribers[i](info, NULL);
 	return NULL;
 }
 static void *watch(void *unused) {
@@ -99,6 +99,13 @@ int AMDeviceNotificationSubscribe(notification_callback callback, unsigned int u
 	if (subscriber_count == 1) pthread_create(&watcher, NULL, watch, NULL);
 	pthread_mutex_unlock(&lock);
 	*notification = &subscribers[subscriber_count - 1];
+	return 0;
+}
+/* An ended subscription's slot is left empty, so the other subscriptions' handles stay valid. */
+int AMDeviceNotificationUnsubscribe(notification_callback *notification) {
+	pthread_mutex_lock(&lock);
+	*notification = NULL;
+	pthread_mutex_unlock(&lock);
 	return 0;
 }
 /* No stand-in device is ever in DFU or recovery mode, so these callbacks are never called. */
