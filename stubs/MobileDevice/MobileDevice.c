@@ -75,7 +75,10 @@ static void *notify(void *info) {
 	pthread_mutex_lock(&lock);
 	int count = subscriber_count;
 	pthread_mutex_unlock(&lock);
-	for (int i = 0; i < count; i++) if (subscribers[i]) subscribers[i](info, NULL);
+	for (int i = 0; i < count; i++) {
+		notification_callback callback = subscribers[i];
+		if (callback) callback(info, NULL);
+	}
 	return NULL;
 }
 static void *watch(void *unused) {
